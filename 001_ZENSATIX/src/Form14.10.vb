@@ -1,0 +1,62 @@
+Option Strict Off
+Option Explicit On
+Partial Public Class Form14
+	Inherits System.Windows.Forms.Form
+	
+	
+	Private Sub TextBox17_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextBox17.Click
+		On Error Resume Next
+		Dim k, LastTIME As Object
+		k = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
+		LastTIME = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
+		' Math.Abs makes a wrap past midnight look like a large gap, so the wait ends early then.
+		' TimeString steps in whole seconds.
+		Do While Math.Abs(LastTIME - k) < XTIMEDelay
+			LastTIME = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
+			' DoEvents keeps the form responsive during this busy wait.
+			System.Windows.Forms.Application.DoEvents()
+		Loop 
+	End Sub
+	
+	Private Sub TextBox17_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextBox17.TextChanged
+		
+	End Sub
+	
+	Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+		On Error Resume Next
+		Me.Enabled = False
+	End Sub
+	
+	Private Sub TextBox18_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextBox18.Click
+		
+		On Error Resume Next
+		
+		Dim Decades, Years, Days, Hours, Minutes, Seconds As Single
+		
+		' Each step shrinks LapseTime in place, so a repeat click starts from the leftover
+		' seconds.
+		Decades = Int(LapseTime / 12 / 31 / 24 / 60 / 60)
+		LapseTime = LapseTime - Decades * 12 * 31 * 24 * 60 * 60
+		
+		Years = Int(LapseTime / 31 / 24 / 60 / 60)
+		LapseTime = LapseTime - Years * 31 * 24 * 60 * 60
+		
+		Days = Int(LapseTime / 24 / 60 / 60)
+		LapseTime = LapseTime - Days * 24 * 60 * 60
+		
+		Hours = Int(LapseTime / 60 / 60)
+		LapseTime = LapseTime - Hours * 60 * 60
+		
+		Minutes = Int(LapseTime / 60)
+		LapseTime = LapseTime - Minutes * 60
+		
+		Seconds = LapseTime
+		' Days are removed first, so Hours stays under 24; e.g. 3725 gives "01:02:05".
+		LapseTimeHMS = Format(Hours, "00") & ":" & Format(Minutes, "00") & ":" & Format(Seconds, "00")
+		
+	End Sub
+	
+	Private Sub TextBox18_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextBox18.TextChanged
+		
+	End Sub
+End Class
