@@ -36,7 +36,7 @@ Partial Public Class Form14
         ' Right(f, Len(f) - (Len(f) - 4)) is the last four characters. Only an exact ".emc" or
         ' ".EMC" ending keeps the extension in the caption. Any other name, including ".Emc", is
         ' cut at its first dot below.
-        If (Right(f, Len(f) - (Len(f) - 4)) = ".emc") Or (Right(f, Len(f) - (Len(f) - 4)) = ".EMC") Then
+        If (Strings.Right(f, Len(f) - (Len(f) - 4)) = ".emc") Or (Strings.Right(f, Len(f) - (Len(f) - 4)) = ".EMC") Then
             GoTo 1730
         End If
 

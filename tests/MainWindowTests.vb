@@ -1,0 +1,18 @@
+<TestFixture>
+Public Class MainWindowTests
+
+    <Test>
+    Public Sub StartShowsTheMainMenuAndSetsTheScaleFactors()
+        Dim main As ZENSATIX.Form1 = StartMain()
+        Assert.That(main.Text, Does.StartWith("ZENSATIX"))
+        Dim titles As String() = main.Menu.MenuItems.Cast(Of MenuItem)().Select(Function(m) m.Text.Replace("&", "")).ToArray()
+        Assert.That(titles, [Is].SupersetOf({"File", "Edit", "Calculate", "Report", "Customize", "Start Monitor", "STOP", "reset"}))
+        Assert.That(main.mnuAdvanced.Visible, [Is].False)
+        Assert.That(ZENSATIX.Module1.rsx, [Is].EqualTo(Screen.PrimaryScreen.Bounds.Width / 640).Within(0.001))
+        Assert.That(ZENSATIX.Module1.rsy, [Is].EqualTo(Screen.PrimaryScreen.Bounds.Height / 480).Within(0.001))
+        Assert.That(ZENSATIX.Module1.rsf, [Is].GreaterThan(0))
+        Assert.That(ZENSATIX.Module1.rrsx, [Is].EqualTo(ZENSATIX.Module1.rsx * 0.067).Within(0.001))
+        Assert.That(ZENSATIX.Module1.MyFonts.Families.Length, [Is].GreaterThanOrEqualTo(3))
+        Assert.That(ZENSATIX.Module1.form02.Text, Does.StartWith("ZENSATIX"))
+    End Sub
+End Class
