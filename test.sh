@@ -3,6 +3,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build 001_ZENSATIX/src/ZENSATIX.vbproj
+dotnet build 002_SetupFST/src/SetupFST.vbproj
 dotnet build tests/Tests.vbproj
 cd tests/bin/Debug/net48
 MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" \

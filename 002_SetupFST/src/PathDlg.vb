@@ -48,7 +48,7 @@ Public Class PathDlg
             ' "D:".
             DestPath = Temp_Path
             DestPath = DestPath & "\"
-            inDrive.Tag = Left(DestPath, 2)
+            inDrive.Tag = Strings.Left(DestPath, 2)
             outPath.Tag = DestPath
             outButton.Tag = "continue"
             Me.Hide()
