@@ -43,4 +43,40 @@ Public Class Form1
         Dim conversion As New Form4
         conversion.Show()
     End Sub
+
+    Private Sub mnuFileLook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileLook.Click
+        ' Shows the text of a chosen file in an output window.
+        Dim lookAt As New OpenFileDialog
+        lookAt.InitialDirectory = CurDir()
+        If lookAt.ShowDialog() <> DialogResult.OK Then Exit Sub
+        Dim fileWindow As New Form2
+        fileWindow.Show()
+        fileWindow.WindowState = FormWindowState.Normal
+        fileWindow.Text = zensatix & " - " & lookAt.FileName
+        fileWindow.TextBox3.Text = IO.File.ReadAllText(lookAt.FileName)
+    End Sub
+
+    Private Sub mnuFilePrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFilePrint.Click
+        ' After a click on the display area of an output window, prints all output windows displayed.
+        If Mid(savetext, 1, 5) <> "form2" Then Exit Sub
+        Dim allWindows As New Form2
+        allWindows.TextBox3.Text = OutputWindowsText()
+        allWindows.mnuPrintPrint.PerformClick()
+        allWindows.Dispose()
+    End Sub
+
+    Private Sub mnuEditCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditCopy.Click
+        ' After a click on the display area of an output window, copies all output windows displayed.
+        If Mid(savetext, 1, 5) <> "form2" Then Exit Sub
+        Clipboard.SetDataObject(OutputWindowsText())
+    End Sub
+
+    ' The caption and text of every output window displayed.
+    Private Function OutputWindowsText() As String
+        Dim allText As String = ""
+        For Each window As Form In Application.OpenForms
+            If TypeOf window Is Form2 AndAlso window.Visible Then allText = allText & window.Text & vbCrLf & CType(window, Form2).TextBox3.Text & vbCrLf & vbCrLf
+        Next
+        Return allText
+    End Function
 End Class

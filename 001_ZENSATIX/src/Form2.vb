@@ -59,6 +59,8 @@ Public Class Form2
             writer.WriteLine(p_line)
             writer.Close()
             fileToPrint = New System.IO.StreamReader("temp.exe")
+            ' Mono's preview leaves its own controller on the document: printing takes the printer's.
+            PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController
             PrintDocument1.Print()
             fileToPrint.Close()
         End If
@@ -336,7 +338,7 @@ errhandl:
     ''' Prints one page. It draws lines from fileToPrint, which the caller opens before Print() and
     ''' closes afterwards. The reader keeps its place between pages, so each call goes on where the
     ''' last page stopped. Lines per page is margin height over line height: with a margin height of
-    ''' 900 and a line height of 15, that gives 60 lines.
+    ''' 900 hundredths of an inch (648 points) and a line height of 10.8 points, that gives 60 lines.
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         On Error GoTo errhandl
@@ -344,11 +346,14 @@ errhandl:
         Dim i As Single
         i = 0
         Dim RowCount As Integer = 0
-        Dim left As Single = e.MarginBounds.Left
-        Dim top As Single = e.MarginBounds.Top
+        ' The page is drawn in points, which Mono's printing honours as .NET does; the margins are in
+        ' hundredths of an inch, and 100 of them make 72 points.
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        Dim left As Single = e.MarginBounds.Left * 0.72
+        Dim top As Single = e.MarginBounds.Top * 0.72
         Dim line As String = Nothing
         Dim RemainingLines As Single = 0
-        RemainingLines = e.MarginBounds.Height / printFont.GetHeight(e.Graphics)
+        RemainingLines = e.MarginBounds.Height * 0.72 / printFont.GetHeight(e.Graphics)
         ' Print each line of the file.
         While (RowCount < RemainingLines)
             line = fileToPrint.ReadLine()
@@ -432,10 +437,18 @@ errhandl:
         Dim PrintPreviewDialog1 As New PrintPreviewDialog()
         PrintPreviewDialog1.Document = PrintDocument1
         If PrintPreviewDialog1.ShowDialog = DialogResult.OK Then
+            PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController
             PrintDocument1.Print()
         End If
         fileToPrint.Close()
 errhandl:
+    End Sub
+
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        ' Every run, a preview's included, reads the text from its first line, so printing after a
+        ' preview still prints the text.
+        fileToPrint.BaseStream.Position = 0
+        fileToPrint.DiscardBufferedData()
     End Sub
 
     Private Sub PrintPreviewDialog1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewDialog1.Load

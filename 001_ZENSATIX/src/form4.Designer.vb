@@ -257,6 +257,7 @@ Partial Class Form4
         Me.Controls.Add(Me.TextBox1)
         Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.8!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.ForeColor = System.Drawing.Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(64, Byte), Integer))
+        Me.Menu = Me.MainMenu1
         Me.Name = "Form4"
         Me.Text = "ZENSATIX - (Data Conversion to ZENSATIX files )"
         Me.ResumeLayout(False)

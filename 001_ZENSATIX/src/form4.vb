@@ -151,16 +151,15 @@ L0:     If Err.Number Then Resume Next
         dialogAnswer = OpenFileDialog1.ShowDialog
         If dialogAnswer <> DialogResult.OK Then Exit Sub
         fileName = OpenFileDialog1.FileName
-        ' Upper-casing lets the DOWNLOAD, MASTER.ASC and BASENAME tests match in any case.
-        fileName = UCase(fileName)
+        ' The DOWNLOAD, MASTER.ASC and BASENAME tests match in any case; the path keeps its own.
         drive = ""
         If Mid(fileName, 2, 1) = ":" Then drive = Mid(fileName, 1, 1) & ":"
-        If InStr(fileName, "DOWNLOAD") <> 0 Then sourceKind = 6 : GoTo 1910
-19101:  If InStr(fileName, "MASTER.ASC") = 0 Then GoTo 1601
+        If InStr(fileName, "DOWNLOAD", CompareMethod.Text) <> 0 Then sourceKind = 6 : GoTo 1910
+19101:  If InStr(fileName, "MASTER.ASC", CompareMethod.Text) = 0 Then GoTo 1601
 19110:  CallFrom = 19110
         GoTo 160
 19111:
-1601:   If InStr(fileName, "BASENAME") <> 0 Then GoTo 1000
+1601:   If InStr(fileName, "BASENAME", CompareMethod.Text) <> 0 Then GoTo 1000
 10001:  FileClose()
         TextBox4.Text = TextBox4.Text & newLine & newLine & "End of file conversion." & newLine & "Click on CLOSE to end this data conversion session." & newLine & "Click on File then Open/Import(List/UPDATE input data) to edit/review the new " & zensatix & " files."
         Exit Sub
@@ -196,7 +195,7 @@ L0:     If Err.Number Then Resume Next
         ' The nth matched entry is read from A<n>.DAT beside MASTER.ASC. Example: the third entry
         ' reads A3.DAT. Mid(Str(n), 2) drops the leading space that Str adds.
         fileNumber = fileNumber + 1
-        folder = Mid(fileName, 1, InStr(fileName, "MASTER") - 1)
+        folder = Mid(fileName, 1, InStr(fileName, "MASTER", CompareMethod.Text) - 1)
         dataFile = folder & "A" & Mid(Str(fileNumber), 2) & ".DAT"
         stage = 2
         FileOpen(22, dataFile, OpenMode.Input)
@@ -342,10 +341,10 @@ L0:     If Err.Number Then Resume Next
             closePrice = myArray(4)
             volume = myArray(5)
             interest = myArray(6)
-            yearPart = Val(Mid(dateValue, 1, 2))
             ' This pads the date to six digits. Example: 10103 becomes "010103".
             dateText = "000000" & Mid(Str(dateValue), 2)
             dateText = Strings.Right(dateText, 6)
+            yearPart = Val(Mid(dateText, 1, 2))
             If idx = 1 Then TextBox4.Text = "FIRST RECORD: " & dateText & " " & Str(openPrice) & " " & Str(highPrice) & " " & Str(lowPrice) & " " & Str(closePrice) & " " & Str(volume) & " " & Str(interest)
             If idx = recordCount Then TextBox4.Text = TextBox4.Text & newLine & "LAST  RECORD: " & dateText & " " & Str(openPrice) & " " & Str(highPrice) & " " & Str(lowPrice) & " " & Str(closePrice) & " " & Str(volume) & " " & Str(interest)
             ' A two-digit year lower than the previous one moves the century forward.
@@ -431,7 +430,7 @@ L0:     If Err.Number Then Resume Next
         FileClose(1, 2, 3, 4, 5, 6, 8, 9, 10, 11, 12, 13, 15, 16, 17, 18, 19, 20)
         GoTo 162
 1000:   stage = 3
-        FileOpen(1, "a$", OpenMode.Input)
+        FileOpen(1, fileName, OpenMode.Input)
         GoTo 10001
 1910:
 2071:   TextBox3.Text = "Analysing " & fileName
@@ -1140,8 +1139,8 @@ L0:     If Err.Number Then Resume Next
     Private Sub mnuFormatA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormatA.Click
         On Error GoTo L0
         ' Each line holds back color (OLE), font name, size before rsf scaling, style written
-        ' three times, and fore color (OLE). Fields 4 and 5 are not read. The first four lines go
-        ' to TextBox1 through TextBox4 in order.
+        ' three times, and fore color (OLE). Fields 4 and 5 are not read. The five lines go to the
+        ' form and TextBox1 through TextBox4 in the order mnuS writes them.
         FileOpen(1, "prop4.exe", OpenMode.Input)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
@@ -1150,9 +1149,20 @@ L0:     If Err.Number Then Resume Next
         Dim es As Object = myArray(2)
         Dim rt As Object = myArray(3)
         Dim tr As Object = myArray(6)
+        Me.BackColor = ColorTranslator.FromOle(fl)
+        Me.Font = New Drawing.Font(ff, es * rsf)
+        Me.Font = New Drawing.Font(Me.Font, rt)
+        Me.ForeColor = ColorTranslator.FromOle(tr)
+        inputq = LineInput(1)
+        myArray = Split(inputq, ",")
+        fl = myArray(0)
+        ff = myArray(1)
+        es = myArray(2)
+        rt = myArray(3)
+        tr = myArray(6)
         TextBox1.BackColor = ColorTranslator.FromOle(fl)
         TextBox1.Font = New Drawing.Font(ff, es * rsf)
-        TextBox1.Font = New Drawing.Font(MyBase.Font, rt)
+        TextBox1.Font = New Drawing.Font(TextBox1.Font, rt)
         TextBox1.ForeColor = ColorTranslator.FromOle(tr)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
@@ -1163,7 +1173,7 @@ L0:     If Err.Number Then Resume Next
         tr = myArray(6)
         TextBox2.BackColor = ColorTranslator.FromOle(fl)
         TextBox2.Font = New Drawing.Font(ff, es * rsf)
-        TextBox2.Font = New Drawing.Font(MyBase.Font, rt)
+        TextBox2.Font = New Drawing.Font(TextBox2.Font, rt)
         TextBox2.ForeColor = ColorTranslator.FromOle(tr)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
@@ -1174,7 +1184,7 @@ L0:     If Err.Number Then Resume Next
         tr = myArray(6)
         TextBox3.BackColor = ColorTranslator.FromOle(fl)
         TextBox3.Font = New Drawing.Font(ff, es * rsf)
-        TextBox3.Font = New Drawing.Font(MyBase.Font, rt)
+        TextBox3.Font = New Drawing.Font(TextBox3.Font, rt)
         TextBox3.ForeColor = ColorTranslator.FromOle(tr)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
@@ -1185,7 +1195,7 @@ L0:     If Err.Number Then Resume Next
         tr = myArray(6)
         TextBox4.BackColor = ColorTranslator.FromOle(fl)
         TextBox4.Font = New Drawing.Font(ff, es * rsf)
-        TextBox4.Font = New Drawing.Font(MyBase.Font, rt)
+        TextBox4.Font = New Drawing.Font(TextBox4.Font, rt)
         TextBox4.ForeColor = ColorTranslator.FromOle(tr)
         FileClose(1)
 ' Any error resumes at the next step. A missing file leaves the current styling in place.
