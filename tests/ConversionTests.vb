@@ -114,6 +114,10 @@ Public Class ConversionTests
         Dim screen As ZENSATIX.Form4 = Conversion()
         Convert(screen, Path.Combine(folder, "notes.txt"))
         Assert.That(screen.TextBox4.Text, Does.Contain("End of file conversion."))
+        IO.File.WriteAllText(Path.Combine(folder, "BASENAME"), "")
+        screen.TextBox4.Text = ""
+        Assert.That(Convert(screen, Path.Combine(folder, "BASENAME")).Count, [Is].EqualTo(1), "a message besides the file dialog")
+        Assert.That(screen.TextBox4.Text, Does.Contain("End of file conversion."))
 
         IO.File.WriteAllText(Path.Combine(folder, "MASTER.ASC"), "D  IBM     S")
         IO.File.WriteAllLines(Path.Combine(folder, "A1.DAT"), {"991201,1,1,1,1,1,1", "0,0,0,0,0,0,0"})
