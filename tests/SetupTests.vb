@@ -45,27 +45,34 @@ Public Class SetupTests
 
     <Test>
     Public Sub ExitSetupEndsTheProgram()
+        ' The setup runs on a display of its own, so no window of the tests is in its way.
+        Dim display As String = ":" & (200 + New Random().Next(300)).ToString()
+        Dim screen As Process = Process.Start(New ProcessStartInfo("Xvfb", display & " -screen 0 1024x768x24") With {.UseShellExecute = False})
         Dim start As New ProcessStartInfo("mono", """" & Path.Combine(TestContext.CurrentContext.TestDirectory, "SetupFST.exe") & """") With {.UseShellExecute = False}
+        start.EnvironmentVariables("DISPLAY") = display
+        Threading.Thread.Sleep(1000)
         Dim setup As Process = Process.Start(start)
         Try
             Dim window As String = ""
             For attempt As Integer = 1 To 60
                 Threading.Thread.Sleep(500)
-                window = Run("xdotool", "search --name ^PATH$").Trim()
+                window = Run("xdotool", "search --name ^PATH$", display).Trim()
                 If window <> "" Then Exit For
             Next
             Assert.That(window, [Is].Not.Empty, "the PATH dialog did not appear")
             ' Exit Setup sits at 315,333 (150x45) in the dialog.
-            Run("xdotool", "mousemove --window " & window.Split(CChar(vbLf))(0) & " 390 355 click 1")
+            Run("xdotool", "mousemove --window " & window.Split(CChar(vbLf))(0) & " 390 355 click 1", display)
             Assert.That(setup.WaitForExit(20000), [Is].True)
             Assert.That(setup.ExitCode, [Is].EqualTo(0))
         Finally
             If Not setup.HasExited Then setup.Kill()
+            screen.Kill()
         End Try
     End Sub
 
-    Private Function Run(ByVal program As String, ByVal arguments As String) As String
+    Private Function Run(ByVal program As String, ByVal arguments As String, ByVal display As String) As String
         Dim info As New ProcessStartInfo(program, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        info.EnvironmentVariables("DISPLAY") = display
         Using child As Process = Process.Start(info)
             Dim output As String = child.StandardOutput.ReadToEnd()
             child.WaitForExit()
