@@ -43,4 +43,24 @@ Public Class Form1
         Dim conversion As New Form4
         conversion.Show()
     End Sub
+
+    Private Sub mnuReportHistory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportHistory.Click
+        continuereport = ""
+        Dim history As New Form51
+        AddHandler history.FormClosed, AddressOf History_FormClosed
+        history.Show()
+    End Sub
+
+    ' Once Review data history closes, shows what it prepared: the chart ("P"), or the list
+    ' ("L") or the alarm, start or lap times ("A") that it left in download.his.
+    Private Sub History_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+        If continuereport = "P" Then
+            Dim graph As New Form14
+            graph.Show()
+        ElseIf continuereport = "L" Or continuereport = "A" Then
+            Dim list As New Form2
+            list.Show()
+            list.TextBox3.Text = My.Computer.FileSystem.ReadAllText(launchdir & "\" & Customfolder & "\download.his")
+        End If
+    End Sub
 End Class

@@ -15,7 +15,7 @@ Partial Public Class Form51
         Dim vsize As Integer
         Dim itemao As String
         Dim oldhh As Object = ""
-        Dim formlsthr, hourlyold, m, inrange, LongRecord As Integer
+        Dim formlsthr, hourlyold, m, inrange, LongRecord, Records, nrecords As Integer
         Dim x, y, z9 As String
         Dim aplimit As Object
         Dim iA() As Single = {0, 0, 0, 0, 0, 0, 0, 0}
