@@ -26,11 +26,11 @@ Public Class HistoryTests
 
     ' The archive a recorded monitor session leaves: a start, 30 heart beats a second apart, an
     ' alarm, 10 more beats.
-    Private Shared Function Archive(ByVal day As String) As String()
+    Private Shared Function Archive() As String()
         Dim lines As New List(Of String) From {"", "Start recording"}
         For s As Integer = 1 To 40
             If s = 31 Then lines.AddRange({"", "Alarm initiated"})
-            lines.Add("10:00:" & Format(s, "00") & " " & day & " 60")
+            lines.Add("10:05:" & Format(s, "00") & " 03-01-2024 60")
         Next
         Return lines.ToArray()
     End Function
@@ -44,19 +44,21 @@ Public Class HistoryTests
         Module1.monitortype = Str(1)
         Module1.password = ""
         Module1.ChartScroll = 0
+        Module1.StartRecord = 0
+        Module1.EndRecord = 0
         File.WriteAllText(Path.Combine(L, "rundes"), "ZENSATIX.  Monitoring: " & Person & ".  By: Dr Ames" & vbCrLf)
         File.Copy(Path.Combine(L, "rundes"), Path.Combine(F, "rundes"))
         File.WriteAllText(Path.Combine(L, "FILES"), "1" & vbCrLf & "HR_(BPM).dat" & vbCrLf)
         WriteStored(Path.Combine(L, "Client.his"), Person, Person & "|Male|Age: 40", "Sam Smith|Male|Age: 51")
         WriteStored(Path.Combine(L, "client.exe"), password)
-        WriteStored(Path.Combine(F, "download.arc"), Archive("03-01-2024"))
+        WriteStored(Path.Combine(F, "download.arc"), Archive())
         File.WriteAllText(Path.Combine(F, "HR_(BPM).dat"), "HR_(BPM)" & vbCrLf & "0,0,1,1,1" & vbCrLf)
     End Sub
 
     ' Opens Review data HISTORY from the main menu as the user does.
-    Private Function OpenHistory(Optional ByVal reply As Func(Of Form, String, DialogResult) = Nothing) As Form51
+    Private Function OpenHistory() As Form51
         Dim main As Form1 = StartMain()
-        Answering(Sub() main.mnuReportHistory.PerformClick(), reply)
+        Answering(Sub() main.mnuReportHistory.PerformClick())
         Return Application.OpenForms.OfType(Of Form51)().Last()
     End Function
 
@@ -64,6 +66,11 @@ Public Class HistoryTests
     Private Shared Sub Click(ByVal control As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
     End Sub
+
+    ' The window of the given type that was opened last.
+    Private Shared Function Opened(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
+    End Function
 
     <TearDown>
     Public Sub CloseWindows()
@@ -83,11 +90,163 @@ Public Class HistoryTests
         Assert.That(history.ComboBox3.Text, [Is].EqualTo(Person))
         Assert.That(history.ComboBox3.Items.Cast(Of String)(), [Is].EqualTo({Person, "Sam Smith"}))
         Assert.That(history.TextBox1.Text, Does.Contain("contains  42 records"))
-        Assert.That(history.TextBox1.Text, Does.Contain("Mar-01-2024 10:00:40  60"))
+        Assert.That(history.TextBox1.Text, Does.Contain("Mar-01-2024 10:05:40  60"))
 
         history.ComboBox3.SelectedIndex = 1
         Assert.That(Module1.Customfolder, [Is].EqualTo("StaimmaS"))
         Assert.That(history.TextBox1.Text, Does.Contain("contains  3 records"))
         Assert.That(history.TextBox1.Text, Does.Contain("Feb-14-2024 08:30:02"))
+    End Sub
+
+    <Test>
+    Public Sub ChoosesTheRangeWithTheScrollBarsAndTheCalendar()
+        Session()
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 5
+        history.VScrollBar4.Value = 35
+        Assert.That({Module1.StartRecord, Module1.EndRecord}, [Is].EqualTo({5, 35}))
+        Assert.That(history.TextBox1.Text, Does.Contain("record    5 ").And.Contain("Mar-01-2024 10:05:04  60bpm"))
+
+        ' Start at: the calendar opens on the start record's date and time; 10:05:10 on the 1st
+        ' starts after the beat of that second.
+        Click(history.Label7)
+        Assert.That(history.GroupBox4.Visible, [Is].True)
+        Assert.That({history.GroupBox4.Text, history.ComboBox5.Text, history.Label13.Text, history.Label47.Text & ":" & history.Label48.Text & ":" & history.Label49.Text}, [Is].EqualTo({"Start Date", "Mar", " 2024", "10:05:04"}))
+        Assert.That(history.Label45.Text & history.Label50.Text & history.Label51.Text, [Is].EqualTo("FSS"))
+        history.VScrollBar8.Value = 59 - 10
+        Click(history.Label14)
+        history.Button8.PerformClick()
+        Assert.That(history.GroupBox4.Visible, [Is].False)
+        Assert.That(Module1.StartRecord, [Is].EqualTo(12))
+
+        ' End at: 10:05:20 ends on the beat of that second.
+        Click(history.Label8)
+        history.VScrollBar8.Value = 59 - 20
+        Click(history.Label14)
+        history.Button8.PerformClick()
+        Assert.That({Module1.StartRecord, Module1.EndRecord}, [Is].EqualTo({12, 21}))
+        Assert.That(history.TextBox1.Text, Does.Contain("Mar-01-2024 10:05:11  60bpm").And.Contain("Mar-01-2024 10:05:20  60bpm"))
+    End Sub
+
+    <Test>
+    Public Sub PlotChartWritesTheChartFilesAndTheMainWindowShowsTheChart()
+        Session()
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 2
+        history.VScrollBar4.Value = 31
+        history.Button1.PerformClick()
+        Assert.That(Module1.continuereport, [Is].EqualTo("P"))
+        ' Beats 1 to 30; the noise filter compares each beat with the one before, so the first
+        ' one is left out.
+        Dim chart As String() = File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))
+        Assert.That(chart.Take(3), [Is].EqualTo({"Most recent history (Recorded data)", "29,29,1,1,1", "01,01,0001," & Mid(chart(2), 12)}))
+        Assert.That(chart.Length, [Is].EqualTo(31))
+        Assert.That(chart.Skip(2).Select(Function(x) Val(Mid(x, 12))), [Is].All.InRange(60, 60.001))
+        Assert.That({chartplan, startdate, starttime, lasttime, Summaryname}, [Is].EqualTo({"F", "03-01-2024", "10:05:02am", "10:05:30am", Person}))
+        Assert.That(chartheight, [Is].EqualTo(5950))
+
+        Assert.That(File.Exists(Path.Combine(F, "HOLD.TMP")) Or File.Exists(Path.Combine(F, "download.his")), [Is].False)
+
+        Assert.That(Opened(Of Form14)(), [Is].Null)
+        Answering(Sub() history.Button2.PerformClick())
+        Assert.That(Opened(Of Form14)(), [Is].Not.Null)
+    End Sub
+
+    <Test>
+    Public Sub ListIsWrittenAndShownOnceTheWindowCloses()
+        Session()
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 30
+        history.VScrollBar4.Value = 34
+        history.Button5.PerformClick()
+        Assert.That(Module1.continuereport, [Is].EqualTo("L"))
+        Dim list As String = File.ReadAllText(Path.Combine(F, "download.his"))
+        Assert.That(list.Split({vbCrLf, vbLf}, StringSplitOptions.None).Select(Function(x) Trim(x)), [Is].EqualTo(
+            {"03-01-2024 10:05:30.306 60", "Alarm initiated", "03-01-2024 10:05:31.306 60", "03-01-2024 10:05:32.306 60", "Stop recording", ""}))
+        Assert.That(Opened(Of Form2)(), [Is].Null)
+        history.Button2.PerformClick()
+        Assert.That(Opened(Of Form2)().TextBox3.Text, [Is].EqualTo(list))
+    End Sub
+
+    <Test>
+    Public Sub AlarmStartAndLapTimesAreShownOrMissing()
+        Session()
+        Dim alarms As String = "     Pat Rowe HIGH/LOW DATA alarm initiated 03-01-2024 10:05:31" & vbCrLf
+        File.WriteAllText(Path.Combine(F, "alarm.arc"), alarms)
+        File.WriteAllText(Path.Combine(F, "lap.arc"), "Lap number 1 03-01-2024 10:05:12" & vbCrLf)
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 5
+        Assert.That(Answering(Sub() history.Button10.PerformClick()), Has.Some.Contains("There are no start dates and times for " & Person))
+        Assert.That(File.ReadAllText(Path.Combine(F, "scrolbar.his")), [Is].EqualTo("5,5,42,42,42" & vbCrLf))
+        Assert.That(Module1.continuereport, [Is].EqualTo(""))
+        history.Button11.PerformClick()
+        Assert.That(File.ReadAllText(Path.Combine(F, "download.his")), Does.StartWith("Lap number 1"))
+        history.Button7.PerformClick()
+        Assert.That(Module1.continuereport, [Is].EqualTo("A"))
+        history.Close()
+        Assert.That(Opened(Of Form2)().TextBox3.Text, [Is].EqualTo(alarms))
+    End Sub
+
+    <Test>
+    Public Sub EmailReachesTheMailServerWithTheSubscriptionNotice()
+        Session()
+        ' Line 9 of LOGON holds the receiving address from column 35; emailadd.exe the server.
+        File.WriteAllText(Path.Combine(F, "LOGON"), StrDup(8, vbCrLf) & Space(34) & "doctor@example.org" & vbCrLf)
+        File.WriteAllLines(Path.Combine(F, "emailadd.exe"), {"127.0.0.1:8025 zensatix@localhost ward5 pass", "Ward 5"})
+        Dim maildir As String = Path.Combine(If(Environment.GetEnvironmentVariable("ZENSATIX_MAILDIR"), "/tmp/zensatix-mail"), "new")
+        Dim before As String() = Directory.GetFiles(maildir)
+        Dim history As Form51 = OpenHistory()
+        Assert.That(Answering(Sub() history.Button6.PerformClick()), [Is].Empty)
+        Assert.That(history.Button6.Enabled, [Is].False)
+
+        Dim mail As String = Directory.GetFiles(maildir).Except(before).Select(Function(x) File.ReadAllText(x)).Single(Function(x) x.Contains("To: doctor@example.org"))
+        Assert.That(mail, Does.Contain("Subject: [ZENSATIX MANUAL TRANSMISSION]  Pat Rowe.  By: Dr Ames"))
+        ' Website is not set, so the attachment carries the notice in place of the records.
+        Dim attached As String = Text.RegularExpressions.Regex.Match(mail, "filename=message.txt\s+([A-Za-z0-9+/=\s]+?)\s*--").Groups(1).Value
+        Dim notice As String = Text.Encoding.ASCII.GetString(Convert.FromBase64String(attached))
+        Assert.That(notice, Does.StartWith("This is a manual transmission.").And.Contain("to obtain a subscription email address").And.Not.Contain("2024"))
+    End Sub
+
+    <Test>
+    Public Sub DeleteKeepsTheRecordsFromStartAtOn()
+        Session()
+        Dim stored As String() = File.ReadAllLines(Path.Combine(F, "download.arc"))
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 10
+        ' The program starts itself again once done; no program lies in the test's folder, so
+        ' that last step fails here.
+        Dim said = Answering(Sub() history.Button12.PerformClick(), Function(d, t) DialogResult.Yes)
+        Assert.That(said(1), Does.Contain("All records prior to 03-01-2024 10:05:09 will be deleted"))
+        Assert.That(said(2), Does.Contain("The selected records were deleted"))
+        Assert.That(File.ReadAllLines(Path.Combine(F, "download.arc")), [Is].EqualTo(stored.Skip(10)))
+        Assert.That(history.IsDisposed, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub PasswordPanelRefusesAWrongPasswordAndTheRightOneOpensTheData()
+        Session("secret7")
+        Dim history As Form51 = OpenHistory()
+        Assert.That(history.GroupBox2.Visible, [Is].True)
+        Assert.That(history.Button1.Enabled Or history.Button5.Enabled Or history.VScrollBar2.Enabled, [Is].False)
+        history.TextBox2.Text = "secret8"
+        Assert.That(Answering(Sub() history.Button3.PerformClick()), Has.Some.Contains("Invalid password"))
+        Assert.That(history.GroupBox2.Visible, [Is].True)
+
+        history.TextBox2.Text = "secret7"
+        Assert.That(Answering(Sub() history.Button3.PerformClick()), [Is].Empty)
+        Assert.That(history.GroupBox2.Visible, [Is].False)
+        Assert.That(history.Button1.Enabled And history.Button5.Enabled And history.VScrollBar2.Enabled, [Is].True)
+        Assert.That(history.ComboBox3.Items.Count, [Is].EqualTo(2))
+        Assert.That(history.TextBox1.Text, Does.Contain("contains  42 records"))
+    End Sub
+
+    <Test>
+    Public Sub ANameNoLongerOnFileIsRefusedAndItsJobsLocked()
+        Session()
+        Dim history As Form51 = OpenHistory()
+        WriteStored(Path.Combine(L, "Client.his"), "Sam Smith", "Sam Smith|Male|Age: 51")
+        Assert.That(Answering(Sub() history.Button5.PerformClick()), Has.Some.Contains(Person & " is not in the data base"))
+        Assert.That(history.Button1.Enabled Or history.Button5.Enabled Or history.Button6.Enabled, [Is].False)
+        Assert.That(history.Button12.Enabled, [Is].True)
     End Sub
 End Class

@@ -14,7 +14,7 @@ Partial Public Class Form51
         ' Each value is followed by a comma, so the file holds the start bar value twice, the end
         ' bar value twice, then TotalRecords.
         FileOpen(1, launchdir & "\" & Customfolder & "\scrolbar.his", OpenMode.Output)
-        WriteLine(1, (VScrollBar2.Value & "," & VScrollBar2.Value & "," & VScrollBar4.Value & "," & VScrollBar4.Value & "," & TotalRecords))
+        PrintLine(1, VScrollBar2.Value & "," & VScrollBar2.Value & "," & VScrollBar4.Value & "," & VScrollBar4.Value & "," & TotalRecords)
         FileClose(1)
         ChDir(launchdir & "\" & Customfolder)
         FileCopy(launchdir & "\" & Customfolder & "\start.arc", launchdir & "\" & Customfolder & "\Download.his")
@@ -172,7 +172,7 @@ OOPS:
         ChDir(launchdir)
         ' The program is started again and End stops this instance. The Exit Sub below is never
         ' reached.
-        T = Shell(launchdir & "\" & zensatix, AppWinStyle.MaximizedFocus)
+        T = Shell(launchdir & "\" & zensatix & ".exe", AppWinStyle.MaximizedFocus)
         End
         Exit Sub
 OOPS:

@@ -834,8 +834,8 @@ Partial Public Class Form51
         FileClose()
         Me.Cursor = Cursors.Arrow
         ' Both temporary files are removed from the client folder set by ChDir.
-        Kill("Download.his")
-        Kill("Hold.tmp")
+        Kill("download.his")
+        Kill("HOLD.TMP")
         ' continuereport is set only when the chart was not opened by scrolling.
         If (ChartScroll = 0) Then continuereport = "P"
 

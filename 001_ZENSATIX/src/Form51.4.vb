@@ -202,7 +202,7 @@ Partial Public Class Form51
         If ErrorFromNoneExist = 0 Then
             MsgBox(ComboBox3.Text + " is not in the data base. Click on main menu Customize and make the appropriate selections before continuing.", 16, zensatix)
             Button1.Enabled = False
-            Button12.Enabled = False
+            Button5.Enabled = False
             Button6.Enabled = False
             VScrollBar2.Enabled = False
             VScrollBar4.Enabled = False

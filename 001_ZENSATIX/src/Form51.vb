@@ -281,7 +281,7 @@ Partial Public Class Form51
         If I = 1 Then 'No name on file.
             MsgBox("No name was selected for review. Click on main menu Customize, then make and save the appropriate selections before reviewing data.", MsgBoxStyle.Critical, zensatix)
             Windows.Forms.Application.DoEvents()
-            T = Shell(zensatix, 2)
+            T = Shell(zensatix & ".exe", 2)
             End
         End If
 
@@ -322,7 +322,7 @@ Partial Public Class Form51
             End If
             If CorporateBackColor = "BLUE" Or CorporateBackColor = "RED" Or CorporateBackColor = "BLACK" Or CorporateBackColor = "LIGHT BLUE" Then
                 instring = &HFFFF
-                Form3.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
+                Me.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
                 Label5.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
                 Label7.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
                 Label8.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
