@@ -170,9 +170,9 @@ OOPS:
         Application.DoEvents()
 
         ChDir(launchdir)
-        ' The program is started again and End stops this instance. The Exit Sub below is never
-        ' reached.
-        T = Shell(launchdir & "\" & zensatix & ".exe", AppWinStyle.MaximizedFocus)
+        ' The program is started again, by its full file name (so that it finds its .config), and
+        ' End stops this instance. The Exit Sub below is never reached.
+        T = Shell(launchdir & IO.Path.DirectorySeparatorChar & zensatix & ".exe", AppWinStyle.MaximizedFocus)
         End
         Exit Sub
 OOPS:

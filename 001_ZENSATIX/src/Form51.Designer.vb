@@ -108,6 +108,7 @@ Partial Class Form51
         Me.Button8.Text = "Appl&y"
         Me.GroupBox4.Controls.Add(Me.Button8)
         Me.GroupBox4.Controls.Add(Me.ComboBox5)
+        Me.Label13.AutoSize = True
         Me.GroupBox4.Controls.Add(Me.Label13)
         Me.VScrollBar5.Minimum = 1000
         Me.VScrollBar5.Maximum = 9999
