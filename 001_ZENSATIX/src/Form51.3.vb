@@ -15,7 +15,7 @@ Partial Public Class Form51
         Dim vsize As Integer
         Dim itemao As String
         Dim oldhh As Object = ""
-        Dim formlsthr, hourlyold, m, inrange, LongRecord As Integer
+        Dim formlsthr, hourlyold, m, inrange, LongRecord, Records, nrecords As Integer
         Dim x, y, z9 As String
         Dim aplimit As Object
         Dim iA() As Single = {0, 0, 0, 0, 0, 0, 0, 0}
@@ -834,8 +834,8 @@ Partial Public Class Form51
         FileClose()
         Me.Cursor = Cursors.Arrow
         ' Both temporary files are removed from the client folder set by ChDir.
-        Kill("Download.his")
-        Kill("Hold.tmp")
+        Kill("download.his")
+        Kill("HOLD.TMP")
         ' continuereport is set only when the chart was not opened by scrolling.
         If (ChartScroll = 0) Then continuereport = "P"
 

@@ -322,7 +322,7 @@ Partial Public Class Form51
             End If
             If CorporateBackColor = "BLUE" Or CorporateBackColor = "RED" Or CorporateBackColor = "BLACK" Or CorporateBackColor = "LIGHT BLUE" Then
                 instring = &HFFFF
-                Form3.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
+                Me.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
                 Label5.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
                 Label7.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
                 Label8.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
