@@ -28,6 +28,13 @@ Public Class Form1
             MyFonts.AddFontFile(fontfile)
         Next
         ProductFont = "Brush Script MT"
+        ' The monitor type is the eighth field of SPCALARM, as Save on the Customize screen writes it.
+        If Dir("SPCALARM") <> "" Then
+            FileOpen(1, "SPCALARM", OpenMode.Input)
+            Dim alarmfields() As String = Split(LineInput(1), ",")
+            FileClose(1)
+            If UBound(alarmfields) >= 7 Then monitortype = Trim(alarmfields(7))
+        End If
         Me.Text = zensatix
         dates.Text = DateString
         times.Text = TimeString
@@ -42,5 +49,10 @@ Public Class Form1
     Private Sub mnuFileConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileConvert.Click
         Dim conversion As New Form4
         conversion.Show()
+    End Sub
+
+    Private Sub mnuCustomize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCustomize.Click
+        ' Form17_Load lays the screen out and shows it.
+        Form17.Show()
     End Sub
 End Class

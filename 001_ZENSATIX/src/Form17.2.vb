@@ -1,7 +1,7 @@
 Partial Public Class Form17
     Inherits System.Windows.Forms.Form
 
-    Private Sub Form17_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form17_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         On Error GoTo L1
         Me.Hide()
         Label23_Click(Nothing, Nothing)
@@ -160,7 +160,7 @@ Partial Public Class Form17
             GroupBox3.BackColor = form1.BackColor
             GroupBox5.BackColor = form1.BackColor : CheckBox1.BackColor = form1.BackColor : CheckBox2.BackColor = form1.BackColor
             If CorporateBackColor <> "BLUE" And CorporateBackColor <> "RED" And CorporateBackColor <> "BLACK" And CorporateBackColor <> "LIGHT BLUE" Then
-                olist = vbWindowText : Me.ForeColor = ColorTranslator.FromOle(olist) : Label1.ForeColor = ColorTranslator.FromOle(olist) : Label4.ForeColor = ColorTranslator.FromOle(olist) : Label5.ForeColor = ColorTranslator.FromOle(olist)
+                olist = &H80000008 : Me.ForeColor = ColorTranslator.FromOle(olist) : Label1.ForeColor = ColorTranslator.FromOle(olist) : Label4.ForeColor = ColorTranslator.FromOle(olist) : Label5.ForeColor = ColorTranslator.FromOle(olist)
                 Label6.ForeColor = ColorTranslator.FromOle(olist) : Label7.ForeColor = ColorTranslator.FromOle(olist) : Label9.ForeColor = ColorTranslator.FromOle(olist)
                 Label11.ForeColor = ColorTranslator.FromOle(olist) : Label12.ForeColor = ColorTranslator.FromOle(olist) : Label13.ForeColor = ColorTranslator.FromOle(olist)
                 Label14.ForeColor = ColorTranslator.FromOle(olist) : Label15.ForeColor = ColorTranslator.FromOle(olist) : Label16.ForeColor = ColorTranslator.FromOle(olist)

@@ -31,7 +31,7 @@ Partial Public Class Form17
     Friend WithEvents ComboBox9 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox8 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox12 As System.Windows.Forms.ComboBox
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' On any runtime error, pending window messages are processed and execution continues with
         ' the statement after the one that failed.
         On Error GoTo err_Renamed
@@ -72,15 +72,15 @@ Partial Public Class Form17
         RmDir(Launchdir + "\" + Customfolder)
         Label10_Click(Nothing, Nothing)
         ComboBox1_SelectedIndexChanged(Nothing, Nothing)
-        ComboBox2_Click(Nothing, Nothing)
+        ComboBox2_SelectedIndexChanged(Nothing, Nothing)
         Exit Sub
 err_Renamed:
         Windows.Forms.Application.DoEvents() : Resume Next
     End Sub
-    Private Sub Button1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Button1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button1.MouseMove
         TextBox1.Text = "Delete." + Chr(13) + Chr(10) + Chr(13) + Chr(10) + "This name will be deleted from the list of names."
     End Sub
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         On Error GoTo err_Renamed
         Dim add As String, found As Integer, namefind As String
         ComboBox1.Text = TextBox8.Text : If Len(ComboBox1.Text) < 8 Then MsgBox("Name '" + ComboBox1.Text + "' must be at least 8 characters long", MsgBoxStyle.Exclamation, Module1.zensatix) : Exit Sub
@@ -164,6 +164,6 @@ err_Renamed:
         Windows.Forms.Application.DoEvents() : Resume Next
 
     End Sub
-    Private Sub Button2_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Button2_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseDown
     End Sub
 End Class

@@ -3,7 +3,7 @@ Imports Microsoft.VisualBasic.ControlChars
 Partial Public Class Form17
     Inherits System.Windows.Forms.Form
 
-    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         On Error GoTo oops
         Dim cc, kfiles, alarm, runitdes As String
         Dim a, r, swapped, numberoffiles As Integer
@@ -553,7 +553,7 @@ ENDEXE:
         FileClose(1)
 
         Label25_Click(Nothing, Nothing)
-        If customserial <> "Sm" Then
+        If customserial <> "SmartPhone" Then
             form1.Text = zensatix & " - " & customname & " (COMport=COM" & customserial & ")"
         Else
             form1.Text = zensatix & " - " & customname & " (COMport=Smart Phone)"

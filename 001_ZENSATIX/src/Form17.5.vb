@@ -1089,12 +1089,12 @@ MyErrorHandler:
         System.Windows.Forms.Application.DoEvents()
         ' Erl() gives the last line label passed. Any error after label 3 and before label 4 takes
         ' this path, not only a failed open. Client.dem is copied over Client.his, Button5 is
-        ' disabled, and execution continues after the failing statement.
+        ' disabled, and the failing statement runs again on the copy.
         If Erl() = 3 Then
             FileClose(1)
             FileCopy(launchdir & "\Client.dem", launchdir & "\Client.his")
             Button5.Enabled = False
-            Resume Next
+            Resume
         End If
 
         ' Every other error is skipped, and the method carries on with the next statement.

@@ -1,10 +1,6 @@
 Partial Public Class Form17
     Inherits System.Windows.Forms.Form
-    Dim I As Integer                    '10/03/2007
     Dim J As Integer
-    Dim firstname, lastname As Integer
-    Dim listnames() As String
-    Dim listports() As String
     'separator bar==========================================================================
     'START OF CODE===========================================================================
     Private Sub Label11_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label11.MouseMove
@@ -227,14 +223,10 @@ aaa:
         Exit Sub
 aaa: End Sub
     Friend WithEvents Label21 As System.Windows.Forms.Label
-    Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents Label19 As System.Windows.Forms.Label
     Friend WithEvents Label20 As System.Windows.Forms.Label
     Friend WithEvents TextBox6 As System.Windows.Forms.TextBox
     Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
-    Friend WithEvents Label13 As System.Windows.Forms.Label
-    Friend WithEvents ComboBox5 As System.Windows.Forms.ComboBox
     Friend WithEvents Label14 As System.Windows.Forms.Label
 End Class

@@ -288,7 +288,7 @@ Partial Public Class Form17
     ''' The help text depends on the range that monitortype falls in. Val returns 0 for an empty or
     ''' non-numeric value, and any value outside 1-30 leaves TextBox1 showing its previous text.
     ''' </summary>
-    Private Sub Label3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Label3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label3.MouseMove
 
         If Val(monitortype) >= 1 And Val(monitortype) <= 10 Then TextBox1.Text = "Care giver for person being monitored." & vbCrLf & vbCrLf & "This will appear as a legend on all output text and charts."
         If Val(monitortype) >= 11 And Val(monitortype) <= 20 Then TextBox1.Text = "Quality control specialist." & vbCrLf & vbCrLf & "This will appear as a legend on all output text and charts."
@@ -296,7 +296,7 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Label4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label4.MouseMove
 
         ' For monitor types 1-10, the current contents of TextBox4 are appended below the help
         ' text.
@@ -306,7 +306,7 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub Label5_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Label5_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label5.MouseMove
 
         Dim a As String
 

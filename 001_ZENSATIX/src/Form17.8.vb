@@ -8,9 +8,8 @@ Partial Public Class Form17
     Dim T As Integer
 
     Friend WithEvents ComboBox11 As System.Windows.Forms.ComboBox
-    Friend WithEvents Label14 As System.Windows.Forms.Label
 
-    Private Sub Label6_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Label6_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label6.MouseMove
         Dim t1, t3, t3a As String
         Dim t2 As String = ""
 
@@ -48,7 +47,7 @@ Partial Public Class Form17
         TextBox1.Text = t3 & vbCrLf & t1
     End Sub
 
-    Private Sub Label7_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Label7_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label7.MouseMove
         Dim t2, t3, t3a As String
         t2 = ""
         t3 = " (maximum 1000)"
@@ -78,7 +77,7 @@ Partial Public Class Form17
         TextBox1.Text = t2
     End Sub
 
-    Private Sub Label8_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Label8_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label8.MouseMove
         Dim t1, t2, t3, t4, t5 As String
         Dim t6 As String = ""
 
@@ -143,7 +142,7 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub RadioButton1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub RadioButton1_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RadioButton1.MouseMove
         Dim t1, t2, t3, t4, t5 As String
         Dim t6 As String = ""
 
@@ -184,7 +183,7 @@ Partial Public Class Form17
         TextBox1.Text = t5 & t6
     End Sub
 
-    Private Sub RadioButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RadioButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.Click
         Dim t1 As String
         Dim lower As String = ""
         Dim upper As String = ""
@@ -225,7 +224,7 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub RadioButton2_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub RadioButton2_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles RadioButton2.MouseMove
         Dim t1, t2, t3, t4, t5 As String
         Dim t6 As String = ""
 

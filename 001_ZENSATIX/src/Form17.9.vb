@@ -2,7 +2,9 @@ Partial Public Class Form17
     Inherits System.Windows.Forms.Form
 
     Dim numberofnames As Integer, firstname As Integer, lastname As Integer
-    Dim listnames() As String, listports() As String
+    ' 1-based, one slot per name read from Client.his (at most 1001, see Label10_Click).
+    Dim listnames(1001) As String, listports(1001) As String
+    Dim social(1001), customername(1001), portnumber(1001) As String
 
     Friend WithEvents TextBox7 As System.Windows.Forms.TextBox
     Friend WithEvents ComboBox13 As System.Windows.Forms.ComboBox
@@ -78,7 +80,7 @@ Partial Public Class Form17
         Resume Next
     End Sub
 
-    Private Sub Label17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label17.Click
 
     End Sub
 
@@ -90,7 +92,7 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub Button4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Button4_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button4.MouseMove
         Dim T As String
         T = "Advanced options include:" & vbCrLf & vbCrLf
         ' The training-zone line appears only for monitortype 1-10.
@@ -104,7 +106,7 @@ Partial Public Class Form17
         TextBox1.Text = T
     End Sub
 
-    Private Sub Button3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Button3_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button3.MouseMove
         TextBox1.Text = "Save." & vbCrLf & vbCrLf & "Accept and save the current settings." _
 & vbCrLf & vbCrLf & "To return to this screen, click on the main menu 'Customize'." & vbCrLf & vbCrLf & "To start the monitor, click SAVE then OK then click on the main menu 'Start Monitor'."
     End Sub
@@ -114,7 +116,7 @@ Partial Public Class Form17
 & vbCrLf & vbCrLf & "To return to this screen, click on the main menu 'Customize'." & vbCrLf & vbCrLf & "To start the monitor, click SAVE then OK then click on the main menu 'Start Monitor'."
     End Sub
 
-    Private Sub Button2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Button2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseMove
         TextBox1.Text = "Add." & vbCrLf & vbCrLf & "This name will be added to the list of names." _
 & " The settings for this name will be set to their default values. The default settings may then be modified. Then, to save the settings, click on Save."
     End Sub
@@ -166,7 +168,7 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         On Error GoTo 999
         Kill(launchdir & "\pause.exe")
         customtype = ComboBox2.Text
@@ -209,22 +211,22 @@ Partial Public Class Form17
             PrintLine(1, "HR_(BPM).dat")
             FileClose(1)
         End If
-        ComboBox4_Click(Nothing, Nothing)
+        ComboBox4_SelectedIndexChanged(Nothing, Nothing)
         anyaccept = 1
         Exit Sub
 999:
         Resume Next
     End Sub
 
-    Private Sub ComboBox1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedValueChanged
 
     End Sub
 
-    Private Sub ComboBox1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox1_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectionChangeCommitted
 
     End Sub
 
-    Private Sub ComboBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.TextChanged
 
     End Sub
 
@@ -236,11 +238,11 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub TextBox8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox8.Click
 
     End Sub
 
-    Private Sub TextBox8_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TextBox8_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox8.TextChanged
         On Error GoTo 999
         ' pause.exe is written here and deleted by the selection handlers above. Its presence is
         ' the only state kept between them.
@@ -252,11 +254,11 @@ Partial Public Class Form17
         Resume Next
     End Sub
 
-    Private Sub Label7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label7.Click
 
     End Sub
 
-    Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
         On Error GoTo 999
         Dim rest As String
         rest = ""
@@ -421,19 +423,19 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label2.Click
 
     End Sub
 
-    Private Sub CheckBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBox1_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.TextChanged
 
     End Sub
 
-    Private Sub Label6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Label6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label6.Click
 
     End Sub
 
-    Private Sub GroupBox5_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GroupBox5_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox5.Enter
 
     End Sub
 
@@ -441,11 +443,11 @@ Partial Public Class Form17
 
     End Sub
 
-    Private Sub GroupBox1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GroupBox1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox1.Enter
 
     End Sub
 
-    Private Sub GroupBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub GroupBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles GroupBox1.MouseMove
         Dim T As String
         T = "General instructions." & vbCrLf & vbCrLf & "Some of the control values are set automatically during this customization process." & vbCrLf & vbCrLf & "This customization process also gives you an opportunity to change the values." _
 & vbCrLf & vbCrLf & "To change these values click 'Advanced radiobuttons' and then click 'Customize Further.'   Finally, to save the changes, click Save."

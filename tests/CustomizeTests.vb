@@ -1,0 +1,232 @@
+Imports System.Reflection
+Imports ZENSATIX.Module1
+
+' The Customize screen (Form17), opened from the main menu as the user opens it.
+<TestFixture>
+Public Class CustomizeTests
+
+    Private folder As String
+
+    ' A fresh install: the program's folder holds only the files the program ships with.
+    <SetUp>
+    Public Sub FreshInstall()
+        folder = WorkFolder()
+        For Each name As String In {"Client.dem", "LOGON", "SPCALARM", "limits.lim", "history.exe", "f.exe", "T.EXE"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), Path.Combine(folder, name))
+        Next
+        ' LINK comes from the forecasting chain; Save copies it into the client's folder.
+        File.WriteAllText(Path.Combine(folder, "LINK"), "")
+        monitortype = "1"
+    End Sub
+
+    <TearDown>
+    Public Sub CloseScreen()
+        If Application.OpenForms.OfType(Of ZENSATIX.Form17)().Any() Then ZENSATIX.My.MyProject.Forms.Form17.Close()
+        edition = "" : password = ""
+        ChDir(folder)
+    End Sub
+
+    ' Clicks main menu Customize; the dialogs it raises are answered with OK and kept in seen.
+    Private Function Customize(Optional ByVal seen As List(Of String) = Nothing) As ZENSATIX.Form17
+        Dim texts As List(Of String) = Answering(Sub() StartMain().mnuCustomize.PerformClick())
+        If seen IsNot Nothing Then seen.AddRange(texts)
+        Return ZENSATIX.My.MyProject.Forms.Form17
+    End Function
+
+    ' Raises a control's event as the mouse would (MouseMove, DoubleClick).
+    Private Shared Sub Raise(ByVal target As Control, ByVal handler As String, ByVal args As EventArgs)
+        GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {args})
+    End Sub
+
+    Private Shared Function Answer(ByVal result As DialogResult) As Func(Of Form, String, DialogResult)
+        Return Function(d As Form, t As String) result
+    End Function
+
+    Private Function Saved(ByVal name As String) As String
+        Return File.ReadAllText(Path.Combine(folder, name))
+    End Function
+
+    <Test>
+    Public Sub CustomizeOpensLaidOutWithTheDemoClient()
+        Dim seen As New List(Of String)
+        Dim screen As ZENSATIX.Form17 = Customize(seen)
+        Assert.That(seen, [Is].Empty, "a fresh install copies Client.dem and shows it")
+        Assert.That(screen.Visible, [Is].True)
+        Assert.That(screen.Text, [Is].EqualTo("ZENSATIX- (Customize)"))
+        Assert.That(screen.ComboBox1.Items.Cast(Of String)(), [Is].EqualTo({"Demo Patient"}))
+        Assert.That(screen.TextBox8.Text, [Is].EqualTo("Demo Patient"))
+        Assert.That(screen.ComboBox3.Text, [Is].EqualTo("01"))
+        Assert.That(screen.ComboBox4.Text, [Is].EqualTo("Over 16 years old"))
+        Assert.That(screen.RadioButton1.Checked, [Is].True)
+        Assert.That(screen.ComboBox5.Text, [Is].EqualTo("Duration of breaches"))
+        Assert.That(screen.Label13.Text, [Is].EqualTo("Time before printer/phone/email alarm"))
+        Assert.That(screen.GroupBox2.Left, [Is].GreaterThan(screen.Button1.Right))
+        Assert.That(screen.Button3.Top, [Is].GreaterThan(screen.CheckBox2.Bottom))
+        Assert.That(screen.GroupBox4.Visible, [Is].False)
+        ' Add and Delete are for the Professional edition only.
+        Assert.That(screen.Button1.Enabled Or screen.Button2.Enabled, [Is].False)
+        Assert.That(File.Exists(Path.Combine(folder, "Client.his")), [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub AnUnregisteredClientListIsRefused()
+        File.WriteAllText(Path.Combine(folder, "Client.his"), "short")
+        Dim seen As New List(Of String)
+        Dim screen As ZENSATIX.Form17 = Customize(seen)
+        Assert.That(seen.Single(), Does.Contain("You must register the software"))
+        Assert.That(screen.ComboBox1.Items.Count, [Is].EqualTo(0))
+        Assert.That(Saved("Client.his"), [Is].EqualTo("short"))
+    End Sub
+
+    <Test>
+    Public Sub SaveWritesTheClientsFilesAndFolder()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        screen.TextBox3.Text = "Nurse Jones"
+        screen.ComboBox3.Text = "05"
+        screen.ComboBox13.Text = "4800"
+        screen.ComboBox10.Text = "4"
+        Dim seen As List(Of String) = Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(seen, [Is].Empty)
+        Dim logon As String() = File.ReadAllLines(Path.Combine(folder, "LOGON"))
+        Assert.That(logon.Length, [Is].EqualTo(9))
+        Assert.That(logon(0), [Is].EqualTo("Heart Monitor".PadRight(65) & "05581"))
+        Assert.That(logon(8), [Is].EqualTo("CallerID Alert:".PadRight(65) & "03781"))
+        Assert.That(Saved("rundes"), [Is].EqualTo("ZENSATIX.  Monitoring: Demo Patient.  By: Nurse Jones" & vbCrLf))
+        Assert.That(Saved("FILES"), [Is].EqualTo("1" & vbCrLf & "HR_(BPM).dat" & vbCrLf))
+        Assert.That(Saved("limits.lim"), Does.StartWith("HR_(BPM) 50 90" & vbCrLf))
+        Assert.That(Saved("SPCALARM"), [Is].EqualTo("0,60,1,1,1,1,01, 1,4tph15s15c15" & vbCrLf))
+        Assert.That(Saved("codesrch"), [Is].EqualTo("AUTO,SEARCH" & vbCrLf))
+        Assert.That(Saved("emailadd.exe"), [Is].EqualTo(vbCrLf & vbCrLf))
+        Assert.That(Saved("nosignal.exe"), [Is].EqualTo("5" & vbCrLf))
+        ' The client's folder: the first 8 characters of the name in the order 1,8,2,7,3,6,4,5.
+        Dim client As String = Path.Combine(folder, "DteamPoa")
+        Assert.That(CurDir(), [Is].EqualTo(client))
+        For Each name As String In {"link", "rundes", "spcalarm", "codesrch", "files", "history.exe", "logon", "limits.lim", "f.exe", "t.exe", "emailadd.exe", "nosignal.exe"}
+            Assert.That(File.Exists(Path.Combine(client, name)), [Is].True, name)
+        Next
+        Assert.That(StartMain().Text, [Is].EqualTo("ZENSATIX - Demo Patient (COMport=COM05)"))
+        ' OK closes the screen.
+        screen.Button5.PerformClick()
+        Assert.That(screen.IsDisposed, [Is].True)
+        ' The record is kept: the screen shows it again when it is opened next.
+        screen = Customize()
+        Assert.That(screen.TextBox3.Text, [Is].EqualTo("Nurse Jones"))
+        Assert.That(screen.ComboBox3.Text, [Is].EqualTo("05"))
+        Assert.That(screen.ComboBox13.Text, [Is].EqualTo("4800"))
+        Assert.That(screen.ComboBox10.Text, [Is].EqualTo("4"))
+    End Sub
+
+    <Test>
+    Public Sub PickingAnotherClientShowsItsSettings()
+        edition = "PROFESSIONAL EDITION"
+        Dim screen As ZENSATIX.Form17 = Customize()
+        screen.TextBox8.Text = "Second Person"
+        screen.Button2.PerformClick()
+        screen.ComboBox3.Text = "07"
+        screen.ComboBox4.Text = "6-10 years old"
+        screen.RadioButton2.Checked = True
+        Answering(Sub() screen.Button3.PerformClick())
+        screen.ComboBox1.SelectedItem = "Demo Patient"
+        Assert.That(screen.TextBox8.Text, [Is].EqualTo("Demo Patient"))
+        Assert.That(screen.ComboBox3.Text, [Is].EqualTo("01"))
+        Assert.That(screen.ComboBox4.Text, [Is].EqualTo("Over 16 years old"))
+        Assert.That(screen.RadioButton1.Checked, [Is].True)
+        screen.ComboBox1.SelectedItem = "Second Person"
+        Assert.That(screen.TextBox8.Text, [Is].EqualTo("Second Person"))
+        Assert.That(screen.ComboBox3.Text, [Is].EqualTo("07"))
+        Assert.That(screen.ComboBox4.Text, [Is].EqualTo("6-10 years old"))
+        Assert.That(screen.RadioButton2.Checked, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub TheProfessionalEditionAddsAndDeletesClients()
+        edition = "PROFESSIONAL EDITION"
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Assert.That(screen.Button1.Enabled And screen.Button2.Enabled, [Is].True)
+        screen.TextBox8.Text = "Second Person"
+        Assert.That(Answering(Sub() screen.Button2.PerformClick()), [Is].Empty)
+        Assert.That(screen.ComboBox1.Items.Cast(Of String)(), [Is].EquivalentTo({"Demo Patient", "Second Person"}))
+        Assert.That(screen.TextBox8.Text, [Is].EqualTo("Second Person"))
+        Raise(screen.Label22, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0))
+        Assert.That(screen.TextBox1.Text, [Is].EqualTo("NAME (PORT NUMBER)" & vbCrLf & "Demo Patient (01)" & vbCrLf & "Second Person (01)"))
+
+        screen.TextBox8.Text = "Demo Patient"
+        Dim seen As List(Of String) = Answering(Sub() screen.Button1.PerformClick(), Answer(DialogResult.Yes))
+        Assert.That(seen.Single(), Does.Contain("Are you sure that you want to delete Demo Patient?"))
+        Assert.That(screen.ComboBox1.Items.Cast(Of String)(), [Is].EqualTo({"Second Person"}))
+        Assert.That(screen.TextBox8.Text, [Is].EqualTo("Second Person"))
+        screen.Close()
+        Assert.That(Customize().ComboBox1.Items.Cast(Of String)(), [Is].EqualTo({"Second Person"}))
+    End Sub
+
+    <Test>
+    Public Sub HarmlessMistakesGiveTheirMessageAndChangeNothing()
+        edition = "PROFESSIONAL EDITION"
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Dim before As String = Saved("Client.his")
+        screen.TextBox8.Text = "Shorty"
+        Assert.That(Answering(Sub() screen.Button2.PerformClick()).Single(), Does.Contain("'Shorty' must be at least 8 characters long"))
+        screen.TextBox8.Text = "Demo Patient"
+        screen.ComboBox10.Text = ""
+        Assert.That(Answering(Sub() screen.Button3.PerformClick()).Single(), Does.Contain("Standard deviation alarm threshold must be specified"))
+        Assert.That(Saved("Client.his"), [Is].EqualTo(before))
+        Assert.That(screen.ComboBox1.Items.Count, [Is].EqualTo(1))
+        Assert.That(File.Exists(Path.Combine(folder, "rundes")), [Is].False)
+        ' No, the answer to "Are you sure?", deletes nothing.
+        Answering(Sub() screen.Button1.PerformClick(), Answer(DialogResult.No))
+        Assert.That(Saved("Client.his"), [Is].EqualTo(before))
+    End Sub
+
+    <Test>
+    Public Sub APasswordIsAskedForWhenTheScreenIsOpenedAgain()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Raise(screen.Label18, "OnDoubleClick", EventArgs.Empty)
+        Assert.That(screen.GroupBox4.Visible, [Is].True)
+        Assert.That(screen.Label19.Text, Does.StartWith("Enter new password"))
+        screen.TextBox5.Text = "abc" : screen.TextBox6.Text = "abc"
+        Assert.That(Answering(Sub() screen.Button6.PerformClick()).Single(), Does.Contain("at least 4 characters"))
+        screen.TextBox5.Text = "tulip7" : screen.TextBox6.Text = "tulip7"
+        Assert.That(Answering(Sub() screen.Button6.PerformClick()), [Is].Empty)
+        Assert.That(screen.GroupBox4.Visible, [Is].False)
+        ' client.exe keeps it code-shifted: never as typed.
+        Dim stored As String = File.ReadAllLines(Path.Combine(folder, "client.exe"))(0)
+        Assert.That(stored.Length, [Is].EqualTo(6))
+        Assert.That(stored, [Is].Not.EqualTo("tulip7"))
+        screen.Close()
+
+        screen = Customize()
+        Assert.That(screen.GroupBox4.Visible, [Is].True)
+        Assert.That(screen.Label19.Text, [Is].EqualTo("Enter your password:"))
+        Assert.That(screen.Button3.Enabled Or screen.Button5.Enabled Or screen.VScrollBar1.Enabled, [Is].False)
+        Assert.That(screen.ComboBox1.Items.Count, [Is].EqualTo(0))
+        screen.TextBox5.Text = "tulip8"
+        Assert.That(Answering(Sub() screen.Button6.PerformClick()).Single(), Does.Contain("Invalid password"))
+        Assert.That(screen.Button3.Enabled, [Is].False)
+        screen.TextBox5.Text = "tulip7"
+        screen.Button6.PerformClick()
+        Assert.That(screen.GroupBox4.Visible, [Is].False)
+        Assert.That(screen.Button3.Enabled And screen.Button5.Enabled, [Is].True)
+        Assert.That(screen.Button1.Enabled Or screen.Button2.Enabled, [Is].False, "still not the Professional edition")
+        Assert.That(screen.TextBox8.Text, [Is].EqualTo("Demo Patient"))
+
+        ' Cancel on a locked screen closes it.
+        screen.Close() : password = ""
+        screen = Customize()
+        screen.Button7.PerformClick()
+        Assert.That(screen.IsDisposed, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub HoveringAControlShowsItsHelp()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Dim hover As New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0)
+        Raise(screen.Button3, "OnMouseMove", hover)
+        Assert.That(screen.TextBox1.Text, Does.StartWith("Save." & vbCrLf))
+        Raise(screen.Label7, "OnMouseMove", hover)
+        Assert.That(screen.TextBox1.Text, Does.StartWith("Name of person being monitored (in ZENSATIX subfolder: DteamPoa )"))
+        Raise(screen.Label8, "OnMouseMove", hover)
+        Assert.That(screen.TextBox1.Text, Does.EndWith("Heart rate chart control limits: 50 to 90 bpm" & vbCrLf & vbCrLf & "The current settings are Heart rate: 50 to 90 bpm"))
+        Raise(screen.GroupBox1, "OnMouseMove", hover)
+        Assert.That(screen.TextBox1.Text, Does.StartWith("General instructions."))
+    End Sub
+End Class
