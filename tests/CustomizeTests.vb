@@ -85,6 +85,7 @@ Public Class CustomizeTests
         screen.ComboBox3.Text = "05"
         screen.ComboBox13.Text = "4800"
         screen.ComboBox10.Text = "4"
+        screen.ComboBox4.Text = "Newborn"
         Dim seen As List(Of String) = Answering(Sub() screen.Button3.PerformClick())
         Assert.That(seen, [Is].Empty)
         Dim logon As String() = File.ReadAllLines(Path.Combine(folder, "LOGON"))
@@ -93,8 +94,8 @@ Public Class CustomizeTests
         Assert.That(logon(8), [Is].EqualTo("CallerID Alert:".PadRight(65) & "03781"))
         Assert.That(Saved("rundes"), [Is].EqualTo("ZENSATIX.  Monitoring: Demo Patient.  By: Nurse Jones" & vbCrLf))
         Assert.That(Saved("FILES"), [Is].EqualTo("1" & vbCrLf & "HR_(BPM).dat" & vbCrLf))
-        Assert.That(Saved("limits.lim"), Does.StartWith("HR_(BPM) 50 90" & vbCrLf))
-        Assert.That(Saved("SPCALARM"), [Is].EqualTo("0,60,1,1,1,1,01, 1,4tph15s15c15" & vbCrLf))
+        Assert.That(Saved("limits.lim"), Does.StartWith("HR_(BPM) 70 170" & vbCrLf))
+        Assert.That(Saved("SPCALARM"), [Is].EqualTo("0,60,1,1,1,1,01, 1,4tph1s1c1" & vbCrLf))
         Assert.That(Saved("codesrch"), [Is].EqualTo("AUTO,SEARCH" & vbCrLf))
         Assert.That(Saved("emailadd.exe"), [Is].EqualTo(vbCrLf & vbCrLf))
         Assert.That(Saved("nosignal.exe"), [Is].EqualTo("5" & vbCrLf))
@@ -114,6 +115,7 @@ Public Class CustomizeTests
         Assert.That(screen.ComboBox3.Text, [Is].EqualTo("05"))
         Assert.That(screen.ComboBox13.Text, [Is].EqualTo("4800"))
         Assert.That(screen.ComboBox10.Text, [Is].EqualTo("4"))
+        Assert.That(screen.ComboBox4.Text, [Is].EqualTo("Newborn"))
     End Sub
 
     <Test>
@@ -121,17 +123,17 @@ Public Class CustomizeTests
         edition = "PROFESSIONAL EDITION"
         Dim screen As ZENSATIX.Form17 = Customize()
         screen.TextBox8.Text = "Second Person"
-        screen.Button2.PerformClick()
+        Assert.That(Answering(Sub() screen.Button2.PerformClick()), [Is].Empty)
         screen.ComboBox3.Text = "07"
         screen.ComboBox4.Text = "6-10 years old"
         screen.RadioButton2.Checked = True
         Answering(Sub() screen.Button3.PerformClick())
-        screen.ComboBox1.SelectedItem = "Demo Patient"
+        Answering(Sub() screen.ComboBox1.SelectedItem = "Demo Patient")
         Assert.That(screen.TextBox8.Text, [Is].EqualTo("Demo Patient"))
         Assert.That(screen.ComboBox3.Text, [Is].EqualTo("01"))
         Assert.That(screen.ComboBox4.Text, [Is].EqualTo("Over 16 years old"))
         Assert.That(screen.RadioButton1.Checked, [Is].True)
-        screen.ComboBox1.SelectedItem = "Second Person"
+        Answering(Sub() screen.ComboBox1.SelectedItem = "Second Person")
         Assert.That(screen.TextBox8.Text, [Is].EqualTo("Second Person"))
         Assert.That(screen.ComboBox3.Text, [Is].EqualTo("07"))
         Assert.That(screen.ComboBox4.Text, [Is].EqualTo("6-10 years old"))
@@ -203,7 +205,7 @@ Public Class CustomizeTests
         Assert.That(Answering(Sub() screen.Button6.PerformClick()).Single(), Does.Contain("Invalid password"))
         Assert.That(screen.Button3.Enabled, [Is].False)
         screen.TextBox5.Text = "tulip7"
-        screen.Button6.PerformClick()
+        Assert.That(Answering(Sub() screen.Button6.PerformClick()), [Is].Empty)
         Assert.That(screen.GroupBox4.Visible, [Is].False)
         Assert.That(screen.Button3.Enabled And screen.Button5.Enabled, [Is].True)
         Assert.That(screen.Button1.Enabled Or screen.Button2.Enabled, [Is].False, "still not the Professional edition")

@@ -57,14 +57,14 @@ Partial Class Form17
         Me.ComboBox6 = New System.Windows.Forms.ComboBox()
         Me.ComboBox8 = New System.Windows.Forms.ComboBox()
         Me.ComboBox9 = New System.Windows.Forms.ComboBox()
+        Me.Label14 = New System.Windows.Forms.Label()
+        Me.Label27 = New System.Windows.Forms.Label()
+        Me.Label12 = New System.Windows.Forms.Label()
         Me.Label16 = New System.Windows.Forms.Label()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.Label13 = New System.Windows.Forms.Label()
-        Me.Label14 = New System.Windows.Forms.Label()
         Me.Label26 = New System.Windows.Forms.Label()
-        Me.Label27 = New System.Windows.Forms.Label()
         Me.Label11 = New System.Windows.Forms.Label()
-        Me.Label12 = New System.Windows.Forms.Label()
         Me.Label15 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label17 = New System.Windows.Forms.Label()
@@ -113,7 +113,7 @@ Partial Class Form17
         'Label20
         '
         Me.Label20.Name = "Label20"
-        Me.Label20.Text = "Enter the new password again:"
+        Me.Label20.Text = "Enter it again:"
         '
         'TextBox6
         '
@@ -266,14 +266,14 @@ Partial Class Form17
         Me.GroupBox2.Controls.Add(Me.ComboBox6)
         Me.GroupBox2.Controls.Add(Me.ComboBox8)
         Me.GroupBox2.Controls.Add(Me.ComboBox9)
+        Me.GroupBox2.Controls.Add(Me.Label14)
+        Me.GroupBox2.Controls.Add(Me.Label27)
+        Me.GroupBox2.Controls.Add(Me.Label12)
         Me.GroupBox2.Controls.Add(Me.Label16)
         Me.GroupBox2.Controls.Add(Me.Label9)
         Me.GroupBox2.Controls.Add(Me.Label13)
-        Me.GroupBox2.Controls.Add(Me.Label14)
         Me.GroupBox2.Controls.Add(Me.Label26)
-        Me.GroupBox2.Controls.Add(Me.Label27)
         Me.GroupBox2.Controls.Add(Me.Label11)
-        Me.GroupBox2.Controls.Add(Me.Label12)
         Me.GroupBox2.Controls.Add(Me.Label15)
         Me.GroupBox2.Name = "GroupBox2"
         Me.GroupBox2.TabStop = False
@@ -314,6 +314,20 @@ Partial Class Form17
         Me.ComboBox9.Name = "ComboBox9"
         Me.ComboBox9.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDown
         '
+        'Label14
+        '
+        Me.Label14.Name = "Label14"
+        '
+        'Label27
+        '
+        Me.Label27.Name = "Label27"
+        Me.Label27.Text = "Minutes"
+        '
+        'Label12
+        '
+        Me.Label12.Name = "Label12"
+        Me.Label12.Text = "Seconds"
+        '
         'Label16
         '
         Me.Label16.Name = "Label16"
@@ -328,29 +342,15 @@ Partial Class Form17
         '
         Me.Label13.Name = "Label13"
         '
-        'Label14
-        '
-        Me.Label14.Name = "Label14"
-        '
         'Label26
         '
         Me.Label26.Name = "Label26"
         Me.Label26.Text = "Time before no-signal alarm"
         '
-        'Label27
-        '
-        Me.Label27.Name = "Label27"
-        Me.Label27.Text = "Minutes"
-        '
         'Label11
         '
         Me.Label11.Name = "Label11"
         Me.Label11.Text = "Time between chart updates"
-        '
-        'Label12
-        '
-        Me.Label12.Name = "Label12"
-        Me.Label12.Text = "Seconds"
         '
         'Label15
         '
@@ -403,7 +403,7 @@ Partial Class Form17
         'Label22
         '
         Me.Label22.Name = "Label22"
-        Me.Label22.Text = "Names"
+        Me.Label22.Text = "List"
         '
         'Label8
         '
@@ -479,6 +479,8 @@ Partial Class Form17
         Me.Controls.Add(Me.Label25)
         Me.Name = "Form17"
         Me.Text = "ZENSATIX - (Customize)"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+        Me.Location = New System.Drawing.Point(0, 0)
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
         Me.GroupBox4.ResumeLayout(False)
         Me.GroupBox5.ResumeLayout(False)
