@@ -28,6 +28,14 @@ Public Class Form1
             MyFonts.AddFontFile(fontfile)
         Next
         ProductFont = "Brush Script MT"
+        ' Chart windows: one per series, the single-series layout, white with black lines.
+        graphs = "S"
+        plottype = ""
+        chartplan = "F" : chartx = 1 : charty = 1 : chartf = 1
+        charttop1 = -900 : charttop2 = 0 : chartleft = 0 : chartwidth = 5236 * 2 : chartheight = 2975 * 2
+        firsttop = 1200
+        Picturebox1Backcolor = Color.White
+        Picturebox1Forecolor = Color.Black
         Me.Text = zensatix
         dates.Text = DateString
         times.Text = TimeString
@@ -42,5 +50,27 @@ Public Class Form1
     Private Sub mnuFileConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileConvert.Click
         Dim conversion As New Form4
         conversion.Show()
+    End Sub
+
+    ' Report plots: Form14 draws the series listed in FILES with the residuals RESID<n> or the
+    ' fitted values FITTED<n> of the last fitting, or with the saved forecast WORK<n>.
+    Private Sub mnuReportResiduals_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportResiduals.Click
+        ReportPlot("residuals")
+    End Sub
+
+    Private Sub mnuReportFitted_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportFitted.Click
+        ReportPlot("fitted")
+    End Sub
+
+    Private Sub mnuReportForecast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportForecast.Click
+        ReportPlot("forecast")
+    End Sub
+
+    Private Sub ReportPlot(ByVal what As String)
+        plottype = what
+        summarychart = ""
+        Dim graph As New Form14
+        graph.Show()
+        plottype = ""
     End Sub
 End Class

@@ -72,29 +72,42 @@ Partial Class Form12
         Me.Button1.Location = New System.Drawing.Point(8, 40)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(88, 24)
+        Me.Button1.Text = "Hide"
         Me.Button2.Location = New System.Drawing.Point(104, 40)
+        Me.Button2.Enabled = False
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(88, 24)
+        Me.Button2.Text = "Show"
         '
         'Button5, Button6, Button7
         '
         Me.Button5.Enabled = False
         Me.Button5.Location = New System.Drawing.Point(216, 8)
         Me.Button5.Name = "Button5"
+        Me.Button5.Text = "Start event"
+        Me.Button5.Visible = False
         Me.Button5.Size = New System.Drawing.Size(88, 24)
         Me.Button6.Enabled = False
         Me.Button6.Location = New System.Drawing.Point(312, 8)
         Me.Button6.Name = "Button6"
+        Me.Button6.Text = "Lap"
+        Me.Button6.Visible = False
         Me.Button6.Size = New System.Drawing.Size(88, 24)
         Me.Button7.Enabled = False
         Me.Button7.Location = New System.Drawing.Point(408, 8)
         Me.Button7.Name = "Button7"
+        Me.Button7.Text = "Stop event"
+        Me.Button7.Visible = False
         Me.Button7.Size = New System.Drawing.Size(88, 24)
         '
         'HScrollBar1, HScrollBar2, TextBox7
         '
         Me.HScrollBar1.Name = "HScrollBar1"
+        Me.HScrollBar1.Value = 50
+        Me.HScrollBar1.Visible = False
         Me.HScrollBar2.Name = "HScrollBar2"
+        Me.HScrollBar2.Value = 50
+        Me.HScrollBar2.Visible = False
         Me.TextBox7.Name = "TextBox7"
         Me.TextBox7.Visible = False
         '
@@ -112,6 +125,8 @@ Partial Class Form12
         Me.Controls.Add(Me.Button7)
         Me.Controls.Add(Me.PictureBox1)
         Me.Name = "Form12"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+        Me.Location = New System.Drawing.Point(0, 0)
         Me.Text = "ZENSATIX - (Chart)"
         Me.GroupBox1.ResumeLayout(False)
         Me.ResumeLayout(False)

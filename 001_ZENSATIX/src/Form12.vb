@@ -10,7 +10,18 @@ Public Class Form12
 
     End Sub
 
+    ''' <summary>
+    ''' Prepares the window before Form14 shows it: the picture at the top left, the scroll bars
+    ''' only on the separate windows that Form14 places them on (plan "L", no monitor), and the
+    ''' record buttons only while the monitor records.
+    ''' </summary>
     Public Sub TextBox7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox7.Click
+        PictureBox1.Location = New Point(0, 0)
+        HScrollBar1.Visible = (monitor = 0 And chartplan = "L" And Me IsNot form120)
+        HScrollBar2.Visible = HScrollBar1.Visible
+        Button5.Visible = (monitor <> 0)
+        Button6.Visible = Button5.Visible
+        Button7.Visible = Button5.Visible
     End Sub
 
     Private Sub Form12_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
@@ -19,5 +30,51 @@ Public Class Form12
             e.Cancel = True
             Me.Hide()
         End If
+    End Sub
+
+    ' The status panel: Button1 hides the labels and Button2 shows them; only one of the pair is
+    ' enabled at a time.
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Label1.Visible = False
+        Label2.Visible = False
+        Button1.Enabled = False
+        Button2.Enabled = True
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+        Label1.Visible = True
+        Label2.Visible = True
+        Button2.Enabled = False
+        Button1.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' The scroll bars under the chart move its start (HScrollBar1) or its end (HScrollBar2): the
+    ''' saved positions in scrolbar.his move by the scroll (ChartScroll), Review data HISTORY plots
+    ''' the chart again from them (Form51 reads ChartScroll and then does not show itself), and the
+    ''' chart is drawn again.
+    ''' </summary>
+    Private Sub HScrollBar_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles HScrollBar1.Scroll, HScrollBar2.Scroll
+        Dim his As String = launchdir & "\" & Customfolder & "\scrolbar.his"
+        Dim p() As String
+        On Error GoTo done
+        If e.Type = ScrollEventType.EndScroll Or e.NewValue = e.OldValue Then Exit Sub
+        ChartScroll = e.NewValue - e.OldValue
+        FileOpen(1, his, OpenMode.Input)
+        p = Split(LineInput(1), ",")
+        FileClose(1)
+        If sender Is HScrollBar1 Then
+            p(0) = Math.Max(Math.Min(CInt(p(0)) + ChartScroll, CInt(p(2)) - 1), 1)
+        Else
+            p(2) = Math.Max(CInt(p(2)) + ChartScroll, CInt(p(0)) + 1)
+        End If
+        FileOpen(1, his, OpenMode.Output)
+        PrintLine(1, Join(p, ","))
+        FileClose(1)
+        Form1.mnuReportHistory.PerformClick()
+        Dim graph As New Form14
+        graph.Show()
+done:
+        ChartScroll = 0
     End Sub
 End Class

@@ -22,9 +22,12 @@ Partial Public Class Form14
 		
 	End Sub
 	
-	Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
 		On Error Resume Next
 		Me.Enabled = False
+		' While the monitor records, the chart is drawn again from the files it appends to.
+		Timer1.Enabled = False
+		If monitor <> 0 Then DrawCharts() : Timer1.Enabled = True
 	End Sub
 	
 	Private Sub TextBox18_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextBox18.Click

@@ -20,7 +20,9 @@ Partial Public Class Form14
         Me.TextBox13 = New System.Windows.Forms.TextBox
         Me.TextBox14 = New System.Windows.Forms.TextBox
         Me.TextBox15 = New System.Windows.Forms.TextBox
+        Me.components = New System.ComponentModel.Container
         Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument
+        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.TextBox16 = New System.Windows.Forms.TextBox
         Me.TextBox17 = New System.Windows.Forms.TextBox
         Me.TextBox18 = New System.Windows.Forms.TextBox
@@ -171,6 +173,10 @@ Partial Public Class Form14
         Me.TextBox15.Text = "TextBox15"
         Me.TextBox15.Visible = False
         '
+        'Timer1
+        '
+        Me.Timer1.Interval = 1000
+        '
         'TextBox16
         '
         Me.TextBox16.BorderStyle = System.Windows.Forms.BorderStyle.None
@@ -236,20 +242,15 @@ Partial Public Class Form14
     Private Sub CaptureScreen()
 
         Dim myGraphics As Graphics = Me.CreateGraphics()
-        Dim s As Size = Me.Size
+        ' The chart window to print has just been maximized, so the screen is what is captured.
+        Dim s As Size = Screen.PrimaryScreen.Bounds.Size
         memoryImage = New Bitmap(s.Width, s.Height, myGraphics)
         Dim memoryGraphics As Graphics = Graphics.FromImage(memoryImage)
-        Dim dc1 As IntPtr = myGraphics.GetHdc
-        Dim dc2 As IntPtr = memoryGraphics.GetHdc
 
+        memoryGraphics.CopyFromScreen(0, 0, 0, 0, s)
 
-        ' Copies only the client area into the bitmap's top-left corner. The bitmap has the outer
-        ' window size, so the strip on the right and bottom stays unfilled.
-        BitBlt(dc2, 0, 0, Me.ClientRectangle.Width, Me.ClientRectangle.Height, dc1, 0, 0, 13369376)
-
-        ' Both device contexts must be released before either Graphics object is used again.
-        myGraphics.ReleaseHdc(dc1)
-        memoryGraphics.ReleaseHdc(dc2)
+        memoryGraphics.Dispose()
+        myGraphics.Dispose()
 
     End Sub
 End Class

@@ -108,7 +108,7 @@ Partial Public Class Form14
                 End If
                 Dim dir As String = CurDir()
                 Dim FreeBytesAvailableToCaller As Long, TotalNumberOfBytes As Long, TotalNumberOfFreeBytes As Long
-                nashit = GetDiskFreeSpaceEx(dir, TotalNumberOfFreeBytes, TotalNumberOfBytes, FreeBytesAvailableToCaller)
+                TotalNumberOfFreeBytes = New IO.DriveInfo(IO.Path.GetPathRoot(dir)).AvailableFreeSpace
                 If IO.File.Exists("alarm.arc") Then
                     ' Trims when the archive exceeds 1,000,000 bytes or the free space on the
                     ' current drive.

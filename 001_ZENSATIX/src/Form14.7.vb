@@ -78,7 +78,7 @@ jump1:
         FileOpen(2, "work2", OpenMode.Input)
         For I = 1 To FFTND : Input(2, z(I)) : Next I
         FileClose(2)
-        FileOpen(2, "work1", OpenMode.Output)
+        FileOpen(2, "WORK1", OpenMode.Output)
         If fly = "FFTOU" Then title = "        SPECTRUM " : For I = 1 To FFTND : PrintLine(2, Str$(z(I))) : Next I
         If fly = "FFTOM" Then
             title = "SPECTRUM (data minus mean)" : x = 0
@@ -121,7 +121,7 @@ jump1:
         ' Each failed pass lowers fft by one and retries. fft stops at 1, so the loop ends.
         If errors <> 0 And fft > 1 Then fft = fft - 1 : GoTo 991
         FileClose(2)
-        FileOpen(2, "work1", OpenMode.Input)
+        FileOpen(2, "WORK1", OpenMode.Input)
         For I = 1 To FFTND
             ' Only the first fft/2 + 1 bins are read, from zero frequency to half the sample rate.
             ' With fft = 8 that is bins 1 to 5. The rest are set to zero.
@@ -138,7 +138,7 @@ jump1:
             ' milliseconds.
             If InStr(fly, "FFTR") > 0 And InStr(f, "HR_(BPM)") > 0 Then z(I) = z(I) * 60000
         Next I
-        FileClose(2) : Kill("work1")
+        FileClose(2) : Kill("WORK1")
         If monitor = 0 Then form120.Hide()
         FileOpen(2, "work2", OpenMode.Output)
         For I = 1 To FFTND

@@ -226,27 +226,27 @@ Partial Public Class Form14
                         End If
                     End If
                     If n = 3 Then
-                        If Module1.form121.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form123.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form123.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 4 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form124.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form124.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 5 Then
-                        If Module1.form121.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form125.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form125.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 6 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form126.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form126.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 7 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form127.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form127.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
@@ -279,27 +279,27 @@ Partial Public Class Form14
                         End If
                     End If
                     If n = 3 Then
-                        If Module1.form121.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form123.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form123.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 4 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form124.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form124.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 5 Then
-                        If Module1.form121.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form125.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form125.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 6 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form126.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form126.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 7 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form127.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form127.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
@@ -348,27 +348,27 @@ Partial Public Class Form14
                         End If
                     End If
                     If n = 3 Then
-                        If Module1.form121.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form123.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form123.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 4 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form124.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form124.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 5 Then
-                        If Module1.form121.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form125.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form125.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 6 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form126.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form126.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If
                     If n = 7 Then
-                        If Module1.form122.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
+                        If Module1.form127.WindowState = System.Windows.Forms.FormWindowState.Minimized Then
                             Module1.form127.WindowState = System.Windows.Forms.FormWindowState.Normal
                         End If
                     End If

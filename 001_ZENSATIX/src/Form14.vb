@@ -33,7 +33,10 @@ Partial Public Class Form14
 	Dim Timespan, rc, title As String
 	Dim f, spectrumtime, fifty, qg, qplot, sdi As String
 	Dim fc(7), density(7), frequency(7) As Single
-	Dim sg, x, sdc, sfcy, sfcx, rsyg, rsxg, firstclick, alpha, XTIMEDelay, ys, rsfg As Single
+	Dim sg, x, sdc, sfcy, sfcx, rsyg, rsxg, firstclick, alpha, XTIMEDelay, rsfg As Single
+	' A Double, so that the step just set by TextBox1 equals its own Double limit and matches no
+	' later range.
+	Dim ys As Double
 	Dim ts, tf, mf As Int32
 	Dim NN50, FFTND, nw1, HISTND As Int32
 	Dim message, message2 As String
@@ -64,10 +67,10 @@ Partial Public Class Form14
 	Dim gr3 As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bitmap3)
 	Dim gr4 As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bitmap4)
 	Dim gr5 As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bitmap5)
-	Dim gr6 As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bitmap7)
+	Dim gr6 As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bitmap6)
 	Friend WithEvents TextBox17 As System.Windows.Forms.TextBox
 	Friend WithEvents TextBox18 As System.Windows.Forms.TextBox
-	Dim gr7 As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bitmap1)
+	Dim gr7 As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bitmap7)
 
 	Private components As System.ComponentModel.IContainer
 
@@ -88,35 +91,9 @@ Partial Public Class Form14
 	Friend WithEvents TextBox14 As System.Windows.Forms.TextBox
 	Friend WithEvents TextBox15 As System.Windows.Forms.TextBox
 	Friend WithEvents PrintDocument1 As System.Drawing.Printing.PrintDocument
+	Friend WithEvents Timer1 As System.Windows.Forms.Timer
 	Friend WithEvents TextBox16 As System.Windows.Forms.TextBox
 	Dim memoryImage As Bitmap
-
-	''' <summary>
-	''' Ansi entry point. The three ByRef values receive byte counts for the volume holding the
-	''' given directory.
-	''' </summary>
-	Private Declare Function GetDiskFreeSpaceEx Lib "kernel32" Alias _
-		"GetDiskFreeSpaceExA" (ByVal lpDirectoryName As String, _
-		ByRef lpFreeBytesAvailableToCaller As Long, _
-		ByRef lpTotalNumberOfBytes As Long, _
-		ByRef lpTotalNumberOfFreeBytes As Long) As Long
-
-
-	''' <summary>
-	''' Both handles must be live device contexts, such as from Graphics.GetHdc, released with
-	''' ReleaseHdc before that Graphics draws again. dwRop selects how source pixels combine with
-	''' the destination.
-	''' </summary>
-	Private Declare Function BitBlt Lib "gdi32.dll" ( _
-		ByVal hdcDest As IntPtr, _
-		ByVal nXDest As Integer, _
-		ByVal nYDest As Integer, _
-		ByVal nWidth As Integer, _
-		ByVal nHeight As Integer, _
-		ByVal hdcSrc As IntPtr, _
-		ByVal nXSrc As Integer, _
-		ByVal nYSrc As Integer, _
-		ByVal dwRop As Integer) As Long
 
 #End Region
 
