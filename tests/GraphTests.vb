@@ -257,6 +257,7 @@ Public Class GraphTests
         Do While LastDataPoint = 30 And Now < waited.AddSeconds(5)
             Application.DoEvents()
         Loop
+        Shot()
         Assert.That(LastDataPoint, [Is].EqualTo(45))
     End Sub
 End Class

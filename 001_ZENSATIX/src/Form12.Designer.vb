@@ -82,19 +82,19 @@ Partial Class Form12
         'Button5, Button6, Button7
         '
         Me.Button5.Enabled = False
-        Me.Button5.Location = New System.Drawing.Point(216, 8)
+        Me.Button5.Location = New System.Drawing.Point(600, 8)
         Me.Button5.Name = "Button5"
         Me.Button5.Text = "Start event"
         Me.Button5.Visible = False
         Me.Button5.Size = New System.Drawing.Size(88, 24)
         Me.Button6.Enabled = False
-        Me.Button6.Location = New System.Drawing.Point(312, 8)
+        Me.Button6.Location = New System.Drawing.Point(696, 8)
         Me.Button6.Name = "Button6"
         Me.Button6.Text = "Lap"
         Me.Button6.Visible = False
         Me.Button6.Size = New System.Drawing.Size(88, 24)
         Me.Button7.Enabled = False
-        Me.Button7.Location = New System.Drawing.Point(408, 8)
+        Me.Button7.Location = New System.Drawing.Point(792, 8)
         Me.Button7.Name = "Button7"
         Me.Button7.Text = "Stop event"
         Me.Button7.Visible = False
