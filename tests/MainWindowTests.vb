@@ -13,6 +13,10 @@ Public Class MainWindowTests
         Assert.That(ZENSATIX.Module1.rsf, [Is].GreaterThan(0))
         Assert.That(ZENSATIX.Module1.rrsx, [Is].EqualTo(ZENSATIX.Module1.rsx * 0.067).Within(0.001))
         Assert.That(ZENSATIX.Module1.MyFonts.Families.Length, [Is].GreaterThanOrEqualTo(3))
+        ' The reports take family 1 and need its letters of one width.
+        Using reportFont As New Font(ZENSATIX.Module1.MyFonts.Families(1).Name, 10), canvas As Graphics = Graphics.FromImage(New Bitmap(10, 10))
+            Assert.That(canvas.MeasureString("iiiiiiii", reportFont).Width, [Is].EqualTo(canvas.MeasureString("MMMMMMMM", reportFont).Width).Within(1))
+        End Using
         Assert.That(ZENSATIX.Module1.form02.Text, Does.StartWith("ZENSATIX"))
     End Sub
 End Class

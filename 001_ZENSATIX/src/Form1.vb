@@ -23,7 +23,9 @@ Public Class Form1
         psize = 1440
         ' The program's files (FILES, LINK, the series) are read from the program's folder.
         ChDir(launchdir)
-        ' The fonts that ship with the program, in family order: product script, fixed width, labels.
+        ' The fonts that ship with the program: three fixed-width families, so that family 1, which the
+        ' reports take, lines up their columns in whatever order the collection lists them. The
+        ' screens draw them by family name: Mono draws no private font family.
         For Each fontfile As String In IO.Directory.GetFiles(launchdir, "*.ttf")
             MyFonts.AddFontFile(fontfile)
         Next

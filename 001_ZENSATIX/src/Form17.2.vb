@@ -33,10 +33,10 @@ Partial Public Class Form17
         Button7.SetBounds(2304 * rrsx, 1728 * rrsy, 684 * rrsx, 300 * rrsy)
         Button7.Font = New Font(Button7.Font.Name, 6.6 * rsf)
         Label17.SetBounds(3460 * rrsx, 250 * rrsy, 2988 * rrsx, 228 * rrsy)
-        Label17.Font = New Font(MyFonts.Families(2), 7 * rsf, FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline)
+        Label17.Font = New Font(MyFonts.Families(2).Name, 7 * rsf, FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline)
         If ProductFont = "Brush Script MT" Then
             Label2.SetBounds(160 * rrsx, 100 * rrsy, 2508 * rrsx, 600 * rrsy)
-            Label2.Font = New Font(MyFonts.Families(0), 24 * rsf, FontStyle.Italic)
+            Label2.Font = New Font(MyFonts.Families(0).Name, 24 * rsf, FontStyle.Italic)
         End If
         If ProductFont <> "Brush Script MT" Then
             Label2.SetBounds(160 * rrsx, 100 * rrsy, 2508 * rrsx, 600 * rrsy)

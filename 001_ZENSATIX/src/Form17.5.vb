@@ -935,7 +935,7 @@ Partial Public Class Form17
             ' Brush Script MT is taken from the MyFonts collection rather than by name. The size
             ' scales with rsf, so an rsf of 1.25 gives 30 points.
             If Corporatefont = "Brush Script MT" Then
-                Label2.Font = New Font(MyFonts.Families(0), 24 * rsf, Label2.Font.Style)
+                Label2.Font = New Font(MyFonts.Families(0).Name, 24 * rsf, Label2.Font.Style)
                 Label2.ForeColor = form1.ForeColor
                 Label2.BackColor = form1.BackColor
 

@@ -45,11 +45,11 @@ Partial Public Class Form51
 
         Label3.SetBounds(CInt(2800 * rrsx), CInt(192 * rrsy), CInt(2988 * rrsx), CInt(228 * rrsy))
 
-        Label3.Font = New System.Drawing.Font(MyFonts.Families(2), 7 * rsf, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic Or System.Drawing.FontStyle.Underline)
+        Label3.Font = New System.Drawing.Font(MyFonts.Families(2).Name, 7 * rsf, System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic Or System.Drawing.FontStyle.Underline)
 
         If ProductFont = "Brush Script MT" Then
             Label4.SetBounds(CInt(96 * rrsx), CInt(100 * rrsy), CInt(2508 * rrsx), CInt(600 * rrsy))
-            Label4.Font = New System.Drawing.Font(MyFonts.Families(0), 25 * rsf, Label4.Font.Style)
+            Label4.Font = New System.Drawing.Font(MyFonts.Families(0).Name, 25 * rsf, Label4.Font.Style)
         End If
         If ProductFont <> "Brush Script MT" Then
             Label4.SetBounds(CInt(96 * rrsx), CInt(100 * rrsy), CInt(2508 * rrsx), CInt(600 * rrsy))
