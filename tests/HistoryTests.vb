@@ -150,6 +150,30 @@ Public Class HistoryTests
         Assert.That(Opened(Of Form14)(), [Is].Null)
         Answering(Sub() history.Button2.PerformClick())
         Assert.That(Opened(Of Form14)(), [Is].Not.Null)
+        Assert.That(form121.Visible And form121.PictureBox1.Image IsNot Nothing, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub ScrollingTheChartOfTwoSeriesPlotsTheMovedRangeAgain()
+        Session()
+        ' A pulse oximeter records the heart rate and the oxygen saturation.
+        Module1.monitortype = Str(2)
+        File.WriteAllText(Path.Combine(L, "FILES"), "2" & vbCrLf & "HR_(BPM).dat" & vbCrLf & "SPO2_(%).dat" & vbCrLf)
+        File.WriteAllText(Path.Combine(F, "SPO2_(%).dat"), "SPO2_(%)" & vbCrLf & "0,0,1,1,1" & vbCrLf)
+        WriteStored(Path.Combine(F, "download.arc"), Archive().Select(Function(x) If(x Like "##:*", x & " 97", x)).ToArray())
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 2
+        history.VScrollBar4.Value = 31
+        history.Button1.PerformClick()
+        Answering(Sub() history.Button2.PerformClick())
+        Assert.That(chartplan, [Is].EqualTo("L"))
+        Assert.That(form121.HScrollBar1.Visible, [Is].True, "scroll bar")
+        ' Moving the start to the right plots the chart again from a later record; no history
+        ' window stays open.
+        Answering(Sub() GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form121.HScrollBar1, {New ScrollEventArgs(ScrollEventType.SmallIncrement, 0, 5)}))
+        Assert.That(starttime, [Is].GreaterThan("10:05:02am"))
+        Assert.That(Opened(Of Form51)(), [Is].Null, "history")
+        Assert.That(form121.Visible, [Is].True, "chart")
     End Sub
 
     <Test>

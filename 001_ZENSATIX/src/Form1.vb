@@ -102,6 +102,8 @@ Public Class Form1
         Dim history As New Form51
         AddHandler history.FormClosed, AddressOf History_FormClosed
         history.Show()
+        ' Opened by a chart's scroll bar, it has plotted the new range at load and is done.
+        If ChartScroll <> 0 Then history.Close()
     End Sub
 
     ' Once Review data history closes, shows what it prepared: the chart ("P"), or the list
