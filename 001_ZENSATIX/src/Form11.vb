@@ -412,19 +412,19 @@ InnerFft:
 				End If
 1104:       Next I
 		End If
-1110:   form31.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+1110:   form31.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form31.TextBox3.Font = New System.Drawing.Font(form31.TextBox3.Font, FontStyle.Bold)
-		form32.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form32.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form32.TextBox3.Font = New System.Drawing.Font(form32.TextBox3.Font, FontStyle.Bold)
-		form33.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form33.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form33.TextBox3.Font = New System.Drawing.Font(form33.TextBox3.Font, FontStyle.Bold)
-		form34.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form34.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form34.TextBox3.Font = New System.Drawing.Font(form34.TextBox3.Font, FontStyle.Bold)
-		form35.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form35.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form35.TextBox3.Font = New System.Drawing.Font(form35.TextBox3.Font, FontStyle.Bold)
-		form36.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form36.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form36.TextBox3.Font = New System.Drawing.Font(form36.TextBox3.Font, FontStyle.Bold)
-		form37.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form37.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form37.TextBox3.Font = New System.Drawing.Font(form37.TextBox3.Font, FontStyle.Bold)
 		' A window opens only when monitor is 0. For example, outerVar 3 gives Left 53.6·rsx.
 		If outerVar = 1 And monitor = 0 Then
@@ -638,19 +638,19 @@ InnerImpulse:
 		If outerVar = 7 And monitor = 0 Then
 			form47.Show()
 		End If
-		form41.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form41.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form41.TextBox3.Font = New System.Drawing.Font(form41.TextBox3.Font, FontStyle.Bold)
-		form42.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form42.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form42.TextBox3.Font = New System.Drawing.Font(form42.TextBox3.Font, FontStyle.Bold)
-		form43.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form43.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form43.TextBox3.Font = New System.Drawing.Font(form43.TextBox3.Font, FontStyle.Bold)
-		form44.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form44.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form44.TextBox3.Font = New System.Drawing.Font(form44.TextBox3.Font, FontStyle.Bold)
-		form45.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form45.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form45.TextBox3.Font = New System.Drawing.Font(form45.TextBox3.Font, FontStyle.Bold)
-		form46.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form46.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form46.TextBox3.Font = New System.Drawing.Font(form46.TextBox3.Font, FontStyle.Bold)
-		form47.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 9 * rsf)
+		form47.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 9 * rsf)
 		form47.TextBox3.Font = New System.Drawing.Font(form47.TextBox3.Font, FontStyle.Bold)
 		' Impulse windows sit frontps slots beyond the frequency windows. For example, frontps 2
 		' and outerVar 1 give Left 53.6·rsx.
@@ -1067,6 +1067,7 @@ NextFactor:
 3160:       If irem >= 0 Then
 3170:           If irem <= 0 Then
 3180:               factors(factorIdx) = nPart
+					factorIdx = factorIdx + 1
 3190:               nrem = iquot
 3200:               Continue Do
 				End If

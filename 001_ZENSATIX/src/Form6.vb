@@ -58,7 +58,7 @@ Public Class Form6
         statusForm.TextBox1.Visible = True
         statusForm.TextBox2.Visible = True
         statusForm.TextBox2.Text = "POWER & DIFFERENCING TRANSFORMATIONS"
-        form02.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1), 8.25 * rsf)
+        form02.TextBox3.Font = New System.Drawing.Font(MyFonts.Families(1).Name, 8.25 * rsf)
         form02.TextBox3.Font = New System.Drawing.Font(form02.TextBox3.Font, System.Drawing.FontStyle.Bold)
         ' Falls back to a fixed-width font, so the padded columns built below line up.
         If form02.TextBox3.Font.Name <> "MS LineDraw" Then
@@ -301,7 +301,7 @@ L10:
             FileOpen(2, "output", OpenMode.Append) : PrintLine(2, "CASE NUMBER " & Str(casenumber) & casevariables)
             FileClose(2)
         End If
-        If mf = 1 Then FileOpen(2, "output", OpenMode.Output) : PrintLine(2, "Number of historical data points = " & Str(nh)) : FileClose(2)
+        If mf = 1 Then FileOpen(2, "output", OpenMode.Append) : PrintLine(2, "Number of historical data points = " & Str(nh)) : FileClose(2)
         t = Val(optimize)
         Do
 545:

@@ -268,6 +268,7 @@ NextDimension:
 1140:   If irem < 0 Then GoTo 1190
 1150:   If irem > 0 Then GoTo 1190
 1160:   ifact(ifx) = idiv
+        ifx = ifx + 1
 1170:   m = iquot
 1180:   GoTo 1110
 1190:   idiv = idiv + 2

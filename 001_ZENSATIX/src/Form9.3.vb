@@ -42,7 +42,7 @@ Partial Public Class Form9
 122:    forecasting = "a"
         ' A pair of zero limits means none was set; it opens to plus or minus 9999.999, the same
         ' range the override parser clamps to.
-        For I = 1 To 7 * psize
+        For I = 1 To UBound(lower)
             If lower(I) = 0 And upper(I) = 0 Then
                 lower(I) = -9999.999
                 upper(I) = 9999.999
@@ -102,7 +102,7 @@ Partial Public Class Form9
         End If
         ' If the loaded font is not MS LineDraw, bold Courier New keeps the fixed-width report
         ' columns aligned.
-        form28.TextBox3.Font = New Font(MyFonts.Families(1), 8.25 * rsf)
+        form28.TextBox3.Font = New Font(MyFonts.Families(1).Name, 8.25 * rsf)
         form28.TextBox3.Font = New Font(form28.TextBox3.Font, FontStyle.Bold)
         If form28.TextBox3.Font.Name <> "MS LineDraw" Then
             form28.TextBox3.Font = New Font("Courier New", 9 * rsf, FontStyle.Bold)
@@ -1546,7 +1546,7 @@ AnovaSummary:
             End If
         Loop
         FileClose(102)
-        If dem <> emm And dem <> "FcAaMsUt1" And dem <> "FcAaMsUt3" And dem <> "FcAaMsUt7" Then Kill("resid1") : Kill("fitted1")
+        If dem <> emm And dem <> "FcAaMsUt1" And dem <> "FcAaMsUt3" And dem <> "FcAaMsUt7" Then Kill("RESID1") : Kill("FITTED1")
         If p1 = 1 Then
             If optimizing = "T" Or optimizing = "F" Or optimizing = "TT" Then
                 FileOpen(tf + 3, "output", OpenMode.Append)
@@ -1860,8 +1860,8 @@ AnovaSummary:
         End If
 8650:   If savedate = 0 Then GoTo 8655
 8651:   FileOpen(1, drive & "DATES", OpenMode.Output)
-8652:   For I = 1 To psize
-            ' All psize rows are written; rows past nr still hold whatever tm, td and ty held
+8652:   For I = 1 To UBound(tm)
+            ' All the rows of tm are written; rows past nr still hold whatever tm, td and ty held
             ' before.
             PrintLine(1, Format(tm(I), "00") & "," & Format(td(I), "00") & "," & Format(ty(I), "00"))
         Next I
@@ -1942,6 +1942,7 @@ NextFactor:
         If NQ - NP < 0 Then GoTo 9850
         If NS >= 0 AndAlso NS <= 0 Then
             nc(jn) = NP
+            jn = jn + 1
             JK = NQ
         Else
 9780:       NP = NP + 2
@@ -2583,13 +2584,13 @@ ErrorHandler:
         End If
         ' Failures while opening or reading the parameter file point the user to recalculating the
         ' parameters.
-        If Erl() = 1160 Or Erl() = 1400 Then
+        If Erl() = 1165 Or Erl() = 1400 Then
             MsgBox("Parameter file not found." & vbNewLine & "If the list of variables has been changed, then the parameters previously calculated will not correspond. Parameters must be recalculated." & vbNewLine & "(Click on Calculate then Model Parameters)", MsgBoxStyle.Critical, zensatix)
             FileClose()
             errors = 1
             Resume 15500
         End If
-        If Erl() = 550 Then
+        If Erl() = 555 Then
             MsgBox("File " & file & " not found", MsgBoxStyle.OkOnly)
             FileClose()
             errors = 1
