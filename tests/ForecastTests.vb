@@ -1,44 +1,176 @@
 Imports ZENSATIX.Module1
 
-' The forecasting chain: File/Specify Variables, Calculate/Model Parameters and Forecast, and the
-' reports on a saved forecast (Tabulate, Evaluate, Plot Parameters).
+' The forecasting chain from the main menu: File/Specify Variables, Calculate/Model Parameters
+' and Forecast, and the reports on a saved forecast (intervals, Tabulate, Evaluate, Plot Parameters).
 <TestFixture>
 Public Class ForecastTests
 
-    ' Two monthly series of 120 points from January 2010: SALES with trend and season, and PRICE.
-    ' 108 points are history, the window is 12 and 18 periods are forecast.
-    Private Shared Function Folder(Optional ByVal window As Integer = 12) As ZENSATIX.Form1
+    Private Shared fittedFolder As String
+
+    ' Two monthly series of 120 points from January 2010, SALES and PRICE, with the program's
+    ' shipped LINK, RUNDES and T.EXE: 108 points are history and 18 periods are forecast.
+    Private Shared Function Folder(ByVal window As Integer, Optional ByVal priceHistory As Integer = 108) As ZENSATIX.Form1
         Dim main As ZENSATIX.Form1 = StartMain()
         Dim dir As String = WorkFolder()
+        launchdir = dir & "/"
         WinDir = dir & "/"
+        For Each name As String In {"LINK", "RUNDES", "T.EXE"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), name)
+        Next
         File.WriteAllText("FILES", "2" & vbLf & "SALES.DAT" & vbLf & "PRICE.DAT" & vbLf)
-        File.WriteAllText("LINK", ",0,0,0,0,0,0,0,0,0,0" & vbLf)
-        File.WriteAllText("RUNDES", "Test run" & vbLf)
         Series("SALES.DAT", "120,108," & window & ",01,18", Function(i) 200 + 0.5 * i + 20 * Math.Sin(i * Math.PI / 6) + 3 * Math.Sin(i * 1.7))
-        Series("PRICE.DAT", "120,108," & window & ",01,18", Function(i) 80 + 0.2 * i + 10 * Math.Cos(i * Math.PI / 6) + 2 * Math.Cos(i * 2.3))
+        Series("PRICE.DAT", "120," & priceHistory & "," & window & ",01,18", Function(i) 80 + 0.2 * i + 10 * Math.Cos(i * Math.PI / 6) + 2 * Math.Cos(i * 2.3))
         Return main
     End Function
 
     Private Shared Sub Series(ByVal name As String, ByVal control As String, ByVal value As Func(Of Integer, Double))
         Dim text As New System.Text.StringBuilder(name & " monthly" & vbLf & control & vbLf)
         For i As Integer = 1 To 120
-            text.Append(((i - 1) Mod 12 + 1).ToString("00") & ",15," & (2010 + (i - 1) \ 12) & "," & value(i).ToString("0.000", Globalization.CultureInfo.InvariantCulture) & vbLf)
+            text.Append(((i - 1) Mod 12 + 1).ToString("00") & ",15," & (2010 + (i - 1) \ 12) & "," & Number(value(i)) & vbLf)
         Next
         File.WriteAllText(name, text.ToString())
     End Sub
 
+    Private Shared Function Number(ByVal value As Double) As String
+        Return value.ToString("0.00000", Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    ' A fresh folder holding what Model Parameters leaves for window 15 (factors 3 and 5); the
+    ' model is calculated once and copied for each test.
+    Private Shared Function Fitted() As ZENSATIX.Form1
+        If fittedFolder Is Nothing Then
+            Dim first As ZENSATIX.Form1 = Folder(15)
+            Answering(Sub() first.mnuCalculateModel.PerformClick())
+            fittedFolder = CurDir()
+        End If
+        Dim main As ZENSATIX.Form1 = StartMain()
+        Dim dir As String = WorkFolder()
+        launchdir = dir & "/"
+        WinDir = dir & "/"
+        For Each name As String In Directory.GetFiles(fittedFolder)
+            File.Copy(name, Path.GetFileName(name))
+        Next
+        Return main
+    End Function
+
+    ' The forecast of each series as Form9 saves it: nr values in WORKn, override flags in WRKn,
+    ' and LINK with the forecast mode.
+    Private Shared Sub SavedForecast(ByVal window As Integer)
+        For s As Integer = 1 To 2
+            Dim rows As String() = File.ReadAllLines(If(s = 1, "SALES.DAT", "PRICE.DAT"))
+            Dim work As New System.Text.StringBuilder, flags As New System.Text.StringBuilder
+            For k As Integer = 1 To 18
+                work.Append(Number(Val(rows(1 + 108 + Math.Min(k, 12)).Split(","c)(3)) + k * 0.5).PadLeft(11) & vbLf)
+                flags.Append("0" & vbLf)
+            Next
+            File.WriteAllText("WORK" & s, work.ToString())
+            File.WriteAllText("WRK" & s, flags.ToString())
+        Next
+        File.WriteAllText("LINK", ",3,0,0,120,108," & window & ",01,18,0,0" & vbLf)
+    End Sub
+
     <Test>
-    Public Sub ModelParametersShowTheDataWriteTheParametersAndFitTheModel()
-        Dim main As ZENSATIX.Form1 = Folder()
-        Dim said As List(Of String) = Answering(Sub() main.mnuCalculateModel.PerformClick())
-        Assert.That(said, [Is].Empty)
+    Public Sub ModelParametersShowTheDataWriteTheParametersAndTheAnova()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), [Is].Empty)
         Assert.That(errors, [Is].EqualTo(0))
         Assert.That(form02.TextBox3.Text, Does.Contain("I N P U T     D A T A").And.Contain("Standard dev."))
         Dim pw As String() = File.ReadAllLines("SP.PW")
         Assert.That(pw(0), [Is].EqualTo("12,01+01+,SALES.DAT*PRICE.DAT*"))
+        ' weights, the matrix W, then what fitting appends: MSE and the antithetic constants
         Assert.That(pw.Length, [Is].EqualTo(1 + 2 * 2 * 7 + 4 + 2 + 2))
-        Assert.That(form28.TextBox3.Text, Does.Contain("ANALYSIS OF VARIANCE"))
-        Console.WriteLine(form28.TextBox3.Text)
-        Console.WriteLine(File.ReadAllText("output"))
+        Assert.That(form28.TextBox3.Text, Does.Contain("ANALYSIS OF VARIANCE").And.Contain("SUMMARY OF ACTUAL AND FITTED VALUES"))
+        ' output keeps Form6's header, then Form9 appends the fit of each series: window, R squared, F
+        Dim output As String() = File.ReadAllLines("output")
+        Assert.That(output(0), Does.StartWith("THE RESULTS CONTAINED"))
+        Dim fits As String() = output.Where(Function(l) l.StartsWith("012,")).ToArray()
+        Assert.That(fits.Length, [Is].EqualTo(2))
+        For Each fit As String In fits
+            Assert.That(Val(fit.Split(","c)(1)), [Is].GreaterThan(0.9))
+        Next
+        Assert.That(File.Exists("RESID2") And File.Exists("FITTED2"))
+    End Sub
+
+    <Test>
+    Public Sub PlotParametersShowTheFrequencyAndImpulseResponses()
+        Dim main As ZENSATIX.Form1 = Fitted()
+        Assert.That(File.ReadAllLines("SP.PW")(0), Does.StartWith("15,"))
+        Assert.That(Answering(Sub() main.mnuReportParameters.PerformClick()), [Is].Empty)
+        Assert.That(form31.TextBox3.Text, Does.Contain("SALES    frequency response to    PRICE"))
+        Assert.That(form32.TextBox3.Text, Does.Contain("PRICE    frequency response to    SALES"))
+        Assert.That(form41.TextBox3.Text, Does.Contain("SALES    impulse response to    SALES").And.Contain("Lag  11"))
+        Assert.That(form42.TextBox3.Text, Does.Contain("PRICE    impulse response to    PRICE"))
+        ' PARAM holds T impulse values per pair: the inverse transform of the stored weights
+        Assert.That(File.ReadAllLines("PARAM").Length, [Is].EqualTo(4 * 15))
+    End Sub
+
+    <Test>
+    Public Sub ForecastWithoutActivationStopsAtTheActivationDialog()
+        Dim main As ZENSATIX.Form1 = Fitted()
+        Dim said As List(Of String) = Answering(Sub() main.mnuCalculateForecast.PerformClick(),
+                                                Function(dialog, text) If(text.Contains("ACTIVATION"), DialogResult.Cancel, DialogResult.OK))
+        Assert.That(said.Count, [Is].EqualTo(1))
+        Assert.That(said(0), Does.Contain("FORECAST FUNCTION ACTIVATION"))
+        Assert.That(Application.OpenForms.OfType(Of ZENSATIX.Form9)().Any(Function(f) f.Visible), [Is].False)
+        Assert.That(File.Exists("WRK1") Or File.Exists("ANALYSIS"), [Is].False)
+    End Sub
+
+    <Test>
+    Public Sub IntervalsTabulateAndEvaluateTheSavedForecast()
+        Dim main As ZENSATIX.Form1 = Fitted()
+        SavedForecast(15)
+        File.WriteAllText("DATES", String.Join(vbLf, Enumerable.Range(1, 18).Select(Function(k) ((k - 1) Mod 12 + 1).ToString("00") & ",15," & (2020 + (k - 1) \ 12))) & vbLf)
+        ' Saving a forecast runs Form10 for the prediction intervals.
+        Dim intervals As New ZENSATIX.Form10
+        Assert.That(Answering(Sub()
+                                  intervals.Show()
+                                  intervals.Close()
+                              End Sub), [Is].Empty)
+        Dim analysis As String() = File.ReadAllLines("ANALYSIS")
+        Assert.That(analysis.Length, [Is].EqualTo(2 * 18 + 1))
+        Assert.That(analysis(36), [Is].EqualTo("1"))
+        Dim forecast As String() = File.ReadAllLines("WORK1")
+        For k As Integer = 0 To 17
+            Dim limits As String() = analysis(k).Split(","c)
+            Assert.That(Val(limits(0)), [Is].GreaterThan(Val(forecast(k))))
+            Assert.That(Val(limits(1)), [Is].LessThan(Val(forecast(k))))
+        Next
+        Assert.That(Answering(Sub() main.mnuReportTabulate.PerformClick()), [Is].Empty)
+        Assert.That(form30.TextBox3.Text, Does.Contain("F O R E C A S T").And.Contain("upi - upper limit of 95% prediction interval"))
+        Assert.That(form30.TextBox3.Text, Does.Contain("FORECAST DATE    1/15/2020").And.Contain("   SALES           "))
+        Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), [Is].Empty)
+        Assert.That(form29.TextBox3.Text, Does.Contain("Trial forecast error statistics: SALES").And.Contain("Trial forecast error statistics: PRICE"))
+        Assert.That(form29.TextBox3.Text, Does.Contain(" 12   12/15/2019"))
+    End Sub
+
+    <Test>
+    Public Sub ASeriesThatDoesNotExistIsReported()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Answering(Sub() main.mnuFileSpecify.PerformClick(), Typing("SALES.DAT, NOSUCH.DAT"))
+        Assert.That(File.ReadAllLines("FILES"), [Is].EqualTo({"2", "SALES.DAT", "NOSUCH.DAT"}))
+        Dim said As List(Of String) = Answering(Sub() main.mnuCalculateModel.PerformClick())
+        Assert.That(said, Has.Some.Contains("File NOSUCH.DAT not found"))
+        Assert.That(errors, [Is].EqualTo(1))
+        Assert.That(Directory.GetFiles(".", "*.PW"), [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub MismatchedControlValuesAreReported()
+        Dim main As ZENSATIX.Form1 = Folder(12, 100)
+        Dim said As List(Of String) = Answering(Sub() main.mnuCalculateModel.PerformClick())
+        Assert.That(said, Has.Some.Contains("the control variables are not consistent"))
+        Assert.That(badfile, [Is].EqualTo("PRICE.DAT"))
+        Assert.That(Directory.GetFiles(".", "*.PW"), [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub ForecastBeforeModelParametersAsksForThem()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Dim said As List(Of String) = Answering(Sub() main.mnuCalculateForecast.PerformClick())
+        Assert.That(said, Has.Some.Contains("Parameter file not found"))
+        Assert.That(errors, [Is].EqualTo(1))
+        For Each leftOver As ZENSATIX.Form9 In Application.OpenForms.OfType(Of ZENSATIX.Form9)().ToArray()
+            leftOver.Close()
+        Next
     End Sub
 End Class

@@ -64,7 +64,7 @@ Public Class Form1
         If names = "" Then Exit Sub
         Dim list() As String = Split(names, ",")
         FileOpen(4, "FILES", OpenMode.Output)
-        PrintLine(4, UBound(list) + 1)
+        PrintLine(4, CStr(UBound(list) + 1))
         For i = 0 To UBound(list)
             PrintLine(4, Trim(list(i)))
         Next i
@@ -95,7 +95,12 @@ Public Class Form1
         LinkMode(0)
         forecast = ""
         Dim forecasting As New Form9
-        forecasting.Show()
+        ' Form9 closes itself while it loads when the forecast is refused; Mono then reports the
+        ' closed form from Show.
+        Try
+            forecasting.Show()
+        Catch ex As ObjectDisposedException
+        End Try
     End Sub
 
     ' LINK field 2 tells Form9 to fit the model (1) or to forecast (0).
