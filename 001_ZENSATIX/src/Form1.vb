@@ -60,7 +60,7 @@ Public Class Form1
             Next i
             FileClose(4)
         End If
-        names = InputBox("Enter the names of the data files of the variables, separated by commas." & vbLf & "Names are case sensitive and the order of listing is important.", "Specify Variables", names)
+        names = InputBox("Enter the data files of the variables in order, separated by commas.", "Specify Variables", names)
         If names = "" Then Exit Sub
         Dim list() As String = Split(names, ",")
         FileOpen(4, "FILES", OpenMode.Output)
