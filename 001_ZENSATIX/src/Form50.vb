@@ -5,6 +5,8 @@ Public Class Form50
     Dim I, J, K, L, M, N, T As Integer
     Dim generalinstructions As String
     Dim MyBatch(101) As String
+    Dim customchar, customx, customx2, chartype, Amplitude1, onlinemessage As String
+    Dim next234, elapsedtimein As Integer
 
     Private Sub Form50_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Every error branch under L4 is chosen by Erl(), which reports the nearest numbered label
@@ -425,7 +427,7 @@ L1:
         myArray = Split(inputq, ",")
         chartype = myArray(0)
         Amplitude1 = myArray(1)
-        N = Val(myArray(2))
+        N = CBool(myArray(2))
         FileClose(1)
         ComboBox1.Text = chartype
         ComboBox3.Text = Amplitude1
@@ -516,7 +518,7 @@ L4:
         End If
         If Erl() = 208 And Err().Number Then
             FileClose(1)
-            Resume L3
+            Resume 209
         End If
         System.Windows.Forms.Application.DoEvents()
         Resume Next
@@ -836,7 +838,7 @@ L10:
             myArray = Split(inputq, ",")
             chartype = myArray(0)
             Amplitude1 = myArray(1)
-            N = myArray(2)
+            N = CBool(myArray(2))
             ComboBox1.Text = chartype
             ComboBox3.Text = Amplitude1
             CheckBox1.Checked = N
@@ -1041,9 +1043,10 @@ L10:
         FileOpen(1, "download.arc", OpenMode.Append)
         PrintLine(1, vbCrLf & customx)
         FileClose(1)
-        form12.Button5.Enabled = True
-        form12.Button6.Enabled = False
-        form12.Button7.Enabled = False
+        form120.Button5.Enabled = True
+        form120.Button6.Enabled = False
+        form120.Button7.Enabled = False
+        form5.Show()
         ' In batch mode the form stays open.
         If MyPulseBatch = "" Then
             Me.Close()

@@ -1,0 +1,277 @@
+Imports System.Diagnostics
+Imports System.Runtime.InteropServices
+Imports ZENSATIX.Module1
+
+' Start Monitor (Form50), the monitor (Form5), its alarms and the record buttons of the chart, run
+' from the main menu with the device and modem stand-ins of stubs/ on pseudo-terminals.
+<TestFixture>
+Public Class MonitorTests
+
+    ' "ABCDEFGH Client" gives the folder AHBGCFDE: Form50 takes 8 characters in the order 1,8,2,7,3,6,4,5.
+    Const Name As String = "ABCDEFGH Client"
+    Private folder As String
+    Private stands As New List(Of Process)
+
+    <DllImport("__Internal")>
+    Private Shared Sub mono_config_parse(ByVal file As String)
+    End Sub
+
+    Private Shared Function Stubs() As String
+        Return Path.GetFullPath(Path.Combine(TestContext.CurrentContext.TestDirectory, "..", "..", "..", "..", "stubs"))
+    End Function
+
+    <OneTimeSetUp>
+    Public Sub SerialSetting()
+        mono_config_parse(Path.Combine(Stubs(), "mono-serial.config"))
+    End Sub
+
+    <TearDown>
+    Public Sub StopAll()
+        For Each window As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            If TypeOf window Is ZENSATIX.Form5 Or TypeOf window Is ZENSATIX.Form50 Then window.Close()
+        Next
+        For Each stand As Process In stands
+            Process.Start("kill", "-TERM " & stand.Id).WaitForExit()
+        Next
+        stands.Clear()
+        edition = Nothing
+        form120.Hide()
+        Application.DoEvents()
+    End Sub
+
+    ' A client as Customize leaves it: the program's files in a fresh folder, and the client's folder.
+    Private Function NewClient(Optional ByVal nosignal As String = "5", Optional ByVal line9 As String = "") As String
+        Dim L As String = WorkFolder()
+        folder = Path.Combine(L, "AHBGCFDE")
+        Directory.CreateDirectory(folder)
+        File.WriteAllText("rundes", "ZENSATIX.  Monitoring: " & Name & ".  By: Carer Name" & vbCrLf)
+        File.WriteAllLines("Client.his", {Shift(Name, 7), Shift(Name & "|1|Street|Carer Name|1 Wireless heart monitor|04|40|Male|Yes|No|Age: 40", 7)})
+        File.WriteAllText("nosignal.exe", nosignal & vbCrLf)
+        Dim logon(8) As String
+        For I As Integer = 0 To 8
+            logon(I) = Space(70)
+        Next
+        logon(0) = Space(65) & "04   "
+        If line9 <> "" Then logon(8) = line9
+        File.WriteAllLines("LOGON", logon)
+        File.WriteAllText("spcalarm", "1,60,1,,,1,3th0s0c0" & vbCrLf)
+        File.WriteAllText("codesrch", "AUTO,SEARCH" & vbCrLf)
+        File.WriteAllLines("files", {"1", "HR_(BPM).dat"})
+        File.WriteAllLines("history.exe", {"1", "1"})
+        File.WriteAllText("limits.lim", "HR_(BPM) 40 120" & vbCrLf)
+        File.WriteAllLines("emailadd.exe", {"127.0.0.1:8025 zensatix@localhost monitor secret", "Ward 7"})
+        Return folder
+    End Function
+
+    Private Shared Function Shift(ByVal text As String, ByVal by As Integer) As String
+        Return New String(text.Select(Function(c) ChrW(AscW(c) + by)).ToArray())
+    End Function
+
+    Private Function Stand(ByVal script As String, ByVal ParamArray args As String()) As Process
+        Dim info As New ProcessStartInfo("sh", Path.Combine(Stubs(), script) & " " & String.Join(" ", args.Select(Function(a) "'" & a & "'")))
+        info.UseShellExecute = False
+        info.RedirectStandardInput = True
+        Dim started As Process = Process.Start(info)
+        stands.Add(started)
+        WaitFor(Function() File.Exists(args(0)), 10)
+        Return started
+    End Function
+
+    Private Shared Sub Send(ByVal device As Process, ByVal ParamArray readings As String())
+        For Each reading As String In readings
+            device.StandardInput.WriteLine(reading)
+            device.StandardInput.Flush()
+            Threading.Thread.Sleep(100)
+        Next
+    End Sub
+
+    Private Shared Function WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer) As Boolean
+        Dim limit As Date = Now.AddSeconds(seconds)
+        Do Until condition() Or Now > limit
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        Return condition()
+    End Function
+
+    ' Main menu Start Monitor, the start mode, noise filter 100%, Continue; the dialogs' texts.
+    Private Function StartMonitor(ByVal mode As String) As List(Of String)
+        StartMain().mnuStartMonitor.PerformClick()
+        Dim start As ZENSATIX.Form50 = ZENSATIX.My.MyProject.Forms.Form50
+        start.ComboBox2.Text = mode
+        start.ComboBox3.Text = "100%"
+        Return Answering(Sub() start.Button1.PerformClick())
+    End Function
+
+    Private Function Monitor() As ZENSATIX.Form5
+        Return Application.OpenForms.OfType(Of ZENSATIX.Form5)().FirstOrDefault()
+    End Function
+
+    Private Function Archive() As String()
+        Return File.ReadAllLines(Path.Combine(folder, "download.arc")).Select(Function(l) Shift(l, -7)).Where(Function(l) l <> "").ToArray()
+    End Function
+
+    Private Function DataLines() As String()
+        Return Archive().Where(Function(l) l Like "##:##:## ##-##-#### *").ToArray()
+    End Function
+
+    <Test>
+    Public Sub StartMonitorRecordsEachReadingThatPassesTheNoiseFilter()
+        NewClient()
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Assert.That(Monitor().Visible, [Is].True)
+        Assert.That(File.ReadAllText(Path.Combine(folder, "event.his")), Does.Contain("Start recording"))
+        Send(device, "72", "300", "74")
+        Assert.That(WaitFor(Function() DataLines().Length = 2, 10), [Is].True, String.Join("|", Archive()))
+        Assert.That(Archive()(0), [Is].EqualTo("Start recording"))
+        Assert.That(DataLines()(0), Does.EndWith(" 072"))
+        Assert.That(DataLines()(1), Does.EndWith(" 074"))
+        Assert.That(DataLines()(1).Substring(9, 10), [Is].EqualTo(DateString))
+        Assert.That(File.ReadAllLines(Path.Combine(folder, "download")).Length, [Is].EqualTo(2))
+        ' The reading is split into the variable's file that the chart draws.
+        Assert.That(WaitFor(Function() File.ReadAllText(Path.Combine(folder, "HR_(BPM).dat")).Contains("01,01,0002,74"), 5), [Is].True)
+        Assert.That(File.ReadAllLines(Path.Combine(folder, "HR_(BPM).dat"))(1), Does.StartWith("2,2,"))
+        Assert.That(Monitor().graph, [Is].Not.Null)
+        Assert.That(File.ReadAllText(Path.Combine(ZENSATIX.Module1.launchdir, "folders.exe")), Does.StartWith("AHBGCFDE,"))
+    End Sub
+
+    <Test>
+    Public Sub RecordButtonsWriteTheirEventLines()
+        NewClient()
+        StartMonitor("Create new chart")
+        form120.Show()
+        Assert.That(form120.Button5.Enabled, [Is].True)
+        form120.Button5.PerformClick()
+        Assert.That(form120.Button5.Enabled Or Not form120.Button6.Enabled, [Is].False)
+        form120.Button6.PerformClick()
+        form120.Button6.PerformClick()
+        form120.Button7.PerformClick()
+        Assert.That(Archive(), [Is].EqualTo({"Start recording", "Start event", "Lap number 1", "Lap number 2", "Stop event"}))
+        Dim starts As String() = File.ReadAllLines(Path.Combine(folder, "start.arc"))
+        Assert.That(starts.Length, [Is].EqualTo(2))
+        Assert.That(starts(0), Does.Contain("Start event " & DateString))
+        Assert.That(File.ReadAllLines(Path.Combine(folder, "lap.arc"))(1), Does.Contain("Lap number 2"))
+        Assert.That(form120.Button5.Enabled And Not form120.Button7.Enabled, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub ReadingsOutsideTheLimitsRaiseTheAlarmByModemAndMail()
+        Dim carer As String = "c" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@localhost"
+        NewClient(line9:=Space(16) & "555 1234".PadRight(17) & " " & carer.PadRight(30) & " 05681")
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        Dim log As String = Path.Combine(folder, "modem.log")
+        Stand("alarm-modem.sh", Path.Combine(folder, "COM5"), log)
+        StartMonitor("Create new chart")
+        Dim mails As String = "/tmp/zensatix-mail/new"
+        Dim texts As List(Of String) = Answering(
+            Sub()
+                Send(device, "72", "200", "200", "200", "200")
+                WaitFor(Function() Directory.Exists(mails) AndAlso Directory.GetFiles(mails).Any(Function(m) File.ReadAllText(m).Contains(carer)), 120)
+                Send(device, "72")
+                WaitFor(Function() somecolor = "", 5)
+            End Sub)
+        Assert.That(File.ReadAllText(log), Does.Contain("ATDT5551234,,,,,,,,,,,,,,," & vbCr))
+        Assert.That(Directory.GetFiles(mails).Any(Function(m) File.ReadAllText(m).Contains(carer)), [Is].True, String.Join("|", texts))
+        Assert.That(File.ReadAllText(Path.Combine(folder, "alarm.arc")), Does.Contain(Name & ".  By: Carer Name HIGH/LOW DATA alarm initiated"))
+        Assert.That(Archive(), Has.Member("Alarm initiated"))
+        Assert.That(phonealarm, [Is].EqualTo(""))
+    End Sub
+
+    <Test>
+    Public Sub TheDeviceFallingSilentTurnsTheChartRed()
+        ' No-signal time 0.05 minutes: the alarm comes 3 seconds after the last reading.
+        NewClient(nosignal:="0.05")
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Send(device, "72", "73")
+        Dim graph As ZENSATIX.Form14 = Monitor().graph
+        Assert.That(WaitFor(Function() DataLines().Length = 2, 5), [Is].True)
+        Assert.That(graph.PictureBox1.BackColor.ToArgb(), [Is].Not.EqualTo(Color.Red.ToArgb()))
+        Answering(Sub() WaitFor(Function() graph.PictureBox1.BackColor.ToArgb() = Color.Red.ToArgb(), 15))
+        Assert.That(graph.PictureBox1.BackColor.ToArgb(), [Is].EqualTo(Color.Red.ToArgb()))
+        Assert.That(updatetime, [Is].GreaterThan(0.05))
+    End Sub
+
+    <Test>
+    Public Sub StopEndsTheRecordingAndResumeContinuesTheSameFiles()
+        NewClient()
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Send(device, "72", "73")
+        WaitFor(Function() DataLines().Length = 2, 10)
+        StartMain().mnuStop.PerformClick()
+        Application.DoEvents()
+        Assert.That(Monitor(), [Is].Null)
+        Assert.That(COMport.IsOpen, [Is].False)
+        Assert.That(Archive().Last(), [Is].EqualTo("Stop recording"))
+        Assert.That(File.ReadAllText(Path.Combine(ZENSATIX.Module1.launchdir, "folders.exe")), [Is].Empty)
+        StartMonitor("Resume")
+        Send(device, "74")
+        Assert.That(WaitFor(Function() DataLines().Length = 3, 10), [Is].True)
+        Assert.That(File.ReadAllLines(Path.Combine(folder, "download")).Select(Function(l) l.Substring(20)), [Is].EqualTo({"072", "073", "074"}))
+        Assert.That(Archive().Where(Function(l) Not l Like "##:*"), [Is].EqualTo({"Start recording", "Stop recording", "Start recording"}))
+    End Sub
+
+    <Test>
+    Public Sub ResumeWithNoDataSaysANewChartMustBeCreated()
+        NewClient()
+        Dim texts As List(Of String) = StartMonitor("Resume")
+        Assert.That(String.Join("|", texts), Does.Contain("No data file exists at this time. A new chart must be created."))
+        Assert.That(Monitor(), [Is].Null)
+        Assert.That(startcode, [Is].EqualTo(""))
+    End Sub
+
+    <Test>
+    Public Sub StartMonitorAsksForTheNoSignalTimeWhenItIsMissing()
+        NewClient()
+        File.Delete("nosignal.exe")
+        Dim texts As List(Of String) = Answering(Sub() StartMain().mnuStartMonitor.PerformClick())
+        Assert.That(String.Join("|", texts), Does.Contain("set the 'Time before no-signal alarm'"))
+    End Sub
+
+    <Test>
+    Public Sub ListenToDataIsSavedAndComesBack()
+        NewClient()
+        StartMain().mnuStartMonitor.PerformClick()
+        Dim start As ZENSATIX.Form50 = ZENSATIX.My.MyProject.Forms.Form50
+        start.CheckBox1.Checked = True
+        Answering(Sub() start.Button1.PerformClick())
+        Assert.That(File.ReadAllText(Path.Combine(folder, "chartype.exe")).Trim(), [Is].EqualTo("Real-time,20%,True"))
+        StartMain().mnuStop.PerformClick()
+        listen = "no"
+        StartMain().mnuStartMonitor.PerformClick()
+        Assert.That(ZENSATIX.My.MyProject.Forms.Form50.CheckBox1.Checked, [Is].True)
+        Assert.That(listen, [Is].EqualTo("yes"))
+    End Sub
+
+    <Test>
+    Public Sub ProfessionalChartsAndTheMultipleStartListNeedTheProfessionalEdition()
+        NewClient()
+        StartMain().mnuStartMonitor.PerformClick()
+        Dim start As ZENSATIX.Form50 = ZENSATIX.My.MyProject.Forms.Form50
+        Assert.That(start.ComboBox1.Items.Count, [Is].EqualTo(2))
+        Assert.That(start.GroupBox3.Visible, [Is].False)
+        start.Close()
+        edition = "PROFESSIONAL EDITION"
+        StartMain().mnuStartMonitor.PerformClick()
+        start = ZENSATIX.My.MyProject.Forms.Form50
+        Assert.That(start.ComboBox1.Items.Count, [Is].EqualTo(7))
+        Assert.That(start.GroupBox3.Visible, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub ResetClearsTheRunningNamesAndClosesOrHidesTheWindows()
+        NewClient()
+        File.WriteAllText("folders.exe", "AHBGCFDE,Left over" & vbCrLf)
+        StartMain().mnuStartMonitor.PerformClick()
+        form120.Show()
+        form02.Show()
+        StartMain().mnuResetAll.PerformClick()
+        Application.DoEvents()
+        Assert.That(Application.OpenForms.OfType(Of ZENSATIX.Form50)().Any(), [Is].False)
+        Assert.That(form120.Visible Or form120.IsDisposed Or form02.Visible Or form02.IsDisposed, [Is].False)
+        Assert.That(StartMain().Visible, [Is].True)
+        Assert.That(File.ReadAllText("folders.exe"), [Is].Empty)
+    End Sub
+End Class
