@@ -167,15 +167,22 @@ Public Class MonitorTests
         Dim texts As List(Of String) = Answering(
             Sub()
                 Send(device, "72", "200", "200", "200", "200")
+                ' The device goes on sending while the alarm routine dials and waits; its last
+                ' reading, within the limits, ends the alarm.
+                Threading.Tasks.Task.Run(Sub()
+                                             For I As Integer = 1 To 10
+                                                 Threading.Thread.Sleep(1000)
+                                                 Send(device, If(I < 10, "200", "72"))
+                                             Next
+                                         End Sub)
                 WaitFor(Function() Directory.Exists(mails) AndAlso Directory.GetFiles(mails).Any(Function(m) File.ReadAllText(m).Contains(carer)), 120)
-                Send(device, "72")
-                WaitFor(Function() somecolor = "", 5)
             End Sub)
         Assert.That(File.ReadAllText(log), Does.Contain("ATDT5551234,,,,,,,,,,,,,,," & vbCr))
         Assert.That(Directory.GetFiles(mails).Any(Function(m) File.ReadAllText(m).Contains(carer)), [Is].True, String.Join("|", texts))
         Assert.That(File.ReadAllText(Path.Combine(folder, "alarm.arc")), Does.Contain(Name & ".  By: Carer Name HIGH/LOW DATA alarm initiated"))
         Assert.That(Archive(), Has.Member("Alarm initiated"))
-        Assert.That(phonealarm, [Is].EqualTo(""))
+        Assert.That(File.ReadAllLines(Path.Combine(folder, "download")).Select(Function(l) l.Substring(0, 8)).Distinct().Count(), [Is].GreaterThanOrEqualTo(8))
+        Assert.That(phonealarm & somecolor, [Is].EqualTo(""))
     End Sub
 
     <Test>

@@ -22,6 +22,7 @@ Partial Class Form5
         Me.components = New System.ComponentModel.Container()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
         Me.SuspendLayout()
         '
         'Label1
@@ -37,6 +38,10 @@ Partial Class Form5
         '
         Me.Timer1.Interval = 1000
         '
+        'Timer2
+        '
+        Me.Timer2.Interval = 1000
+        '
         'Form5
         '
         Me.ClientSize = New System.Drawing.Size(420, 72)
@@ -49,4 +54,5 @@ Partial Class Form5
     End Sub
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
 End Class
