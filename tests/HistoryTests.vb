@@ -69,14 +69,19 @@ Public Class HistoryTests
 
     ' The window of the given type that was opened last.
     Private Shared Function Opened(Of T As Form)() As T
-        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault(Function(window) window.Visible)
     End Function
 
     <TearDown>
     Public Sub CloseWindows()
         FileClose()
         For Each window As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If TypeOf window IsNot Form1 Then window.Dispose()
+            ' The program's chart and output windows live as long as it does: they are only hidden.
+            If TypeOf window Is Form12 Or TypeOf window Is Form2 Then
+                window.Hide()
+            ElseIf TypeOf window IsNot Form1 Then
+                window.Dispose()
+            End If
         Next
     End Sub
 

@@ -218,11 +218,11 @@ L0:
         ' The designer bounds are replaced by fixed values scaled by rrsx and rrsy; font sizes are
         ' scaled by rsf.
         Label3.SetBounds(2788 * rrsx, 192 * rrsy, 2988 * rrsx, 228 * rrsy)
-        Label3.Font = New Font(MyFonts.Families(2), (7 * rsf), FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline)
+        Label3.Font = New Font(MyFonts.Families(2).Name, (7 * rsf), FontStyle.Bold Or FontStyle.Italic Or FontStyle.Underline)
 
         If ProductFont = "Brush Script MT" Then
             Label4.SetBounds(96 * rrsx, 100 * rrsy, 2508 * rrsx, 600 * rrsy)
-            Label4.Font = New Font(MyFonts.Families(0), 25 * rsf, FontStyle.Italic)
+            Label4.Font = New Font(MyFonts.Families(0).Name, 25 * rsf, FontStyle.Italic)
         End If
         If ProductFont <> "Brush Script MT" Then
             Label4.SetBounds(96 * rrsx, 100 * rrsy, 2508 * rrsx, 600 * rrsy)
