@@ -47,6 +47,8 @@ Public Class MonitorTests
         File.WriteAllText("rundes", "ZENSATIX.  Monitoring: " & Name & ".  By: Carer Name" & vbCrLf)
         File.WriteAllLines("Client.his", {Shift(Name, 7), Shift(Name & "|1|Street|Carer Name|1 Wireless heart monitor|04|40|Male|Yes|No|Age: 40", 7)})
         File.WriteAllText("nosignal.exe", nosignal & vbCrLf)
+        ' The monitor type, as Customize's Save sets it for a "1 Wireless heart monitor".
+        monitortype = " 1"
         Dim logon(8) As String
         For I As Integer = 0 To 8
             logon(I) = Space(70)
@@ -111,6 +113,16 @@ Public Class MonitorTests
         Return File.ReadAllLines(Path.Combine(folder, "download.arc")).Select(Function(l) Shift(l, -7)).Where(Function(l) l <> "").ToArray()
     End Function
 
+    Private Shared Function Blue(ByVal picture As Bitmap) As Integer
+        Dim n As Integer = 0
+        For x As Integer = 0 To picture.Width - 1 Step 2
+            For y As Integer = 0 To picture.Height - 1 Step 2
+                If picture.GetPixel(x, y).ToArgb() = Color.Blue.ToArgb() Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
     Private Function DataLines() As String()
         Return Archive().Where(Function(l) l Like "##:##:## ##-##-#### *").ToArray()
     End Function
@@ -132,22 +144,28 @@ Public Class MonitorTests
         ' The reading is split into the variable's file that the chart draws.
         Assert.That(WaitFor(Function() File.ReadAllText(Path.Combine(folder, "HR_(BPM).dat")).Contains("01,01,0002,74"), 5), [Is].True)
         Assert.That(File.ReadAllLines(Path.Combine(folder, "HR_(BPM).dat"))(1), Does.StartWith("2,2,"))
-        Assert.That(Monitor().graph, [Is].Not.Null)
+        ' The running chart, the monitor's one window, draws both readings.
+        Assert.That(WaitFor(Function() form120.Visible And LastDataPoint = 2, 5), [Is].True)
+        Assert.That(form120.Text, Does.Contain("HISTORY: HR_(BPM)"))
+        Assert.That(Blue(form120.PictureBox1.Image), [Is].GreaterThan(100))
         Assert.That(File.ReadAllText(Path.Combine(ZENSATIX.Module1.launchdir, "folders.exe")), Does.StartWith("AHBGCFDE,"))
     End Sub
 
     <Test>
     Public Sub RecordButtonsWriteTheirEventLines()
         NewClient()
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
         StartMonitor("Create new chart")
-        form120.Show()
-        Assert.That(form120.Button5.Enabled, [Is].True)
+        ' The buttons are on the chart window that the monitor shows with its first reading.
+        Send(device, "72")
+        Assert.That(WaitFor(Function() form120.Visible, 10), [Is].True)
+        Assert.That(form120.Button5.Visible And form120.Button5.Enabled, [Is].True)
         form120.Button5.PerformClick()
         Assert.That(form120.Button5.Enabled Or Not form120.Button6.Enabled, [Is].False)
         form120.Button6.PerformClick()
         form120.Button6.PerformClick()
         form120.Button7.PerformClick()
-        Assert.That(Archive(), [Is].EqualTo({"Start recording", "Start event", "Lap number 1", "Lap number 2", "Stop event"}))
+        Assert.That(Archive().Where(Function(l) Not l Like "##:*"), [Is].EqualTo({"Start recording", "Start event", "Lap number 1", "Lap number 2", "Stop event"}))
         Dim starts As String() = File.ReadAllLines(Path.Combine(folder, "start.arc"))
         Assert.That(starts.Length, [Is].EqualTo(2))
         Assert.That(starts(0), Does.Contain("Start event " & DateString))
@@ -192,11 +210,10 @@ Public Class MonitorTests
         Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
         StartMonitor("Create new chart")
         Send(device, "72", "73")
-        Dim graph As ZENSATIX.Form14 = Monitor().graph
-        Assert.That(WaitFor(Function() DataLines().Length = 2, 5), [Is].True)
-        Assert.That(graph.PictureBox1.BackColor.ToArgb(), [Is].Not.EqualTo(Color.Red.ToArgb()))
-        Answering(Sub() WaitFor(Function() graph.PictureBox1.BackColor.ToArgb() = Color.Red.ToArgb(), 15))
-        Assert.That(graph.PictureBox1.BackColor.ToArgb(), [Is].EqualTo(Color.Red.ToArgb()))
+        Assert.That(WaitFor(Function() DataLines().Length = 2 And form120.Visible, 5), [Is].True)
+        Assert.That(form120.PictureBox1.BackColor.ToArgb(), [Is].Not.EqualTo(Color.Red.ToArgb()))
+        Answering(Sub() WaitFor(Function() form120.PictureBox1.BackColor.ToArgb() = Color.Red.ToArgb(), 15))
+        Assert.That(form120.PictureBox1.BackColor.ToArgb(), [Is].EqualTo(Color.Red.ToArgb()))
         Assert.That(updatetime, [Is].GreaterThan(0.05))
     End Sub
 

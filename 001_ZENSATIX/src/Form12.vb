@@ -16,12 +16,13 @@ Public Class Form12
     ''' record buttons only while the monitor records.
     ''' </summary>
     Public Sub TextBox7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox7.Click
+        ' A control of a window not yet shown reads as hidden, so each is set from the rule itself.
         PictureBox1.Location = New Point(0, 0)
         HScrollBar1.Visible = (monitor = 0 And chartplan = "L" And Me IsNot form120)
-        HScrollBar2.Visible = HScrollBar1.Visible
+        HScrollBar2.Visible = (monitor = 0 And chartplan = "L" And Me IsNot form120)
         Button5.Visible = (monitor <> 0)
-        Button6.Visible = Button5.Visible
-        Button7.Visible = Button5.Visible
+        Button6.Visible = (monitor <> 0)
+        Button7.Visible = (monitor <> 0)
     End Sub
 
     Private Sub Form12_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
