@@ -130,6 +130,7 @@ Public Class OutputWindowTests
         GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(first.TextBox3, {EventArgs.Empty})
         Assert.That(ZENSATIX.Module1.savetext, [Is].EqualTo("form2.textbox3"))
         main.mnuEditCopy.PerformClick()
+        Application.DoEvents()
         Assert.That(Clipboard.GetText(), Does.Contain(marker & " FIRST").And.Contain(marker & " SECOND"))
 
         Dim before As String() = PdfFiles()
