@@ -169,8 +169,33 @@ Public Class ForecastTests
         Dim said As List(Of String) = Answering(Sub() main.mnuCalculateForecast.PerformClick())
         Assert.That(said, Has.Some.Contains("Parameter file not found"))
         Assert.That(errors, [Is].EqualTo(1))
-        For Each leftOver As ZENSATIX.Form9 In Application.OpenForms.OfType(Of ZENSATIX.Form9)().ToArray()
-            leftOver.Close()
+        ' The window is closed: its Automatic Forecast would pass the activation check.
+        Assert.That(Application.OpenForms.OfType(Of ZENSATIX.Form9)().Any(Function(f) f.Visible), [Is].False)
+    End Sub
+
+    <Test>
+    Public Sub EvaluateAfterAWrongActivationCodeFindsNoForecast()
+        Dim main As ZENSATIX.Form1 = Fitted()
+        Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), Has.Some.Contains("Forecast not found"))
+        Dim codes As Integer = 0
+        Answering(Sub() main.mnuCalculateForecast.PerformClick(),
+                  Function(dialog, text)
+                      If Not text.Contains("ENTER ACTIVATION CODE") Then Return DialogResult.OK
+                      codes += 1
+                      Return If(codes = 1, Typing("111111111")(dialog, text), DialogResult.Cancel)
+                  End Function)
+        Assert.That(codes, [Is].EqualTo(2))
+        Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), Has.Some.Contains("Forecast not found"))
+    End Sub
+
+    ' The unlicensed fit deletes RESID1 and FITTED1; the plots still draw series 2.
+    <Test>
+    Public Sub ResidualAndFittedPlotsLeaveOutAMissingSeries()
+        Dim main As ZENSATIX.Form1 = Fitted()
+        Assert.That(File.Exists("RESID1") Or File.Exists("FITTED1"), [Is].False)
+        For Each plot As MenuItem In {main.mnuReportResiduals, main.mnuReportFitted}
+            Assert.That(Answering(Sub() plot.PerformClick()), [Is].Empty)
+            Assert.That(form122.Visible, [Is].True)
         Next
     End Sub
 End Class

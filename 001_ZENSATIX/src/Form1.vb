@@ -200,8 +200,9 @@ Public Class Form1
     End Sub
 
     Private Sub mnuCalculateForecast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalculateForecast.Click
-        LinkMode(0)
+        Dim was As Integer = LinkMode(0)
         forecast = ""
+        errors = 0
         Dim forecasting As New Form9
         ' Form9 closes itself while it loads when the forecast is refused; Mono then reports the
         ' closed form from Show.
@@ -209,18 +210,22 @@ Public Class Form1
             forecasting.Show()
         Catch ex As ObjectDisposedException
         End Try
+        ' A forecast refused or stopped before it began leaves LINK as it was and no window open.
+        If forecast = "" And (errors <> 0 Or forecasting.IsDisposed) Then LinkMode(was)
+        If errors <> 0 Then forecasting.Close()
     End Sub
 
-    ' LINK field 2 tells Form9 to fit the model (1) or to forecast (0).
-    Private Sub LinkMode(ByVal mode As Integer)
+    ' LINK field 2 tells Form9 to fit the model (1) or to forecast (0); the mode it held is returned.
+    Private Function LinkMode(ByVal mode As Integer) As Integer
         FileOpen(3, "LINK", OpenMode.Input)
         Dim fields() As String = Split(LineInput(3), ",")
         FileClose(3)
+        LinkMode = Val(fields(2))
         fields(2) = mode
         FileOpen(3, "LINK", OpenMode.Output)
         PrintLine(3, Join(fields, ","))
         FileClose(3)
-    End Sub
+    End Function
 
     Private Sub mnuReportTabulate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportTabulate.Click
         Dim tabulation As New Form15
