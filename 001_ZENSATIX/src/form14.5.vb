@@ -46,7 +46,7 @@ Partial Public Class Form14
         Dim grs() As Graphics = {gr0, gr1, gr2, gr3, gr4, gr5, gr6, gr7}
         Dim values(7) As List(Of Single)
         Dim heading(7), notes(7), lastlabel As String
-        Dim nh(7), k As Integer
+        Dim nh(7), k, first As Integer
         Dim v, high, low As Single
         Dim transformed As New List(Of Single)
         Dim pen As Pen
@@ -71,6 +71,9 @@ Partial Public Class Form14
             values(mf) = New List(Of Single)
             notes(mf) = ""
             If plottype = "residuals" Or plottype = "fitted" Then
+                ' A series whose file is missing is left out: an unlicensed fit deletes RESID1
+                ' and FITTED1.
+                If Dir(IIf(plottype = "residuals", "RESID", "FITTED") & mf) = "" Then Continue For
                 FileOpen(1, IIf(plottype = "residuals", "RESID", "FITTED") & mf, OpenMode.Input)
                 heading(mf) = LineInput(1)
                 Do While Not EOF(1)
@@ -111,8 +114,10 @@ Partial Public Class Form14
                 If values(mf)(k - 1) <> 0 Then fc(mf) = Math.Max(fc(mf), Math.Abs(values(mf)(k) - values(mf)(k - 1)) / Math.Abs(values(mf)(k - 1)) * 100)
             Next k
         Next mf
-        ' Dates and data points of the history, and its time span.
-        sh = values(1).Max : sl = values(1).Min
+        ' The first series drawn; dates and data points of the history, and its time span.
+        first = 1
+        Do While values(first).Count = 0 And first < tf : first += 1 : Loop
+        sh = values(first).Max : sl = values(first).Min
         TextBox16_Click(Nothing, Nothing)
         TextBox5_Click(Nothing, Nothing)
         lastlabel = lastdat & " " & lasttime
@@ -126,6 +131,7 @@ Partial Public Class Form14
         End If
         For mf = 1 To tf
             f = fi(mf)
+            If values(mf).Count = 0 Then Continue For
             If InStr(fly, "FFT") > 0 Then
                 ' Amplitude spectrum through Form7 (TextBox6), then its peaks and slope (TextBox7).
                 FFTND = values(mf).Count : fft = FFTND
@@ -182,15 +188,16 @@ Partial Public Class Form14
             End If
         Next mf
         ' Every series on one graph in bitmap0, and each series in its own bitmap.
-        high = values(1).Max : low = values(1).Min
+        high = values(first).Max : low = values(first).Min
         For mf = 1 To tf
-            high = Math.Max(high, values(mf).Max) : low = Math.Min(low, values(mf).Min)
+            If values(mf).Count > 0 Then high = Math.Max(high, values(mf).Max) : low = Math.Min(low, values(mf).Min)
         Next mf
         If InStr(fly, "HIST") > 0 Or InStr(fly, "FFT") > 0 Then low = 0
         mf = 0
-        DrawAxes(gr0, low, high, values(1).Count, lastlabel)
-        gr0.DrawString(IIf(InStr(fly, "HIST") + InStr(fly, "FFT") > 0, title, heading(1)), Me.Font, brush, frameleft, sfcy * 0.5)
+        DrawAxes(gr0, low, high, values(first).Count, lastlabel)
+        gr0.DrawString(IIf(InStr(fly, "HIST") + InStr(fly, "FFT") > 0, title, heading(first)), Me.Font, brush, frameleft, sfcy * 0.5)
         For mf = 1 To tf
+            If values(mf).Count = 0 Then Continue For
             colors = mf
             TextBox15_Click(Nothing, Nothing)
             pen = New Pen(ColorTranslator.FromOle(Val(ColorName)), 1.5)
