@@ -119,6 +119,27 @@ Public Class CustomizeTests
     End Sub
 
     <Test>
+    Public Sub ASecondSaveFromTheMenuReachesTheClientsFolder()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Answering(Sub() screen.Button3.PerformClick())
+        screen.Close()
+        screen = Customize()
+        screen.TextBox3.Text = "Nurse Jones"
+        Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(File.ReadAllText(Path.Combine(folder, "DteamPoa", "rundes")), Does.EndWith("By: Nurse Jones" & vbCrLf))
+    End Sub
+
+    <Test>
+    Public Sub MaleAfterFemaleSavesTheMaleLimits()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        screen.ComboBox4.Text = "10-12 years old"
+        screen.RadioButton2.PerformClick()
+        screen.RadioButton1.PerformClick()
+        Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(Saved("limits.lim"), Does.StartWith("HR_(BPM) 65 105" & vbCrLf))
+    End Sub
+
+    <Test>
     Public Sub PickingAnotherClientShowsItsSettings()
         edition = "PROFESSIONAL EDITION"
         Dim screen As ZENSATIX.Form17 = Customize()

@@ -59,11 +59,15 @@ Public Class Form1
     End Sub
 
     Private Sub mnuFileOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileOpen.Click
+        ChDir(launchdir)
         Dim fileOperations As New Form3
         fileOperations.Show()
     End Sub
 
     Private Sub mnuFileConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileConvert.Click
+        ' Form4 lays itself out and shows itself only where monitortype is 0.
+        If Val(monitortype) <> 0 Then Exit Sub
+        ChDir(launchdir)
         Dim conversion As New Form4
         conversion.Show()
     End Sub
@@ -105,6 +109,7 @@ Public Class Form1
     End Function
 
     Private Sub mnuReportHistory_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportHistory.Click
+        ChDir(launchdir)
         continuereport = ""
         Dim history As New Form51
         AddHandler history.FormClosed, AddressOf History_FormClosed
@@ -127,6 +132,7 @@ Public Class Form1
     End Sub
 
     Private Sub mnuCustomize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCustomize.Click
+        ChDir(launchdir)
         ' Form17_Load lays the screen out and shows it.
         Form17.Show()
     End Sub
@@ -146,6 +152,7 @@ Public Class Form1
     End Sub
 
     Private Sub ReportPlot(ByVal what As String)
+        ChDir(launchdir)
         plottype = what
         summarychart = ""
         Dim graph As New Form14
@@ -154,6 +161,7 @@ Public Class Form1
     End Sub
 
     Private Sub mnuFileSpecify_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileSpecify.Click
+        ChDir(launchdir)
         ' FILES holds the number of variables, then the name of each one's data file, one a line.
         Dim names As String = ""
         Dim name As String = ""
@@ -180,6 +188,7 @@ Public Class Form1
     End Sub
 
     Private Sub mnuCalculateModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalculateModel.Click
+        ChDir(launchdir)
         Dim statistics As New Form6
         statistics.Show()
         statistics.Close()
@@ -200,6 +209,7 @@ Public Class Form1
     End Sub
 
     Private Sub mnuCalculateForecast_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCalculateForecast.Click
+        ChDir(launchdir)
         LinkMode(0)
         forecast = ""
         Dim forecasting As New Form9
@@ -223,24 +233,28 @@ Public Class Form1
     End Sub
 
     Private Sub mnuReportTabulate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportTabulate.Click
+        ChDir(launchdir)
         Dim tabulation As New Form15
         tabulation.Show()
         tabulation.Close()
     End Sub
 
     Private Sub mnuReportEvaluate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportEvaluate.Click
+        ChDir(launchdir)
         Dim evaluation As New Form13
         evaluation.Show()
         evaluation.Close()
     End Sub
 
     Private Sub mnuReportParameters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReportParameters.Click
+        ChDir(launchdir)
         Dim parameters As New Form11
         parameters.Show()
         parameters.Close()
     End Sub
 
     Private Sub mnuStartMonitor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStartMonitor.Click
+        ChDir(launchdir)
         Form50.Show()
     End Sub
 

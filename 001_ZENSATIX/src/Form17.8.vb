@@ -183,12 +183,12 @@ Partial Public Class Form17
         TextBox1.Text = t5 & t6
     End Sub
 
-    Private Sub RadioButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.Click
+    Private Sub RadioButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.Click, RadioButton2.Click
         Dim t1 As String
         Dim lower As String = ""
         Dim upper As String = ""
-        ' Clicking this button stores "Female" before the limits are worked out.
-        customsex = "Female"
+        ' A click stores the button's sex, "Male" or "Female", before the limits are worked out.
+        customsex = sender.Text
         t1 = "Heart rate chart control limits: "
         ' The labels are matched as exact strings. If ComboBox4.Text matches no row, lower and
         ' upper stay "" and the empty strings are copied into the limits. From 10-12 years up, the
