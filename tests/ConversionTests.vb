@@ -4,8 +4,13 @@ Imports System.Reflection
 <TestFixture>
 Public Class ConversionTests
 
+    ' The screen opens where monitortype is 0; the shipped SPCALARM makes it 1.
     Private Function Conversion() As ZENSATIX.Form4
-        StartMain().mnuFileConvert.PerformClick()
+        Dim main As ZENSATIX.Form1 = StartMain()
+        Dim kept As String = ZENSATIX.Module1.monitortype
+        ZENSATIX.Module1.monitortype = "0"
+        main.mnuFileConvert.PerformClick()
+        ZENSATIX.Module1.monitortype = kept
         Return Application.OpenForms.OfType(Of ZENSATIX.Form4)().Last()
     End Function
 
@@ -56,6 +61,17 @@ Public Class ConversionTests
         Next
         Assert.That(IO.File.Exists(Path.Combine(folder, "DJIAV.DAT")), [Is].False, "volume file of a series without volume")
         Assert.That(screen.TextBox4.Text, Does.Contain("End of file conversion."))
+        screen.Button2.PerformClick()
+    End Sub
+
+    <Test>
+    Public Sub MasterAscSeriesFrom2003KeepTheirCentury()
+        Dim folder As String = WorkFolder()
+        IO.File.WriteAllText(Path.Combine(folder, "MASTER.ASC"), "D  IBM     S")
+        IO.File.WriteAllLines(Path.Combine(folder, "A1.DAT"), {"30301,1,1,1,1,0,0", "30302,2,2,2,2,0,0"})
+        Dim screen As ZENSATIX.Form4 = Conversion()
+        Convert(screen, Path.Combine(folder, "MASTER.ASC"))
+        Assert.That(Rows("IBM.DAT").Skip(2), [Is].EqualTo({"03,01,2003, 1", "03,02,2003, 2"}))
         screen.Button2.PerformClick()
     End Sub
 

@@ -229,9 +229,10 @@ L0:     If Err.Number Then Resume Next
             MsgBox("File " & dataFile & " contains missing data, or blank records")
             Exit Sub
         End If
-        ' The first record starts the century at 19. The rollover check in the second pass raises
+        ' The first record's padded year sets the century from today's date, as the DOWNLOAD route
+        ' does: above this year's two digits it is 19. The rollover check in the second pass raises
         ' it.
-        If recordCount = 1 And yearPart Then century = 19
+        If recordCount = 1 And Val(Mid(Format(dateValue, "000000"), 1, 2)) > Val(Mid(DateString, 9, 2)) Then century = 19
         GoTo 163
 164:    FileClose(22)
         ' An empty file creates no output and moves on to the next entry.
@@ -690,7 +691,7 @@ L0:     If Err.Number Then Resume Next
 2820:           If symbol = factorName(idx) Then convFactor = factorValue(idx) : GoTo 2860
 2830:
             Next idx
-2841:       reply = InputBox("No conversion factor found. Enter CONVERSION FACTOR or press ENTER to skip")
+2841:       reply = InputBox("Enter CONVERSION FACTOR or ENTER to skip", "No conversion factor found")
             ' A blank or non-numeric reply gives factor 0.
             convFactor = Val(reply)
             If reply = vbCr Then GoTo 3800
