@@ -60,6 +60,15 @@ Public Class Form1
 
     Private Sub mnuFileOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileOpen.Click
         Dim fileOperations As New Form3
+        ' The data file that Form6 has just found in error is listed for update; otherwise the user picks one.
+        fileOperations.dataFile = badfile
+        badfile = ""
+        If fileOperations.dataFile = "" Then
+            Dim pick As New OpenFileDialog
+            pick.InitialDirectory = launchdir
+            If pick.ShowDialog() <> DialogResult.OK Then Exit Sub
+            fileOperations.dataFile = pick.FileName
+        End If
         fileOperations.Show()
     End Sub
 
