@@ -62,8 +62,7 @@ Public Class Form1
         Dim fileOperations As New Form3
         ' The data file that Form6 has just found in error is listed for update; otherwise the user picks one.
         fileOperations.dataFile = badfile
-        badfile = ""
-        If fileOperations.dataFile = "" Then
+        If badfile = "" Then
             Dim pick As New OpenFileDialog
             pick.InitialDirectory = launchdir
             If pick.ShowDialog() <> DialogResult.OK Then Exit Sub
