@@ -152,6 +152,58 @@ Public Class MonitorTests
     End Sub
 
     <Test>
+    Public Sub AnAlarmCallsAndMailsEachContactOnceWithItsTextAndDataAndPrintsOneWholePage()
+        Dim carer As String = "c" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@localhost"
+        NewClient(line9:=Space(16) & "555 1234".PadRight(17) & " " & carer.PadRight(30) & " 05681")
+        ' "p" turns the print alarm on; the data go out once a program run.
+        File.WriteAllText("spcalarm", "1,60,1,,,1,3th0s0c0p" & vbCrLf)
+        sentonce = "no"
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        Dim log As String = Path.Combine(folder, "modem.log")
+        Stand("alarm-modem.sh", Path.Combine(folder, "COM5"), log)
+        Dim before As String() = PdfFiles()
+        StartMonitor("Create new chart")
+        Dim mails As Func(Of String()) = Function() Directory.GetFiles("/tmp/zensatix-mail/new").Where(Function(m) File.ReadAllText(m).Contains(carer)).ToArray()
+        Send(device, "72")
+        WaitFor(Function() LastDataPoint = 1, 10)
+        Answering(Sub()
+                      Send(device, "200", "200", "200", "200")
+                      ' The readings stay outside the limits until the mail has gone out.
+                      Threading.Tasks.Task.Run(Sub()
+                                                   Do Until mails().Length > 0
+                                                       Threading.Thread.Sleep(1000)
+                                                       Send(device, "200")
+                                                   Loop
+                                               End Sub)
+                      WaitFor(Function() mails().Length > 0, 120)
+                  End Sub)
+        Assert.That(File.ReadAllText(log).Split({"ATDT"}, StringSplitOptions.None).Length, [Is].EqualTo(2))
+        Assert.That(mails().Length, [Is].EqualTo(1))
+        Dim attached As String = Text.RegularExpressions.Regex.Match(File.ReadAllText(mails()(0)), "filename=message.txt\s+([^-]+)").Groups(1).Value
+        attached = Text.Encoding.ASCII.GetString(Convert.FromBase64String(attached))
+        Assert.That(attached, Does.Contain("Ward 7").And.Contain("The data are outside specified limits.").And.Contain(Shift(DataLines()(0), 7)))
+        ' One page, whose picture (width / x-ppi, height / y-ppi inches) fits on the A4 page.
+        Dim pages As String() = PdfFiles().Except(before).ToArray()
+        Assert.That(pages.Length, [Is].EqualTo(1))
+        Dim list As New ProcessStartInfo("pdfimages", "-list """ & pages(0) & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Dim image As String() = Process.Start(list).StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)(2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.That(Val(image(3)) / Val(image(12)) < 8.27 And Val(image(4)) / Val(image(13)) < 11.69, [Is].True, String.Join(" ", image))
+    End Sub
+
+    <Test>
+    Public Sub TheChartIsRedWhileTheReadingsBreachTheLimits()
+        NewClient()
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Dim red As Func(Of Boolean) = Function() form120.PictureBox1.BackColor.ToArgb() = Color.Red.ToArgb()
+        ' The first 200 is noise; three breaches in a row make the chart red.
+        Send(device, "72", "200", "200", "200", "200")
+        Assert.That(WaitFor(red, 10), [Is].True)
+        Send(device, "72")
+        Assert.That(WaitFor(Function() Not red(), 10), [Is].True)
+    End Sub
+
+    <Test>
     Public Sub RecordButtonsWriteTheirEventLines()
         NewClient()
         Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
@@ -215,6 +267,9 @@ Public Class MonitorTests
         Answering(Sub() WaitFor(Function() form120.PictureBox1.BackColor.ToArgb() = Color.Red.ToArgb(), 15))
         Assert.That(form120.PictureBox1.BackColor.ToArgb(), [Is].EqualTo(Color.Red.ToArgb()))
         Assert.That(updatetime, [Is].GreaterThan(0.05))
+        ' A reading again: the chart takes its colours again.
+        Send(device, "74")
+        Assert.That(WaitFor(Function() form120.PictureBox1.BackColor.ToArgb() <> Color.Red.ToArgb(), 5), [Is].True)
     End Sub
 
     <Test>

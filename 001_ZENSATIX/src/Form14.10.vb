@@ -25,9 +25,12 @@ Partial Public Class Form14
 	Private Sub Timer1_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer1.Tick
 		On Error Resume Next
 		Me.Enabled = False
-		' While the monitor records, the chart is drawn again from the files it appends to.
+		' While the monitor records, the chart is drawn again from the files it appends to. The
+		' redraw runs in the alarm routine's waits: it leaves that routine's contact counter I as it
+		' was, and an alarm's chart is printed by one redraw only.
 		Timer1.Enabled = False
-		If monitor <> 0 Then DrawCharts() : Timer1.Enabled = True
+		Dim counter As Integer = I
+		If monitor <> 0 Then DrawCharts() : I = counter : printalarm = "" : Timer1.Enabled = True
 	End Sub
 	
 	Private Sub TextBox18_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextBox18.Click

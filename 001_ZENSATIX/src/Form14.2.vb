@@ -242,12 +242,14 @@ Partial Public Class Form14
     Private Sub CaptureScreen()
 
         Dim myGraphics As Graphics = Me.CreateGraphics()
-        ' The chart window to print has just been maximized, so the screen is what is captured.
-        Dim s As Size = Screen.PrimaryScreen.Bounds.Size
+        ' The chart window to print has just been laid out for it (maximized, its picture moved to
+        ' 70, 70): the part of its client area on the screen is what is captured.
+        Dim window As Form12 = Application.OpenForms.OfType(Of Form12)().First(Function(chart) chart.PictureBox1.Location = New Point(70, 70))
+        Dim s As Rectangle = Rectangle.Intersect(window.RectangleToScreen(window.ClientRectangle), Screen.PrimaryScreen.Bounds)
         memoryImage = New Bitmap(s.Width, s.Height, myGraphics)
         Dim memoryGraphics As Graphics = Graphics.FromImage(memoryImage)
 
-        memoryGraphics.CopyFromScreen(0, 0, 0, 0, s)
+        memoryGraphics.CopyFromScreen(s.Location, Point.Empty, s.Size)
 
         memoryGraphics.Dispose()
         myGraphics.Dispose()

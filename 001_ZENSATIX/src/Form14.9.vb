@@ -315,8 +315,9 @@ Partial Public Class Form14
         On Error Resume Next
         ' Alarms only after more than two cycles and once updatetime passes the no-signal
         ' limit. For example, customnosignal "10", checklapse 2, online 8 (cube root 2) and
-        ' SmartPhoneDelay 0 give 10 - 1 + 4 + 0 = 13, so updatetime must exceed 13.
-        If monitor And cycles > 2 And updatetime > Val(customnosignal) - 1 + checklapse * online ^ (1 / 3) + SmartPhoneDelay Then
+        ' SmartPhoneDelay 0 give 10 - 1 + 4 + 0 = 13, so updatetime must exceed 13. The chart is
+        ' red also while the monitor's readings breach the limits (somecolor "red").
+        If (monitor And cycles > 2 And updatetime > Val(customnosignal) - 1 + checklapse * online ^ (1 / 3) + SmartPhoneDelay) Or somecolor = "red" Then
             ' OLE colours are stored as blue-green-red, so &HFF gives pure red.
             PictureBox1.BackColor = ColorTranslator.FromOle(&HFF)
             ' With the high bit set, FromOle returns a system colour rather than a fixed RGB
@@ -374,6 +375,10 @@ Partial Public Class Form14
                     End If
                 Next
             End If
+        Else
+            ' Readings back within the limits: the chart takes its colours again.
+            PictureBox1.BackColor = Picturebox1Backcolor
+            PictureBox1.ForeColor = Picturebox1Forecolor
         End If
     End Sub
     Private Sub Form14_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Click
@@ -419,7 +424,7 @@ Err_TextBox15_Click:
         ' Calculate the number of lines per page.
         linesPerPage = e.MarginBounds.Height / printFont.GetHeight(e.Graphics)
         ' savetext containing "textbox" selects text printing. Any other value prints
-        ' memoryImage at the page origin, ignoring margins.
+        ' memoryImage within the margins, scaled so that the page holds it whole.
         If InStr(savetext, "textbox") <> 0 Then
             ' Print each line of the file.
             Do While count < linesPerPage
@@ -440,7 +445,8 @@ Err_TextBox15_Click:
                 e.HasMorePages = True
             End If
         Else
-            e.Graphics.DrawImage(memoryImage, 0, 0)
+            Dim scale As Single = Math.Min(e.MarginBounds.Width / memoryImage.Width, e.MarginBounds.Height / memoryImage.Height)
+            e.Graphics.DrawImage(memoryImage, leftMargin, topMargin, memoryImage.Width * scale, memoryImage.Height * scale)
         End If
         Exit Sub
 Err_Renamed:
