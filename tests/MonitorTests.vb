@@ -2,7 +2,7 @@ Imports System.Diagnostics
 Imports System.Runtime.InteropServices
 Imports ZENSATIX.Module1
 
-' Start Monitor (Form50), the monitor (Form5), its alarms and the record buttons of the chart, run
+' Start Monitor (Form50), the monitor (PulseMonitor), its alarms and the record buttons of the chart, run
 ' from the main menu with the device and modem stand-ins of stubs/ on pseudo-terminals.
 <TestFixture>
 Public Class MonitorTests
@@ -28,7 +28,7 @@ Public Class MonitorTests
     <TearDown>
     Public Sub StopAll()
         For Each window As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            If TypeOf window Is ZENSATIX.Form5 Or TypeOf window Is ZENSATIX.Form50 Then window.Close()
+            If TypeOf window Is ZENSATIX.PulseMonitor Or TypeOf window Is ZENSATIX.Form50 Then window.Close()
         Next
         For Each stand As Process In stands
             Process.Start("kill", "-TERM " & stand.Id).WaitForExit()
@@ -105,8 +105,8 @@ Public Class MonitorTests
         Return Answering(Sub() start.Button1.PerformClick())
     End Function
 
-    Private Function Monitor() As ZENSATIX.Form5
-        Return Application.OpenForms.OfType(Of ZENSATIX.Form5)().FirstOrDefault()
+    Private Function Monitor() As ZENSATIX.PulseMonitor
+        Return Application.OpenForms.OfType(Of ZENSATIX.PulseMonitor)().FirstOrDefault()
     End Function
 
     Private Function Archive() As String()
@@ -297,5 +297,65 @@ Public Class MonitorTests
         Assert.That(form120.Visible Or form120.IsDisposed Or form02.Visible Or form02.IsDisposed, [Is].False)
         Assert.That(StartMain().Visible, [Is].True)
         Assert.That(File.ReadAllText("folders.exe"), [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub StartMonitorAgainLeavesTheMonitorRecordingAndRefusesASecondStart()
+        NewClient()
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Dim first As ZENSATIX.PulseMonitor = Monitor()
+        StartMain().mnuStartMonitor.PerformClick()
+        ZENSATIX.My.MyProject.Forms.Form50.Button2.PerformClick()
+        ' Continue for the same client while the device sends: the download.arc that grows is refused.
+        Threading.Tasks.Task.Run(Sub() Send(device, Enumerable.Repeat("72", 30).ToArray()))
+        Dim texts As List(Of String) = StartMonitor("Create new chart")
+        Assert.That(texts.Last(), Does.Contain("is already being monitored").And.Contain("To make a"))
+        Assert.That(Monitor(), [Is].SameAs(first))
+        Send(device, "74")
+        Assert.That(WaitFor(Function() DataLines().Last().EndsWith(" 074") And LastDataPoint = DataLines().Length, 10), [Is].True)
+        Assert.That(Archive().Where(Function(l) Not l Like "##:*"), [Is].EqualTo({"Start recording"}))
+    End Sub
+
+    <Test>
+    Public Sub TheAlarmComesAfterTheNumberOfBreachesSetOnCustomize()
+        Dim L As String = WorkFolder()
+        For Each name As String In {"Client.dem", "LOGON", "SPCALARM", "limits.lim", "history.exe", "f.exe", "T.EXE", "LINK"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), Path.Combine(L, name))
+        Next
+        Answering(Sub() StartMain().mnuCustomize.PerformClick())
+        Dim screen As ZENSATIX.Form17 = ZENSATIX.My.MyProject.Forms.Form17
+        screen.ComboBox5.Text = "Number of breaches"
+        screen.ComboBox7.Text = "7"
+        screen.CheckBox2.Checked = False
+        Answering(Sub() screen.Button3.PerformClick())
+        screen.Button5.PerformClick()
+        folder = Path.Combine(L, "DteamPoa")
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM1"))
+        StartMonitor("Create new chart")
+        Send(device, "72", "130", "131", "132", "133", "134", "135")
+        WaitFor(Function() DataLines().Length = 7 And somecolor = "red", 10)
+        WaitFor(Function() phonealarm <> "", 3)
+        Assert.That(phonealarm, [Is].EqualTo(""))
+        Send(device, "136")
+        Assert.That(WaitFor(Function() phonealarm = "yes", 5), [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub ATwoVariableMonitorDrawsEachChartWithItsRecordButtons()
+        NewClient()
+        monitortype = " 2"
+        File.WriteAllLines("files", {"2", "SpO2%.dat", "HR_(BPM).dat"})
+        form121.PictureBox1.Image = Nothing : form122.PictureBox1.Image = Nothing : form122.Button5.Enabled = False
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Send(device, "97 72")
+        Assert.That(WaitFor(Function() form121.Visible And form122.Visible And LastDataPoint = 1, 10), [Is].True)
+        Assert.That(form121.PictureBox1.Image IsNot Nothing And form122.PictureBox1.Image IsNot Nothing, [Is].True)
+        Assert.That(form122.Text, Does.Contain("HR_(BPM)"))
+        form122.Button5.PerformClick()
+        form122.Button7.PerformClick()
+        form121.Hide() : form122.Hide()
+        Assert.That(Archive().Where(Function(l) Not l Like "##:*"), [Is].EqualTo({"Start recording", "Start event", "Stop event"}))
     End Sub
 End Class

@@ -246,7 +246,7 @@ Public Class Form1
 
     Private Sub mnuStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStop.Click
         ' Closing the monitor writes "Stop recording" and ends the recording.
-        Form5.Close()
+        PulseMonitor.Close()
         Me.Text = zensatix
     End Sub
 

@@ -516,7 +516,7 @@ ENDEXE:
         If customautomaticprint = "Yes" Then
             alarm = alarm & "p"
         End If
-        If customalarm = "Duration of breaches" Then alarm = alarm & "h" & customtimebefore & "s" & customtimebefore & "c" & customtimebefore
+        alarm = alarm & "h" & customtimebefore & "s" & customtimebefore & "c" & customtimebefore
 
         FileOpen(1, launchdir & "\SPCALARM", OpenMode.Output)
         PrintLine(1, alarm)

@@ -1046,7 +1046,8 @@ L10:
         form120.Button5.Enabled = True
         form120.Button6.Enabled = False
         form120.Button7.Enabled = False
-        form5.Show()
+        PulseMonitor.Close()
+        PulseMonitor.Show()
         ' In batch mode the form stays open.
         If MyPulseBatch = "" Then
             Me.Close()
@@ -1264,9 +1265,6 @@ L12:
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         form1.dates.Text = DateString : form1.times.Text = TimeString
         startcode = "cancel"
-        monitor = 0
-        monitoring = 0
-        startmonitor = 0
         form5.Close()
         Me.Close()
     End Sub
