@@ -408,6 +408,8 @@ Public Class MonitorTests
         Assert.That(WaitFor(Function() form121.Visible And form122.Visible And LastDataPoint = 1, 10), [Is].True)
         Assert.That(form121.PictureBox1.Image IsNot Nothing And form122.PictureBox1.Image IsNot Nothing, [Is].True)
         Assert.That(form122.Text, Does.Contain("HR_(BPM)"))
+        ' Mono draws a button's caption only where its whole line fits, 4 pixels in from each edge.
+        Assert.That(TextRenderer.MeasureText(form122.Button5.Text, form122.Button5.Font).Height, [Is].AtMost(form122.Button5.Height - 8))
         form122.Button5.PerformClick()
         form122.Button7.PerformClick()
         form121.Hide() : form122.Hide()

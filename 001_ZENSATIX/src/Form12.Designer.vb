@@ -113,7 +113,7 @@ Partial Class Form12
         '
         'Form12
         '
-        Me.AutoScaleBaseSize = New System.Drawing.Size(6, 15)
+        Me.AutoScaleBaseSize = New System.Drawing.Size(6, 13)
         Me.AutoScroll = True
         Me.ClientSize = New System.Drawing.Size(568, 376)
         Me.Controls.Add(Me.HScrollBar1)
