@@ -184,7 +184,7 @@ Public Class Form1
             Next i
             FileClose(4)
         End If
-        names = InputBox("Enter the data files of the variables in order, separated by commas.", "Specify Variables", names)
+        names = InputBox("Data files in order, separated by commas", "Specify Variables", names)
         If names = "" Then Exit Sub
         Dim list() As String = Split(names, ",")
         FileOpen(4, "FILES", OpenMode.Output)
