@@ -134,12 +134,30 @@ Public Class HistoryTests
     End Sub
 
     <Test>
+    Public Sub AStartBeforeTheFirstRecordStartsTheRangeOnIt()
+        Session()
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 5
+        ' Start at Mar-01-2023, a year before the first record.
+        Click(history.Label7)
+        history.VScrollBar5.Value = 9999 - 2023
+        Click(history.Label14)
+        history.Button8.PerformClick()
+        Assert.That({Module1.StartRecord, history.VScrollBar2.Value}, [Is].EqualTo({1, 1}))
+    End Sub
+
+    <Test>
     Public Sub PlotChartWritesTheChartFilesAndTheMainWindowShowsTheChart()
         Session()
         Dim history As Form51 = OpenHistory()
         history.VScrollBar2.Value = 2
         history.VScrollBar4.Value = 31
-        history.Button1.PerformClick()
+        ' A 5 Minutely chart first (too few records for one) leaves no list behind for the next
+        ' chart to read.
+        history.ComboBox1.SelectedIndex = 2
+        Answering(Sub() history.Button1.PerformClick())
+        history.ComboBox1.SelectedIndex = 0
+        Assert.That(Answering(Sub() history.Button1.PerformClick()), [Is].Empty)
         Assert.That(Module1.continuereport, [Is].EqualTo("P"))
         ' Beats 1 to 30; the noise filter compares each beat with the one before, so the first
         ' one is left out.
@@ -173,10 +191,14 @@ Public Class HistoryTests
         Answering(Sub() history.Button2.PerformClick())
         Assert.That(chartplan, [Is].EqualTo("L"))
         Assert.That(form121.HScrollBar1.Visible, [Is].True, "scroll bar")
-        ' Moving the start to the right plots the chart again from a later record; no history
-        ' window stays open.
-        Answering(Sub() GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form121.HScrollBar1, {New ScrollEventArgs(ScrollEventType.SmallIncrement, 0, 5)}))
-        Assert.That(starttime, [Is].GreaterThan("10:05:02am"))
+        ' Each click on the start's right arrow (a step with no OldValue, as the bar gives it)
+        ' plots the chart again one record later; no history window stays open.
+        Dim bar As HScrollBar = form121.HScrollBar1
+        For Each start As Integer In {3, 4}
+            Answering(Sub() GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(bar, {New ScrollEventArgs(ScrollEventType.SmallIncrement, bar.Value + 1)}))
+            Assert.That({Module1.StartRecord, Module1.EndRecord}, [Is].EqualTo({start, 31}))
+            Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith(31 - start & ","))
+        Next
         Assert.That(Opened(Of Form51)(), [Is].Null, "history")
         Assert.That(form121.Visible, [Is].True, "chart")
     End Sub
@@ -208,6 +230,8 @@ Public Class HistoryTests
         Assert.That(Answering(Sub() history.Button10.PerformClick()), Has.Some.Contains("There are no start dates and times for " & Person))
         Assert.That(File.ReadAllText(Path.Combine(F, "scrolbar.his")), [Is].EqualTo("5,5,42,42,42" & vbCrLf))
         Assert.That(Module1.continuereport, [Is].EqualTo(""))
+        ' The lap times take the place of a list written before.
+        history.Button5.PerformClick()
         history.Button11.PerformClick()
         Assert.That(File.ReadAllText(Path.Combine(F, "download.his")), Does.StartWith("Lap number 1"))
         history.Button7.PerformClick()

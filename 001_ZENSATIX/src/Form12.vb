@@ -49,6 +49,8 @@ Public Class Form12
         Button1.Enabled = True
     End Sub
 
+    Shared plotting As Boolean
+
     ''' <summary>
     ''' The scroll bars under the chart move its start (HScrollBar1) or its end (HScrollBar2): the
     ''' saved positions in scrolbar.his move by the scroll (ChartScroll), Review data HISTORY plots
@@ -59,8 +61,13 @@ Public Class Form12
         Dim his As String = launchdir & "\" & Customfolder & "\scrolbar.his"
         Dim p() As String
         On Error GoTo done
-        If e.Type = ScrollEventType.EndScroll Or e.NewValue = e.OldValue Then Exit Sub
-        ChartScroll = e.NewValue - e.OldValue
+        ' One plot at a time: the steps that the bar repeats while the chart is plotted again are
+        ' more than the user gave.
+        If plotting Then Exit Sub
+        ' The step is counted from the bar's value, which it keeps until the event is done; Mono
+        ' gives no OldValue (-1).
+        If e.Type = ScrollEventType.EndScroll Or e.NewValue = sender.Value Then Exit Sub
+        ChartScroll = e.NewValue - sender.Value
         FileOpen(1, his, OpenMode.Input)
         p = Split(LineInput(1), ",")
         FileClose(1)
@@ -72,10 +79,12 @@ Public Class Form12
         FileOpen(1, his, OpenMode.Output)
         PrintLine(1, Join(p, ","))
         FileClose(1)
+        plotting = True
         Form1.mnuReportHistory.PerformClick()
         Dim graph As New Form14
         graph.Show()
 done:
         ChartScroll = 0
+        plotting = False
     End Sub
 End Class

@@ -343,7 +343,7 @@ Last:
         ChDir(launchdir & "\" & Customfolder)
         ' Any failure in this handler, including a missing lap.arc or a failed write of
         ' scrolbar.his, lands on the same lap-times message.
-        FileCopy(launchdir & "\" & Customfolder & "\lap.arc", launchdir & "\" & Customfolder & "\Download.his")
+        FileCopy(launchdir & "\" & Customfolder & "\lap.arc", launchdir & "\" & Customfolder & "\download.his")
         continuereport = "A"
         FileClose()
         Exit Sub

@@ -17,7 +17,7 @@ Partial Public Class Form51
         PrintLine(1, VScrollBar2.Value & "," & VScrollBar2.Value & "," & VScrollBar4.Value & "," & VScrollBar4.Value & "," & TotalRecords)
         FileClose(1)
         ChDir(launchdir & "\" & Customfolder)
-        FileCopy(launchdir & "\" & Customfolder & "\start.arc", launchdir & "\" & Customfolder & "\Download.his")
+        FileCopy(launchdir & "\" & Customfolder & "\start.arc", launchdir & "\" & Customfolder & "\download.his")
         continuereport = "A"
         FileClose()
         Exit Sub

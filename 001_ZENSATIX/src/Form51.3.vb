@@ -99,7 +99,7 @@ Partial Public Class Form51
         summarychart = ComboBox2.Text
         customname = Summaryname
         form1.Text = zensatix & " - " & customname
-        ' The relative names DOWNLOAD.HIS, HOLD.TMP and Hold.tmp used later, and the Kill calls at
+        ' The relative names download.his and HOLD.TMP used later, and the Kill calls at
         ' the end, resolve in the current directory, so this ChDir must run before any of them.
         ChDir(launchdir & "\" & Customfolder)
         ' The files list holds a count followed by that many variable file names.
@@ -254,7 +254,7 @@ Partial Public Class Form51
             End If
         End If
         TextBox1.Text = "Please wait while summarizing & preparing data ..........."
-10306:  FileOpen(4, "DOWNLOAD.HIS", OpenMode.Input)
+10306:  FileOpen(4, "download.his", OpenMode.Input)
 10307:  FileOpen(2, "HOLD.TMP", OpenMode.Output)
         ' Counters and accumulators are reset because they may hold values from an earlier run.
         Records = 0 : nrecords = 0 : formlsthr = 0 : hourlyold = 0 : days = 0 : LongRecord = 0
@@ -543,8 +543,8 @@ Partial Public Class Form51
         ' The per-minute output is copied back as input, and a second pass merges every five
         ' minutely lines into one.
         If reportchart = "5 Minutely history" Then
-            FileCopy("HOLD.TMP", "DOWNLOAD.HIS")
-            FileOpen(4, "DOWNLOAD.HIS", OpenMode.Input)
+            FileCopy("HOLD.TMP", "download.his")
+            FileOpen(4, "download.his", OpenMode.Input)
             FileOpen(2, "HOLD.TMP", OpenMode.Output)
             Records = 0 : nrecords = 0 : formlsthr = 0 : LongRecord = 0
             For m = 1 To vsize

@@ -40,7 +40,8 @@ Partial Public Class Form51
 
         FileOpen(1, launchdir + "\" + Customfolder + "\" + "scrolbar.his", OpenMode.Output)
 
-        PrintLine(1, "1,1," + CStr(VScrollBar4.Maximum) + "," + CStr(VScrollBar4.Maximum) + "," + CStr(TotalRecords))
+        ' The next opening starts on all the records; the shown chart's scroll bars keep its range.
+        PrintLine(1, CStr(v2) + ",1," + CStr(v4) + "," + CStr(VScrollBar4.Maximum) + "," + CStr(TotalRecords))
         FileClose(1)
 
         Kill(launchdir + "\" + Customfolder + "\history.tmp")

@@ -236,7 +236,7 @@ ender:  If Erl() = 1201 And tries < 10 Then
         ChDir(launchdir & "\" & Customfolder)
         ' If alarm.arc is missing, the copy fails and ender reports that there are no alarm dates.
         ' continuereport is set only after a successful copy.
-        FileCopy(launchdir & "\" & Customfolder & "\" & "alarm.arc", launchdir & "\" & Customfolder & "\" & "Download.his")
+        FileCopy(launchdir & "\" & Customfolder & "\" & "alarm.arc", launchdir & "\" & Customfolder & "\" & "download.his")
         continuereport = "A"
 
         FileClose()

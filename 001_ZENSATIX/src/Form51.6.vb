@@ -123,8 +123,9 @@ Partial Public Class Form51
         ' mn becomes "MM-dd-yyyy hh:mm:ss", built from the chosen month, day, year and the hour,
         ' minute and second labels. It is laid out to match the rearranged record string d.
         mn = mn & "-" & Format(dd, "00") & "-" & Format(yy, "0000") & " " & Label47.Text & ":" & Label48.Text & ":" & Label49.Text
-        ' In Start mode the search runs backward from the current end record. In End mode it runs
-        ' forward from the current start record.
+        ' In Start mode the search runs backward from the current end record down to record 1 (a
+        ' date before it starts the range there). In End mode it runs forward from the current
+        ' start record.
         If InStr(GroupBox4.Text, "Start") <> 0 Then
             I = EndRecord
             stp = -1
@@ -188,7 +189,7 @@ Partial Public Class Form51
                 Exit Do
             End If
             I = I + stp
-        Loop While True
+        Loop While I > 0
         If InStr(GroupBox4.Text, "Start") <> 0 Then
             ' The start is set to the record after the one found, then kept within 1..EndRecord so
             ' the range never inverts.

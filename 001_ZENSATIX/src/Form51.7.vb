@@ -64,9 +64,11 @@ Partial Public Class Form51
         If tmpLength And TotalRecords Then
             GoTo skipdat
         End If
-        v2 = 1
-        v4 = VScrollBar4.Maximum
-        If VScrollBar4.Maximum > TotalRecords Then v4 = TotalRecords
+        If ChartScroll = 0 Then
+            v2 = 1
+            v4 = VScrollBar4.Maximum
+            If VScrollBar4.Maximum > TotalRecords Then v4 = TotalRecords
+        End If
 
 
 16:     If CurDir() = launchdir Then FileCopy("files", launchdir & "\" & Customfolder & "\files") 'copy up date file if default file
@@ -228,8 +230,8 @@ Partial Public Class Form51
 
 skipdat:
 15:
-17:     VScrollBar2.Value = 1
-        ScrollRatio = 1
+17:     ScrollRatio = 1
+        VScrollBar2.Value = 1
         If TotalRecords Then
             VScrollBar2.Minimum = 1
             ' Scroll bar limits are clamped to the record count.
@@ -249,8 +251,9 @@ skipdat:
         VScrollBar4.Value = VScrollBar4.Maximum
         If v4 = 0 Then v4 = VScrollBar4.Value
 
-        ' Saved positions are applied only when a cached history existed.
-        If tmpLength <> 0 Then
+        ' Saved positions are applied when a cached history existed, and always to the chart's
+        ' scroll.
+        If tmpLength <> 0 Or ChartScroll <> 0 Then
             VScrollBar2.Value = v2
             VScrollBar4.Value = v4
         End If
