@@ -28,7 +28,8 @@ Public Class OutputWindowTests
 
     <Test>
     Public Sub PrintThisWindowPrintsAllItsLinesPageAfterPage()
-        Dim marker As String = "PRINTONE" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        ' Upper case: the printer's font joins "ff" into one glyph that pdftotext cannot read.
+        Dim marker As String = "PRINTONE" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
         Dim window As ZENSATIX.Form2 = LookAt(WorkFolder(), "report.txt", Lines(marker, 120))
         Dim before As String() = PdfFiles()
         Answering(Sub() window.mnuPrintPrint.PerformClick())
@@ -40,7 +41,7 @@ Public Class OutputWindowTests
 
     <Test>
     Public Sub PreviewShowsThePagesAndPrintingAfterItPrintsTheSelection()
-        Dim marker As String = "PREVIEW" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim marker As String = "PREVIEW" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
         Dim window As ZENSATIX.Form2 = LookAt(WorkFolder(), "report.txt", "NOT SELECTED" & vbCrLf & marker & " SELECTED")
         window.TextBox3.Select(window.TextBox3.Text.IndexOf(marker), marker.Length + 9)
         Dim darkPixels As Integer = 0
@@ -117,7 +118,7 @@ Public Class OutputWindowTests
     <Test>
     Public Sub MainMenuPrintAndCopyTakeAllOutputWindowsAfterAClickOnTheDisplayArea()
         Dim folder As String = WorkFolder()
-        Dim marker As String = "ALLWINDOWS" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim marker As String = "ALLWINDOWS" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
         Dim first As ZENSATIX.Form2 = LookAt(folder, "first.txt", marker & " FIRST")
         Dim second As ZENSATIX.Form2 = LookAt(folder, "second.txt", marker & " SECOND")
         Dim main As ZENSATIX.Form1 = StartMain()
