@@ -103,6 +103,16 @@ Public Class HistoryTests
         Assert.That(history.TextBox1.Text, Does.Contain("Feb-14-2024 08:30:02"))
     End Sub
 
+    <Test, Timeout(20000)>
+    Public Sub AClientWithNoRecordsOpensWithTheJobsThatNeedThemLocked()
+        Session()
+        ' Start Monitor cancelled on a new client leaves an empty archive.
+        WriteStored(Path.Combine(F, "download.arc"))
+        Dim history As Form51 = OpenHistory()
+        Assert.That(history.Visible, [Is].True)
+        Assert.That(history.Button1.Enabled Or history.Button5.Enabled Or history.Button6.Enabled Or history.VScrollBar2.Enabled, [Is].False)
+    End Sub
+
     <Test>
     Public Sub ChoosesTheRangeWithTheScrollBarsAndTheCalendar()
         Session()
@@ -201,6 +211,27 @@ Public Class HistoryTests
         Next
         Assert.That(Opened(Of Form51)(), [Is].Null, "history")
         Assert.That(form121.Visible, [Is].True, "chart")
+    End Sub
+
+    <Test>
+    Public Sub TheChartsEndBarStopsAtTheLastRecord()
+        Session()
+        Module1.monitortype = Str(2)
+        File.WriteAllText(Path.Combine(L, "FILES"), "2" & vbCrLf & "HR_(BPM).dat" & vbCrLf & "SPO2_(%).dat" & vbCrLf)
+        File.WriteAllText(Path.Combine(F, "SPO2_(%).dat"), "SPO2_(%)" & vbCrLf & "0,0,1,1,1" & vbCrLf)
+        WriteStored(Path.Combine(F, "download.arc"), Archive().Select(Function(x) If(x Like "##:*", x & " 97", x)).ToArray())
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 2
+        history.Button1.PerformClick()
+        Answering(Sub() history.Button2.PerformClick())
+        ' The chart ends on the last record, 42: the end's right arrow keeps it there, so the left
+        ' arrow then moves the chart at once.
+        Dim bar As HScrollBar = form121.HScrollBar2
+        For Each [step] As Integer In {1, -1}
+            Answering(Sub() GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(bar, {New ScrollEventArgs(If([step] > 0, ScrollEventType.SmallIncrement, ScrollEventType.SmallDecrement), bar.Value + [step])}))
+        Next
+        Assert.That({Module1.StartRecord, Module1.EndRecord}, [Is].EqualTo({2, 41}))
+        Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith(41 - 2 & ","))
     End Sub
 
     <Test>

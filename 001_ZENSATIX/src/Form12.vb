@@ -74,7 +74,7 @@ Public Class Form12
         If sender Is HScrollBar1 Then
             p(0) = Math.Max(Math.Min(CInt(p(0)) + ChartScroll, CInt(p(2)) - 1), 1)
         Else
-            p(2) = Math.Max(CInt(p(2)) + ChartScroll, CInt(p(0)) + 1)
+            p(2) = Math.Max(Math.Min(CInt(p(2)) + ChartScroll, CInt(p(3))), CInt(p(0)) + 1)
         End If
         FileOpen(1, his, OpenMode.Output)
         PrintLine(1, Join(p, ","))

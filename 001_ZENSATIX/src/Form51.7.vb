@@ -281,8 +281,9 @@ DiskError:
         If Erl = 1 Then
             MsgBox("There are no historical data for " & ComboBox3.Text & ". Click on main menu Start Monitor to generate historical data.", MsgBoxStyle.Critical, zensatix)
         End If
-        ' A missing archive or a failure during record writing disables browsing.
-        If Erl = 1 Or Erl = 5 Then
+        ' A missing archive, a failure during record writing, or no data record left once the walk
+        ' back passes record 1 (record 0 cannot be read) disables browsing.
+        If Erl = 1 Or Erl = 5 Or Erl = 13 Then
             FileClose()
             Button1.Enabled = False
             Button5.Enabled = False
