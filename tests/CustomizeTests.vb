@@ -130,6 +130,17 @@ Public Class CustomizeTests
     End Sub
 
     <Test>
+    Public Sub ASecondSaveOnTheSameScreenReachesTheClientsFolder()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Answering(Sub() screen.Button3.PerformClick())
+        screen.TextBox3.Text = "Nurse Jones"
+        screen.ComboBox12.Text = "9"
+        Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(File.ReadAllText(Path.Combine(folder, "DteamPoa", "rundes")), Does.EndWith("By: Nurse Jones" & vbCrLf))
+        Assert.That(Saved("nosignal.exe"), [Is].EqualTo("9" & vbCrLf))
+    End Sub
+
+    <Test>
     Public Sub MaleAfterFemaleSavesTheMaleLimits()
         Dim screen As ZENSATIX.Form17 = Customize()
         screen.ComboBox4.Text = "10-12 years old"

@@ -114,6 +114,39 @@ Public Class ForecastTests
     End Sub
 
     <Test>
+    Public Sub FileOpenAfterAFileInErrorLetsAnotherFileBePicked()
+        Dim main As ZENSATIX.Form1 = Folder(12, 100)
+        Answering(Sub() main.mnuCalculateModel.PerformClick())
+        Assert.That(badfile, [Is].EqualTo("PRICE.DAT"))
+        Answering(Sub() main.mnuFileOpen.PerformClick(), Choosing(Path.Combine(CurDir(), "SALES.DAT")))
+        Assert.That(Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last().TextBox1.Text, Does.StartWith("SALES.DAT monthly"))
+    End Sub
+
+    <Test>
+    Public Sub FileOperationsOpensWithNothingSelected()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Answering(Sub() main.mnuFileOpen.PerformClick(), Choosing(Path.Combine(CurDir(), "SALES.DAT")))
+        Dim update As ZENSATIX.Form3 = Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last()
+        Application.DoEvents()
+        Assert.That(update.TextBox1.SelectionStart + update.TextBox1.SelectionLength, [Is].EqualTo(0))
+        update.Close()
+    End Sub
+
+    ' A series file as long as Model Parameters pads it (1442 lines, about 25 kB).
+    <Test>
+    Public Sub TypingInALongSeriesFileIsSaved()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        File.AppendAllText("SALES.DAT", String.Concat(Enumerable.Repeat("01,15,2020,0.00000" & vbLf, 1320)))
+        Answering(Sub() main.mnuFileOpen.PerformClick(), Choosing(Path.Combine(CurDir(), "SALES.DAT")))
+        Dim update As ZENSATIX.Form3 = Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last()
+        ' The key as the window gets it: WM_CHAR.
+        GetType(TextBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(update.TextBox1, {Message.Create(update.TextBox1.Handle, &H102, New IntPtr(AscW("Z"c)), IntPtr.Zero)})
+        update.Button1.PerformClick()
+        update.Close()
+        Assert.That(File.ReadAllText("SALES.DAT"), Does.StartWith("ZSALES.DAT monthly"))
+    End Sub
+
+    <Test>
     Public Sub PlotParametersShowTheFrequencyAndImpulseResponses()
         Dim main As ZENSATIX.Form1 = Fitted()
         Assert.That(File.ReadAllLines("SP.PW")(0), Does.StartWith("15,"))
@@ -208,6 +241,15 @@ Public Class ForecastTests
                   End Function)
         Assert.That(codes, [Is].EqualTo(2))
         Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), Has.Some.Contains("Forecast not found"))
+    End Sub
+
+    ' With one series the unlicensed fit leaves no residual file to draw.
+    <Test>
+    Public Sub AResidualPlotWithNoFileNamesTheMissingFile()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        File.WriteAllText("FILES", "1" & vbLf & "SALES.DAT" & vbLf)
+        Answering(Sub() main.mnuCalculateModel.PerformClick())
+        Assert.That(Answering(Sub() main.mnuReportResiduals.PerformClick()), Has.Some.Contains("RESID1"))
     End Sub
 
     ' The unlicensed fit deletes RESID1 and FITTED1; the plots still draw series 2.

@@ -19,4 +19,18 @@ Public Class MainWindowTests
         End Using
         Assert.That(ZENSATIX.Module1.form02.Text, Does.StartWith("ZENSATIX"))
     End Sub
+
+    ' After a Customize Save the client's folder is the current one.
+    <Test>
+    Public Sub LookAtOpensInTheProgramFolder()
+        Dim folder As String = WorkFolder()
+        Directory.CreateDirectory(Path.Combine(folder, "DteamPoa"))
+        File.WriteAllText(Path.Combine(folder, "DOWNLOAD.arc"), "program folder")
+        File.WriteAllText(Path.Combine(folder, "DteamPoa", "DOWNLOAD.arc"), "client folder")
+        ChDir(Path.Combine(folder, "DteamPoa"))
+        Answering(Sub() StartMain().mnuFileLook.PerformClick(), Choosing("DOWNLOAD.arc"))
+        Dim window As ZENSATIX.Form2 = Application.OpenForms.OfType(Of ZENSATIX.Form2)().Last(Function(w) w.Visible)
+        Assert.That(window.TextBox3.Text, [Is].EqualTo("program folder"))
+        window.Close()
+    End Sub
 End Class

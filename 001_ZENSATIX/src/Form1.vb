@@ -61,14 +61,12 @@ Public Class Form1
     Private Sub mnuFileOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileOpen.Click
         ChDir(launchdir)
         Dim fileOperations As New Form3
-        ' The data file that Form6 has just found in error is listed for update; otherwise the user picks one.
-        fileOperations.dataFile = badfile
-        If badfile = "" Then
-            Dim pick As New OpenFileDialog
-            pick.InitialDirectory = launchdir
-            If pick.ShowDialog() <> DialogResult.OK Then Exit Sub
-            fileOperations.dataFile = pick.FileName
-        End If
+        ' The dialog offers the data file that Form6 has just found in error; the user may pick another.
+        Dim pick As New OpenFileDialog
+        pick.InitialDirectory = launchdir
+        pick.FileName = badfile
+        If pick.ShowDialog() <> DialogResult.OK Then Exit Sub
+        fileOperations.dataFile = pick.FileName
         fileOperations.Show()
     End Sub
 
@@ -81,6 +79,7 @@ Public Class Form1
     End Sub
 
     Private Sub mnuFileLook_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFileLook.Click
+        ChDir(launchdir)
         ' Shows the text of a chosen file in an output window.
         Dim lookAt As New OpenFileDialog
         lookAt.InitialDirectory = CurDir()

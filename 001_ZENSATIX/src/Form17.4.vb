@@ -4,6 +4,7 @@ Partial Public Class Form17
     Inherits System.Windows.Forms.Form
 
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
+        ChDir(launchdir)
         On Error GoTo oops
         Dim cc, kfiles, alarm, runitdes As String
         Dim a, r, swapped, numberoffiles As Integer

@@ -29,6 +29,7 @@ Partial Class Form3
         '
         Me.TextBox1.BackColor = System.Drawing.Color.White
         Me.TextBox1.Location = New System.Drawing.Point(11, 13)
+        Me.TextBox1.MaxLength = 0
         Me.TextBox1.Multiline = True
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.Both

@@ -22,6 +22,7 @@ Public Class Form3
         Button1.SetBounds(CType(401 * rsx, Integer), CType(8 * rsy, Integer), CType(89 * rsx, Integer), CType(57 * rsy, Integer))
         Button1.Font = New System.Drawing.Font(Button1.Font.Name, CType(12 * rsf, Single), Button1.Font.Style)
         TextBox1.Text = IO.File.ReadAllText(dataFile)
+        TextBox1.Select(0, 0)
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

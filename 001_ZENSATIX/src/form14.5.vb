@@ -117,6 +117,8 @@ Partial Public Class Form14
         ' The first series drawn; dates and data points of the history, and its time span.
         first = 1
         Do While values(first).Count = 0 And first < tf : first += 1 : Loop
+        ' Where every series was left out, opening the missing file names it in the message.
+        If values(first).Count = 0 And (plottype = "residuals" Or plottype = "fitted") Then FileOpen(1, IIf(plottype = "residuals", "RESID", "FITTED") & first, OpenMode.Input)
         sh = values(first).Max : sl = values(first).Min
         TextBox16_Click(Nothing, Nothing)
         TextBox5_Click(Nothing, Nothing)
