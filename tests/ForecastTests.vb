@@ -69,6 +69,14 @@ Public Class ForecastTests
         File.WriteAllText("LINK", ",3,0,0,120,108," & window & ",01,18,0,0" & vbLf)
     End Sub
 
+    ' Clicks Open on a file dialog as it opens, taking the file it offers; any other dialog gets OK.
+    Private Shared Function TakingTheOffer(ByVal dialog As Form, ByVal text As String) As DialogResult
+        Dim open As Button = dialog.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "Open")
+        If open Is Nothing Then Return DialogResult.OK
+        open.PerformClick()
+        Return DialogResult.None
+    End Function
+
     <Test>
     Public Sub ModelParametersShowTheDataWriteTheParametersAndTheAnova()
         Dim main As ZENSATIX.Form1 = Folder(12)
@@ -96,7 +104,8 @@ Public Class ForecastTests
         Dim main As ZENSATIX.Form1 = Folder(12)
         ' PRICE.DAT's control line claims 130 points where the file holds 120.
         File.WriteAllText("PRICE.DAT", File.ReadAllText("PRICE.DAT").Replace("120,108,12", "130,108,12"))
-        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), Has.Some.Contain("Open/Import"))
+        ' The file dialog offers PRICE.DAT: Open takes it.
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick(), AddressOf TakingTheOffer), Has.Some.Contain("Open/Import"))
         Dim update As ZENSATIX.Form3 = Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last()
         update.TextBox1.Text = update.TextBox1.Text.Replace("130,108,12", "120,108,12")
         update.Button1.PerformClick()
