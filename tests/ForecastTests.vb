@@ -69,6 +69,14 @@ Public Class ForecastTests
         File.WriteAllText("LINK", ",3,0,0,120,108," & window & ",01,18,0,0" & vbLf)
     End Sub
 
+    ' Clicks Open on a file dialog as it opens, taking the file it offers; any other dialog gets OK.
+    Private Shared Function TakingTheOffer(ByVal dialog As Form, ByVal text As String) As DialogResult
+        Dim open As Button = dialog.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = "Open")
+        If open Is Nothing Then Return DialogResult.OK
+        open.PerformClick()
+        Return DialogResult.None
+    End Function
+
     <Test>
     Public Sub ModelParametersShowTheDataWriteTheParametersAndTheAnova()
         Dim main As ZENSATIX.Form1 = Folder(12)
@@ -96,7 +104,8 @@ Public Class ForecastTests
         Dim main As ZENSATIX.Form1 = Folder(12)
         ' PRICE.DAT's control line claims 130 points where the file holds 120.
         File.WriteAllText("PRICE.DAT", File.ReadAllText("PRICE.DAT").Replace("120,108,12", "130,108,12"))
-        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), Has.Some.Contain("Open/Import"))
+        ' The file dialog offers PRICE.DAT: Open takes it.
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick(), AddressOf TakingTheOffer), Has.Some.Contain("Open/Import"))
         Dim update As ZENSATIX.Form3 = Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last()
         update.TextBox1.Text = update.TextBox1.Text.Replace("130,108,12", "120,108,12")
         update.Button1.PerformClick()
@@ -111,6 +120,39 @@ Public Class ForecastTests
         update.Button1.PerformClick()
         update.Close()
         Assert.That(File.ReadAllText("SALES.DAT"), [Is].EqualTo("SALES.DAT changed"))
+    End Sub
+
+    <Test>
+    Public Sub FileOpenAfterAFileInErrorLetsAnotherFileBePicked()
+        Dim main As ZENSATIX.Form1 = Folder(12, 100)
+        Answering(Sub() main.mnuCalculateModel.PerformClick())
+        Assert.That(badfile, [Is].EqualTo("PRICE.DAT"))
+        Answering(Sub() main.mnuFileOpen.PerformClick(), Choosing(Path.Combine(CurDir(), "SALES.DAT")))
+        Assert.That(Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last().TextBox1.Text, Does.StartWith("SALES.DAT monthly"))
+    End Sub
+
+    <Test>
+    Public Sub FileOperationsOpensWithNothingSelected()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Answering(Sub() main.mnuFileOpen.PerformClick(), Choosing(Path.Combine(CurDir(), "SALES.DAT")))
+        Dim update As ZENSATIX.Form3 = Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last()
+        Application.DoEvents()
+        Assert.That(update.TextBox1.SelectionStart + update.TextBox1.SelectionLength, [Is].EqualTo(0))
+        update.Close()
+    End Sub
+
+    ' A series file as long as Model Parameters pads it (1442 lines, about 25 kB).
+    <Test>
+    Public Sub TypingInALongSeriesFileIsSaved()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        File.AppendAllText("SALES.DAT", String.Concat(Enumerable.Repeat("01,15,2020,0.00000" & vbLf, 1320)))
+        Answering(Sub() main.mnuFileOpen.PerformClick(), Choosing(Path.Combine(CurDir(), "SALES.DAT")))
+        Dim update As ZENSATIX.Form3 = Application.OpenForms.OfType(Of ZENSATIX.Form3)().Last()
+        ' The key as the window gets it: WM_CHAR.
+        GetType(TextBox).GetMethod("WndProc", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(update.TextBox1, {Message.Create(update.TextBox1.Handle, &H102, New IntPtr(AscW("Z"c)), IntPtr.Zero)})
+        update.Button1.PerformClick()
+        update.Close()
+        Assert.That(File.ReadAllText("SALES.DAT"), Does.StartWith("ZSALES.DAT monthly"))
     End Sub
 
     <Test>
@@ -208,6 +250,15 @@ Public Class ForecastTests
                   End Function)
         Assert.That(codes, [Is].EqualTo(2))
         Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), Has.Some.Contains("Forecast not found"))
+    End Sub
+
+    ' With one series the unlicensed fit leaves no residual file to draw.
+    <Test>
+    Public Sub AResidualPlotWithNoFileNamesTheMissingFile()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        File.WriteAllText("FILES", "1" & vbLf & "SALES.DAT" & vbLf)
+        Answering(Sub() main.mnuCalculateModel.PerformClick())
+        Assert.That(Answering(Sub() main.mnuReportResiduals.PerformClick()), Has.Some.Contains("RESID1"))
     End Sub
 
     ' The unlicensed fit deletes RESID1 and FITTED1; the plots still draw series 2.
