@@ -302,4 +302,24 @@ Public Class HistoryTests
         Assert.That(history.Button1.Enabled Or history.Button5.Enabled Or history.Button6.Enabled, [Is].False)
         Assert.That(history.Button12.Enabled, [Is].True)
     End Sub
+
+    <Test>
+    Public Sub EmailDataTwiceInASessionSendsEachItsMessage()
+        Session()
+        Dim doctor As String = "d" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@example.org"
+        File.WriteAllText(Path.Combine(F, "LOGON"), StrDup(8, vbCrLf) & Space(34) & doctor & vbCrLf)
+        File.WriteAllLines(Path.Combine(F, "emailadd.exe"), {"127.0.0.1:8025 zensatix@localhost ward5 pass", "Ward 5"})
+        For Each time As Integer In {1, 2}
+            Dim history As Form51 = OpenHistory()
+            Answering(Sub() history.Button6.PerformClick())
+            history.Close()
+        Next
+        Dim maildir As String = Path.Combine(If(Environment.GetEnvironmentVariable("ZENSATIX_MAILDIR"), "/tmp/zensatix-mail"), "new")
+        Dim mails As String() = Directory.GetFiles(maildir).Select(Function(x) File.ReadAllText(x)).Where(Function(x) x.Contains("To: " & doctor)).ToArray()
+        Assert.That(mails.Length, [Is].EqualTo(2))
+        For Each mail As String In mails
+            Dim attached As String = Text.RegularExpressions.Regex.Match(mail, "filename=message.txt\s+([A-Za-z0-9+/=\s]+?)\s*--").Groups(1).Value
+            Assert.That(Text.Encoding.ASCII.GetString(Convert.FromBase64String(attached)), Does.StartWith("This is a manual transmission."))
+        Next
+    End Sub
 End Class

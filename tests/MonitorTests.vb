@@ -415,4 +415,40 @@ Public Class MonitorTests
         form121.Hide() : form122.Hide()
         Assert.That(Archive().Where(Function(l) Not l Like "##:*"), [Is].EqualTo({"Start recording", "Start event", "Stop event"}))
     End Sub
+
+    <Test>
+    Public Sub AReadingBackInRangeDuringTheCallsLeavesTheAlarmAsItBeganUntilEveryContactWasCalled()
+        Dim marker As String = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim carer As String = "c" & marker & "@localhost", other As String = "o" & marker & "@localhost", third As String = "t" & marker & "@localhost"
+        NewClient(line9:=Space(16) & "555 1234".PadRight(17) & " " & carer.PadRight(30) & " 05681")
+        ' Contact 2 (line 8) is called only when there is no signal; contact 3 (line 7) has an address alone.
+        Dim logon As String() = File.ReadAllLines("LOGON")
+        logon(7) = Space(16) & "555 9876".PadRight(17) & " " & other.PadRight(30) & " 05681"
+        logon(6) = Space(34) & third
+        File.WriteAllLines("LOGON", logon)
+        sentonce = "no"
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        Dim log As String = Path.Combine(folder, "modem.log")
+        Stand("alarm-modem.sh", Path.Combine(folder, "COM5"), log)
+        StartMonitor("Create new chart")
+        Answering(Sub()
+                      Send(device, "72", "200", "200", "200", "200")
+                      ' A reading within the limits while contact 1 is called; the chart shows it, the fifth
+                      ' (the first 200 is noise), once the calls are done.
+                      Threading.Tasks.Task.Run(Sub()
+                                                   Dim limit As Date = Now.AddSeconds(60)
+                                                   Do Until (File.Exists(log) AndAlso File.ReadAllText(log).Contains("ATDT")) Or Now > limit
+                                                       Threading.Thread.Sleep(500)
+                                                   Loop
+                                                   Send(device, "72")
+                                               End Sub)
+                      WaitFor(Function() File.ReadAllLines(Path.Combine(folder, "HR_(BPM).dat"))(1).StartsWith("5,"), 150)
+                  End Sub)
+        Dim attached As Func(Of String, String()) = Function(address) Directory.GetFiles("/tmp/zensatix-mail/new").Select(Function(m) File.ReadAllText(m)).Where(Function(m) m.Contains(address)).Select(Function(m) Text.Encoding.ASCII.GetString(Convert.FromBase64String(Text.RegularExpressions.Regex.Match(m, "filename=message.txt\s+([^-]+)").Groups(1).Value))).ToArray()
+        Assert.That(File.ReadAllText(log), [Is].EqualTo("ATDT5551234,,,,,,,,,,,,,,," & vbCr))
+        Assert.That(attached(other), [Is].Empty)
+        Assert.That(attached(carer).Single(), Does.Contain("The data are outside specified limits.").And.Contain(Shift(DataLines()(0), 7)))
+        Assert.That(attached(third).Single(), Does.StartWith("To: " & third))
+        Assert.That(phonealarm, [Is].EqualTo(""))
+    End Sub
 End Class

@@ -13,6 +13,9 @@ Partial Public Class Form14
         Dim ll As String
         Dim emailaddress As String = ""
         Dim smtp5 As String = "", smtp4 As String = "", smtp3 As String = "", smtp2 As String = "", smtp1 As String = "", smtp As String = ""
+        ' The alarm keeps the state it began with until every contact was called: a reading back
+        ' within the limits clears Module1.phonealarm meanwhile, which ends the alarm after this.
+        Dim phonealarm As String = Module1.phonealarm
         FileOpen(1, "LOGON", OpenMode.Input)
         For I = 1 To 9
             ll = LineInput(1)
@@ -364,9 +367,10 @@ Partial Public Class Form14
                 attachment = New System.Net.Mail.Attachment("message.txt")
                 SmtpMail.Attachments.Add(attachment)
                 SmtpServer.Send(SmtpMail)
-                ' Disposing the message also releases its attachment, so message.txt can be
-                ' rewritten for the next contact.
+                ' Disposing the attachment releases message.txt (under Mono disposing the message
+                ' does not), so it can be rewritten for the next contact.
                 SmtpMail.Dispose()
+                attachment.Dispose()
             End If
 5581:
         Loop

@@ -157,6 +157,8 @@ Partial Public Class Form51
         ' Resolved against the folder set by ChDir.
         M1.Attachments.Add(New System.Net.Mail.Attachment("message.txt"))
         SMTP.Send(M1)
+        ' Disposing the attachments releases message.txt for the next Email data.
+        M1.Attachments.Dispose()
         tries = 0
 1201:   msgg = ""
         tries = tries + 1
