@@ -186,26 +186,36 @@ Public Class HistoryTests
         Assert.That(form121.Visible And form121.PictureBox1.Image IsNot Nothing, [Is].True)
     End Sub
 
-    <Test>
-    Public Sub ScrollingTheChartOfTwoSeriesPlotsTheMovedRangeAgain()
+    ' A pulse oximeter records the heart rate and the oxygen saturation: its chart is plotted
+    ' from record start, to record last where one is given.
+    Private Sub PlotTwoSeries(ByVal start As Integer, Optional ByVal last As Integer = 0)
         Session()
-        ' A pulse oximeter records the heart rate and the oxygen saturation.
         Module1.monitortype = Str(2)
         File.WriteAllText(Path.Combine(L, "FILES"), "2" & vbCrLf & "HR_(BPM).dat" & vbCrLf & "SPO2_(%).dat" & vbCrLf)
         File.WriteAllText(Path.Combine(F, "SPO2_(%).dat"), "SPO2_(%)" & vbCrLf & "0,0,1,1,1" & vbCrLf)
         WriteStored(Path.Combine(F, "download.arc"), Archive().Select(Function(x) If(x Like "##:*", x & " 97", x)).ToArray())
         Dim history As Form51 = OpenHistory()
-        history.VScrollBar2.Value = 2
-        history.VScrollBar4.Value = 31
+        history.VScrollBar2.Value = start
+        If last <> 0 Then history.VScrollBar4.Value = last
         history.Button1.PerformClick()
         Answering(Sub() history.Button2.PerformClick())
+    End Sub
+
+    ' A click on an arrow of a chart's scroll bar, a step with no OldValue, as the bar gives it.
+    Private Shared Sub ClickArrow(ByVal bar As HScrollBar, ByVal [step] As Integer)
+        Answering(Sub() GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(bar, {New ScrollEventArgs(If([step] > 0, ScrollEventType.SmallIncrement, ScrollEventType.SmallDecrement), bar.Value + [step])}))
+    End Sub
+
+    <Test>
+    Public Sub ScrollingTheChartOfTwoSeriesPlotsTheMovedRangeAgain()
+        PlotTwoSeries(2, 31)
         Assert.That(chartplan, [Is].EqualTo("L"))
         Assert.That(form121.HScrollBar1.Visible, [Is].True, "scroll bar")
         ' Each click on the start's right arrow (a step with no OldValue, as the bar gives it)
         ' plots the chart again one record later; no history window stays open.
         Dim bar As HScrollBar = form121.HScrollBar1
         For Each start As Integer In {3, 4}
-            Answering(Sub() GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(bar, {New ScrollEventArgs(ScrollEventType.SmallIncrement, bar.Value + 1)}))
+            ClickArrow(bar, 1)
             Assert.That({Module1.StartRecord, Module1.EndRecord}, [Is].EqualTo({start, 31}))
             Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith(31 - start & ","))
         Next
@@ -215,20 +225,12 @@ Public Class HistoryTests
 
     <Test>
     Public Sub TheChartsEndBarStopsAtTheLastRecord()
-        Session()
-        Module1.monitortype = Str(2)
-        File.WriteAllText(Path.Combine(L, "FILES"), "2" & vbCrLf & "HR_(BPM).dat" & vbCrLf & "SPO2_(%).dat" & vbCrLf)
-        File.WriteAllText(Path.Combine(F, "SPO2_(%).dat"), "SPO2_(%)" & vbCrLf & "0,0,1,1,1" & vbCrLf)
-        WriteStored(Path.Combine(F, "download.arc"), Archive().Select(Function(x) If(x Like "##:*", x & " 97", x)).ToArray())
-        Dim history As Form51 = OpenHistory()
-        history.VScrollBar2.Value = 2
-        history.Button1.PerformClick()
-        Answering(Sub() history.Button2.PerformClick())
+        PlotTwoSeries(2)
         ' The chart ends on the last record, 42: the end's right arrow keeps it there, so the left
         ' arrow then moves the chart at once.
         Dim bar As HScrollBar = form121.HScrollBar2
         For Each [step] As Integer In {1, -1}
-            Answering(Sub() GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(bar, {New ScrollEventArgs(If([step] > 0, ScrollEventType.SmallIncrement, ScrollEventType.SmallDecrement), bar.Value + [step])}))
+            ClickArrow(bar, [step])
         Next
         Assert.That({Module1.StartRecord, Module1.EndRecord}, [Is].EqualTo({2, 41}))
         Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith(41 - 2 & ","))
