@@ -324,15 +324,17 @@ rowsdone:
         End If
         Exit Sub
 errorroutine:
-        ' A failed read of a WORK file closes everything with no message and leaves errors
-        ' unchanged.
+        ' A failed read of a WORK file closes everything with no message and sets errors.
         If Erl() = 240 Then
             FileClose()
+            errors = 1
             progressForm.Close()
             Exit Sub
         End If
         If monitor <> 0 Then
             Application.DoEvents()
+            FileClose()
+            errors = 1
             Exit Sub
         End If
 11910:
@@ -341,10 +343,9 @@ errorroutine:
         CallFrom = 11910
         GoTo 1790
 11911:
-        ' Resume retries the labelled block, so the T.EXE read starts over.
-        If Erl() = 740 Then Resume 740
-        If Erl() = 770 Then Resume 770
-        If Erl() = 800 Then Resume 800
+        ' A T.EXE that is missing or too short fails the same way again, so its file is closed and
+        ' the error takes the message below.
+        If Erl() = 740 Or Erl() = 770 Or Erl() = 800 Then FileClose(1)
         If Erl() = 1180 Then Resume 1180
         If Erl() = 1770 Then Resume 1770
         If Erl() = 1780 Then Resume 1780
@@ -373,7 +374,7 @@ errorroutine:
         tstart = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
 1810:
         tnow = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
-        If tnow - tstart >= timedummy Then
+        If (tnow - tstart + 86400) Mod 86400 >= timedummy Then
             If CallFrom = 11910 Then
                 CallFrom = 0
                 GoTo 11911
