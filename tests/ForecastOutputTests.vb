@@ -33,7 +33,7 @@ Public Class ForecastOutputTests
         File.WriteAllText("LINK", ",3,0," & lag & ",120,108,12,01,18,0,0" & vbLf)
         File.WriteAllText("DATES", String.Join(vbLf, Enumerable.Range(1, 18).Select(Function(k) ((k - 1) Mod 12 + 1).ToString("00") & ",15," & (2019 + (k - 1) \ 12))) & vbLf)
         ' The parameters: 7 weights, the matrix W and the mean square error.
-        File.WriteAllText("SALES.PW", "12,01+,SALES.DAT*" & vbLf & String.Concat(Enumerable.Repeat("0.1,0" & vbLf, 7)) & "0.5" & vbLf & Number(level / 10) & vbLf)
+        File.WriteAllText("SALES.PW", "12,01+,SALES.DAT*" & vbLf & String.Concat(Enumerable.Repeat("0.1,0" & vbLf, 7)) & "0" & vbLf & Number(level / 10) & vbLf)
         Return main
     End Function
 
@@ -92,5 +92,16 @@ Public Class ForecastOutputTests
         End Try
         Assert.That(errors, [Is].EqualTo(0))
         Assert.That(File.ReadAllLines("ANALYSIS").Length, [Is].EqualTo(19))
+    End Sub
+
+    ' A forecast in the millions, its intervals alike.
+    <Test>
+    Public Sub TabulateAndEvaluateShowMillions()
+        Dim main As ZENSATIX.Form1 = Saved(1200000)
+        Assert.That(Intervals(), [Is].Empty)
+        Assert.That(Answering(Sub() main.mnuReportTabulate.PerformClick()), [Is].Empty)
+        Assert.That(form30.TextBox3.Text, Does.Contain("   SALES        1206124.000 1210517.000"))
+        Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), [Is].Empty)
+        Assert.That(form29.TextBox3.Text, Does.Contain("  1    1/15/2019   1206109.000   1206112.000"))
     End Sub
 End Class

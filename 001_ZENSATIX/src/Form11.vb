@@ -1682,6 +1682,7 @@ NextTwiddle:
 ErrorHandler:
 		If monitor <> 0 Then
 			Application.DoEvents()
+			FileClose()
 			form2ref.Close()
 			Exit Sub
 		End If

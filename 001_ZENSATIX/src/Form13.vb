@@ -354,8 +354,8 @@ AllFilesDone:
             ' number2 here.
             aape = sumper / ssPE
 990:
-            ' Every column is right-aligned with Space(width - Len(text)). Text longer than
-            ' its width makes the argument negative and raises an error.
+            ' Every column is right-aligned to its width. ACTUAL, FORECAST and RMSE print a longer
+            ' value whole; elsewhere, with Space(width - Len(text)), longer text raises an error.
             savedanswer = savedanswer & Space(3 - Len(Format(number2, "##0"))) & Format(number2, "##0")
 1000:
 1005:
@@ -390,7 +390,7 @@ AllFilesDone:
 1140:
 1145:
 1150:
-            savedanswer = savedanswer & Space(8 - Len(Format(hist, "###0.000"))) & Format(hist, "###0.000")
+            savedanswer = savedanswer & Format(hist, "###0.000").PadLeft(8)
 1160:
 1165:
 1170:
@@ -398,7 +398,7 @@ AllFilesDone:
 1180:
 1185:
 1190:
-            savedanswer = savedanswer & Space(8 - Len(Format(thist, "###0.000"))) & Format(thist, "###0.000")
+            savedanswer = savedanswer & Format(thist, "###0.000").PadLeft(8)
 1200:
 1205:
 1210:
@@ -422,7 +422,7 @@ AllFilesDone:
 1300:
 1305:
 1310:
-            savedanswer = savedanswer & Space(9 - Len(Format(RMSE, "####0.000"))) & Format(RMSE, "####0.000")
+            savedanswer = savedanswer & Format(RMSE, "####0.000").PadLeft(9)
 1320:
 1325:
 1330:
@@ -504,6 +504,7 @@ ErrorHandler:
         ' While monitor is set, any error ends the evaluation without a message.
         If monitor <> 0 Then
             Application.DoEvents()
+            FileClose()
             form2Window.Close()
             Exit Sub
         End If

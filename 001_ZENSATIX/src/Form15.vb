@@ -301,7 +301,7 @@ Public Class Form15
 1420:               For j = 1 To fperiod
 1430:                   If (ipage - 1) * fperiod + j > nopa Then Exit For
 
-1440:                   eop = eop & " " & Space(10 - Len(Format(upi(kk + j), "###0.000"))) & Format(upi(kk + j), "###0.000")
+1440:                   eop = eop & " " & Format(upi(kk + j), "###0.000").PadLeft(10)
 
 1470:               Next j
 
@@ -341,12 +341,12 @@ Public Class Form15
 
 1630:               If cleask = 1 Then
                         ' Right-aligns each value in 10 columns, e.g. 12.5 formats as "12.500"
-                        ' with 4 leading spaces.
-                        eop = eop & " " & Space(10 - Len(Format(x1(kk + j), "###0.000"))) & Format(x1(kk + j), "###0.000")
+                        ' with 4 leading spaces; a longer value is printed whole.
+                        eop = eop & " " & Format(x1(kk + j), "###0.000").PadLeft(10)
                     End If
 
 1670:               If cleask = 2 Then
-                        eop = eop & " " & Space(10 - Len(Format(x2(kk + j), "###0.000"))) & Format(x2(kk + j), "###0.000")
+                        eop = eop & " " & Format(x2(kk + j), "###0.000").PadLeft(10)
                     End If
 
 1680:           Next j
@@ -358,7 +358,7 @@ Public Class Form15
 1760:               For j = 1 To fperiod
 1770:                   If (ipage - 1) * fperiod + j > nopa Then Exit For
 
-1780:                   eop = eop & " " & Space(10 - Len(Format(lpi(kk + j), "###0.000"))) & Format(lpi(kk + j), "###0.000")
+1780:                   eop = eop & " " & Format(lpi(kk + j), "###0.000").PadLeft(10)
 
 1810:               Next j
 1820:               eop = eop & vbCrLf
@@ -545,10 +545,11 @@ Public Class Form15
         Exit Sub
 
 error_handler:
-        ' Form30 is only shown when monitor is 0; otherwise errors close the form without a
-        ' message and without changing errors.
+        ' Form30 is only shown when monitor is 0; otherwise errors close the files and the form
+        ' without a message and without changing errors.
         If monitor <> 0 Then
             Application.DoEvents()
+            FileClose()
             item1.Close()
             Exit Sub
         End If
