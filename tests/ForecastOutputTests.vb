@@ -104,4 +104,22 @@ Public Class ForecastOutputTests
         Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), [Is].Empty)
         Assert.That(form29.TextBox3.Text, Does.Contain("  1    1/15/2019   1206109.000   1206112.000"))
     End Sub
+
+    <Test>
+    Public Sub EvaluateKeepsLink()
+        Dim main As ZENSATIX.Form1 = Saved(lag:=2)
+        Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), [Is].Empty)
+        Assert.That(form29.TextBox3.Text, Does.Contain("Trial forecast error statistics: SALES"))
+        Assert.That(File.ReadAllText("LINK").Split(","c)(3), [Is].EqualTo("2"))
+    End Sub
+
+    <Test, Timeout(60000)>
+    Public Sub EvaluateWithAnEmptyDummyEndsWithAMessage()
+        Dim main As ZENSATIX.Form1 = Saved()
+        File.WriteAllText("DUMMY", "")
+        Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), Has.Some.Contains("line  120"))
+        File.WriteAllText("DUMMY", " 0" & vbLf)
+        Assert.That(Answering(Sub() main.mnuReportEvaluate.PerformClick()), [Is].Empty)
+        Assert.That(form29.TextBox3.Text, Does.Contain("Trial forecast error statistics: SALES"))
+    End Sub
 End Class

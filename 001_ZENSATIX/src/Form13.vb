@@ -104,7 +104,7 @@ Public Class Form13
         ertype = myArray(9)
         testing = myArray(10)
 310:
-        lag = sznit1
+        sznit1 = lag
 320:
         sszn1 = LenCollection
 330:
@@ -509,8 +509,9 @@ ErrorHandler:
             Exit Sub
         End If
         ' Error 53 is "File not found". Any other error at these labels resumes at the same
-        ' label.
-        If Erl() = 120 And Err.Number <> 53 Then Resume 120
+        ' label, except at 120: a DUMMY that cannot be read fails the same way again, so it is
+        ' closed and the error takes the message below.
+        If Erl() = 120 And Err.Number <> 53 Then FileClose(3)
         If Erl() = 290 And Err.Number <> 53 Then Resume 290
         If Erl() = 370 Then Resume 370
 1610:
