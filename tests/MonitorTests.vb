@@ -451,4 +451,24 @@ Public Class MonitorTests
         Assert.That(attached(third).Single(), Does.StartWith("To: " & third))
         Assert.That(phonealarm, [Is].EqualTo(""))
     End Sub
+
+    <Test>
+    Public Sub ADataMailTheServerCannotTakeAsksNobodyAndLeavesTheDataToBeSentAgain()
+        Dim carer As String = "c" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@localhost"
+        NewClient(line9:=Space(16) & Space(17) & " " & carer.PadRight(30) & " 05681")
+        ' Nothing listens on port 1: the mail with the data cannot go out.
+        File.WriteAllLines("emailadd.exe", {"127.0.0.1:1 zensatix@localhost monitor secret", "Ward 7"})
+        sentonce = "no"
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Dim message As String = Path.Combine(folder, "message.txt")
+        Dim texts As List(Of String) = Answering(
+            Sub()
+                Send(device, "72", "200", "200", "200", "200")
+                WaitFor(Function() File.Exists(message), 120)
+            End Sub)
+        Assert.That(File.ReadAllText(message), Does.Contain("The data are outside specified limits."))
+        Assert.That(texts, [Is].Empty)
+        Assert.That(sentonce, [Is].EqualTo("no"))
+    End Sub
 End Class

@@ -277,7 +277,6 @@ Partial Public Class Form14
                 If phonealarm = "yes" And I = 1 And InStr(emailaddress, forwardemail) > 0 And sentonce = "yes" Then 'send later telephone header message as repeat
                     subjecthead = "[" & zensatix & " Repeat] "
                 End If
-                MsgBox("I=" & Str(I) & "   qq$=" & subjecthead)
                 dd = GPS
                 ' Line breaks in GPS become spaces so the subject stays on one line.
                 Do While InStr(dd, vbCrLf) <> 0
@@ -334,7 +333,6 @@ Partial Public Class Form14
 5586:
                 ' message.txt must be closed before the attachment reads it.
                 FileClose(1, 3)
-                MsgBox("I=" & Str(I) & "emailaddress=" & customtoemailr)
                 Dim SmtpMail As New MailMessage
                 Dim SmtpServer As New SmtpClient
                 smtpp = Mid(customemail, 1, InStr(customemail, " ") - 1)
@@ -375,11 +373,13 @@ Partial Public Class Form14
 5581:
         Loop
         Exit Sub
-' Errors after labels 10303, 10304, 5583 or 5586 skip the failing statement and carry on. An error
-' after 10306 jumps to 10307 so the port is closed. Any other error, such as a missing LOGON or
+' Errors after labels 10303, 10304, 5583 or 5586 skip the failing statement and carry on; a data
+' mail that the server refuses or cannot take leaves the data to be sent again. An error after
+' 10306 jumps to 10307 so the port is closed. Any other error, such as a missing LOGON or
 ' emailadd.exe, ends the method.
 eventerror4:
         Application.DoEvents()
+        If Erl() = 5586 And TypeOf Err.GetException() Is SmtpException And subjecthead = "[" & zensatix & " Data] " Then sentonce = "no"
         If Erl() = 10303 Or Erl() = 10304 Or Erl() = 5583 Or Erl() = 5586 Then Resume Next
         If Erl() = 10306 Then Resume 10307
     End Sub
