@@ -471,4 +471,19 @@ Public Class MonitorTests
         Assert.That(texts, [Is].Empty)
         Assert.That(sentonce, [Is].EqualTo("no"))
     End Sub
+
+    <Test>
+    Public Sub AnAlarmEndedByAShortEmailaddLeavesResetFreeToClearTheRunningNames()
+        ' emailadd.exe lacks its second line; no reading comes, so the no-signal alarm starts (after
+        ' 19 seconds with two names running).
+        NewClient(nosignal:="0.05", line9:=Space(34) & "carer@localhost")
+        File.WriteAllLines("emailadd.exe", {"127.0.0.1:8025 zensatix@localhost monitor secret"})
+        File.WriteAllText("folders.exe", "ZZZZZZZZ,Left over" & vbCrLf)
+        Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM4"))
+        StartMonitor("Create new chart")
+        Assert.That(WaitFor(Function() phonealarm = "no", 30), [Is].True)
+        StartMain().mnuResetAll.PerformClick()
+        Application.DoEvents()
+        Assert.That(File.ReadAllText(Path.Combine(ZENSATIX.Module1.launchdir, "folders.exe")), [Is].Empty)
+    End Sub
 End Class
