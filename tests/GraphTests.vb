@@ -260,4 +260,24 @@ Public Class GraphTests
         Shot()
         Assert.That(LastDataPoint, [Is].EqualTo(45))
     End Sub
+
+    <Test>
+    Public Sub APrintAlarmOfSeparateMonitorChartsLeavesEachWindowItsColour()
+        Dim rows As String() = {"Most recent history", "30,30,1,1,1"}.Concat(Enumerable.Range(1, 30).Select(Function(k) "01,01," & Format(k, "0000") & "," & (60 + k Mod 5))).ToArray()
+        File.WriteAllLines("HR_(BPM).dat", rows)
+        File.WriteAllLines("SpO2%.dat", rows)
+        WriteFiles("SpO2%.dat", "HR_(BPM).dat")
+        monitor = 1 : monitorwas = 1 : monitortype = "2"
+        Draw()
+        Dim colour As Color = form122.BackColor
+        Assert.That(colour.ToArgb(), [Is].Not.EqualTo(Color.White.ToArgb()))
+        ' The alarm's one printout is made by the next redraw.
+        printalarm = "yes"
+        Dim waited As Date = Now
+        Do While printalarm <> "" And Now < waited.AddSeconds(10)
+            Application.DoEvents()
+        Loop
+        Assert.That(printalarm, [Is].EqualTo(""))
+        Assert.That(form122.BackColor.ToArgb(), [Is].EqualTo(colour.ToArgb()))
+    End Sub
 End Class

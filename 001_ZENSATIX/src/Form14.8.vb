@@ -229,14 +229,13 @@ Partial Public Class Form14
                             I = form121.WindowState
                             form121.WindowState = FormWindowState.Maximized
                             form121.PictureBox1.Location = New Point(70, 70)
-                            ' The colour kept in z is read from this form, not from the chart
-                            ' window, before the chart window is turned white.
-                            z = Me.BackColor
+                            ' The chart window's colour is kept in z before it is turned white.
+                            z = form121.BackColor
                             form121.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form121.PictureBox1.BackColor = z
+                            form121.BackColor = z
                             form121.PictureBox1.Location = New Point(0, 0)
                             form121.WindowState = I
                         End If
@@ -249,12 +248,12 @@ Partial Public Class Form14
                             I = form122.WindowState
                             form122.WindowState = FormWindowState.Maximized
                             form122.PictureBox1.Location = New Point(70, 70)
-                            z = Me.BackColor
+                            z = form122.BackColor
                             form122.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form122.PictureBox1.BackColor = z
+                            form122.BackColor = z
                             form122.PictureBox1.Location = New Point(0, 0)
                             form122.WindowState = I
                         End If
@@ -267,12 +266,12 @@ Partial Public Class Form14
                             I = form123.WindowState
                             form123.WindowState = FormWindowState.Maximized
                             form123.PictureBox1.Location = New Point(70, 70)
-                            z = Me.BackColor
+                            z = form123.BackColor
                             form123.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form123.PictureBox1.BackColor = z
+                            form123.BackColor = z
                             form123.PictureBox1.Location = New Point(0, 0)
                             form123.WindowState = I
                         End If
@@ -285,12 +284,12 @@ Partial Public Class Form14
                             I = form124.WindowState
                             form124.WindowState = FormWindowState.Maximized
                             form124.PictureBox1.Location = New Point(70, 70)
-                            z = Me.BackColor
+                            z = form124.BackColor
                             form124.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form124.PictureBox1.BackColor = z
+                            form124.BackColor = z
                             form124.PictureBox1.Location = New Point(0, 0)
                             form124.WindowState = I
                         End If
@@ -303,12 +302,12 @@ Partial Public Class Form14
                             I = form125.WindowState
                             form125.WindowState = FormWindowState.Maximized
                             form125.PictureBox1.Location = New Point(70, 70)
-                            z = Me.BackColor
+                            z = form125.BackColor
                             form125.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form125.PictureBox1.BackColor = z
+                            form125.BackColor = z
                             form125.PictureBox1.Location = New Point(0, 0)
                             form125.WindowState = I
                         End If
@@ -321,12 +320,12 @@ Partial Public Class Form14
                             I = form126.WindowState
                             form126.WindowState = FormWindowState.Maximized
                             form126.PictureBox1.Location = New Point(70, 70)
-                            z = Me.BackColor
+                            z = form126.BackColor
                             form126.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form126.PictureBox1.BackColor = z
+                            form126.BackColor = z
                             form126.PictureBox1.Location = New Point(0, 0)
                             form126.WindowState = I
                         End If
@@ -339,12 +338,12 @@ Partial Public Class Form14
                             I = form127.WindowState
                             form127.WindowState = FormWindowState.Maximized
                             form127.PictureBox1.Location = New Point(70, 70)
-                            z = Me.BackColor
+                            z = form127.BackColor
                             form127.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form127.PictureBox1.BackColor = z
+                            form127.BackColor = z
                             form127.PictureBox1.Location = New Point(0, 0)
                             form127.WindowState = I
                         End If
