@@ -243,7 +243,7 @@ Partial Public Class Form14
                     ' For the capture the picture is offset to (70, 70) on a white form.
                     ' Afterwards it is set back to (0, 0), not to a saved position.
                     form121.PictureBox1.Location = New System.Drawing.Point(70, 70)
-                    holdcolor4 = form121.PictureBox1.BackColor
+                    holdcolor4 = form121.BackColor
                     form121.BackColor = Color.White
                     ' DoEvents lets the maximized window, the moved picture and the white
                     ' background repaint before CaptureScreen runs. Moving the capture ahead of
@@ -253,7 +253,7 @@ Partial Public Class Form14
                     ' The capture happens while the window is still in its print layout. Print
                     ' follows it, and the layout is only restored after both.
                     PrintDocument1.Print()
-                    form121.PictureBox1.BackColor = holdcolor4
+                    form121.BackColor = holdcolor4
                     form121.PictureBox1.Location = New System.Drawing.Point(0, 0)
                     form121.WindowState = I
                 End If
@@ -277,12 +277,12 @@ Partial Public Class Form14
                     I = form122.WindowState
                     form122.WindowState = FormWindowState.Maximized
                     form122.PictureBox1.Location = New System.Drawing.Point(70, 70)
-                    holdcolor4 = form122.PictureBox1.BackColor
+                    holdcolor4 = form122.BackColor
                     form122.BackColor = Color.White
                     System.Windows.Forms.Application.DoEvents()
                     Call CaptureScreen()
                     PrintDocument1.Print()
-                    form122.PictureBox1.BackColor = holdcolor4
+                    form122.BackColor = holdcolor4
                     form122.PictureBox1.Location = New System.Drawing.Point(0, 0)
                     form122.WindowState = I
                 End If
@@ -306,12 +306,12 @@ Partial Public Class Form14
                     I = form123.WindowState
                     form123.WindowState = FormWindowState.Maximized
                     form123.PictureBox1.Location = New System.Drawing.Point(70, 70)
-                    holdcolor4 = form123.PictureBox1.BackColor
+                    holdcolor4 = form123.BackColor
                     form123.BackColor = Color.White
                     System.Windows.Forms.Application.DoEvents()
                     Call CaptureScreen()
                     PrintDocument1.Print()
-                    form123.PictureBox1.BackColor = holdcolor4
+                    form123.BackColor = holdcolor4
                     form123.PictureBox1.Location = New System.Drawing.Point(0, 0)
                     form123.WindowState = I
                 End If
@@ -335,12 +335,12 @@ Partial Public Class Form14
                     I = form124.WindowState
                     form124.WindowState = FormWindowState.Maximized
                     form124.PictureBox1.Location = New System.Drawing.Point(70, 70)
-                    holdcolor4 = form124.PictureBox1.BackColor
+                    holdcolor4 = form124.BackColor
                     form124.BackColor = Color.White
                     System.Windows.Forms.Application.DoEvents()
                     Call CaptureScreen()
                     PrintDocument1.Print()
-                    form124.PictureBox1.BackColor = holdcolor4
+                    form124.BackColor = holdcolor4
                     form124.PictureBox1.Location = New System.Drawing.Point(0, 0)
                     form124.WindowState = I
                 End If
@@ -364,12 +364,12 @@ Partial Public Class Form14
                     I = form125.WindowState
                     form125.WindowState = FormWindowState.Maximized
                     form125.PictureBox1.Location = New System.Drawing.Point(70, 70)
-                    holdcolor4 = form125.PictureBox1.BackColor
+                    holdcolor4 = form125.BackColor
                     form125.BackColor = Color.White
                     System.Windows.Forms.Application.DoEvents()
                     Call CaptureScreen()
                     PrintDocument1.Print()
-                    form125.PictureBox1.BackColor = holdcolor4
+                    form125.BackColor = holdcolor4
                     form125.PictureBox1.Location = New System.Drawing.Point(0, 0)
                     form125.WindowState = I
                 End If
@@ -393,12 +393,12 @@ Partial Public Class Form14
                     I = form126.WindowState
                     form126.WindowState = FormWindowState.Maximized
                     form126.PictureBox1.Location = New System.Drawing.Point(70, 70)
-                    holdcolor4 = form126.PictureBox1.BackColor
+                    holdcolor4 = form126.BackColor
                     form126.BackColor = Color.White
                     System.Windows.Forms.Application.DoEvents()
                     Call CaptureScreen()
                     PrintDocument1.Print()
-                    form126.PictureBox1.BackColor = holdcolor4
+                    form126.BackColor = holdcolor4
                     form126.PictureBox1.Location = New System.Drawing.Point(0, 0)
                     form126.WindowState = I
                 End If
@@ -422,12 +422,12 @@ Partial Public Class Form14
                     I = form127.WindowState
                     form127.WindowState = FormWindowState.Maximized
                     form127.PictureBox1.Location = New System.Drawing.Point(70, 70)
-                    holdcolor4 = form127.PictureBox1.BackColor
+                    holdcolor4 = form127.BackColor
                     form127.BackColor = Color.White
                     System.Windows.Forms.Application.DoEvents()
                     Call CaptureScreen()
                     PrintDocument1.Print()
-                    form127.PictureBox1.BackColor = holdcolor4
+                    form127.BackColor = holdcolor4
                     form127.PictureBox1.Location = New System.Drawing.Point(0, 0)
                     form127.WindowState = I
                 End If
