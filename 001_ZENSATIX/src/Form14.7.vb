@@ -31,7 +31,7 @@ Partial Public Class Form14
         If reportchart = "Hourly history" Then Interval = Str$(x / 3600) : spectrumtime = "hour" : sdc = Math.Sqrt(3600)
         If reportchart = "Daily history" Then Interval = Str$(x / 86400) : spectrumtime = "day" : sdc = Math.Sqrt(86400)
         ' This warns when the span is over 1200 chart units (Interval / 300 > 4).
-        If Val(monitortype) And (monitor = 0) And InStr(fly, "FFT") And (Val(Interval) / 300 > 4) Then
+        If Val(monitortype) <> 0 And (monitor = 0) And InStr(fly, "FFT") > 0 And (Val(Interval) / 300 > 4) Then
             MsgBox("WARNING! The time span of the chart is very large compared to the number of data points. The result will be values of the frequency scale that are too small to be valid. Verify that there are no large gaps of time and missing data before interpreting the chart.", MsgBoxStyle.Exclamation, zensatix)
         End If
 
