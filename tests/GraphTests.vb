@@ -280,4 +280,15 @@ Public Class GraphTests
         Assert.That(printalarm, [Is].EqualTo(""))
         Assert.That(form122.BackColor.ToArgb(), [Is].EqualTo(colour.ToArgb()))
     End Sub
+
+    <Test>
+    Public Sub MonitorSeriesWithOneDigitDayAndMonthNumberTheirPointsFromTheYearColumn()
+        File.WriteAllLines("HR_(BPM).dat", {"Most recent history", "30,30,1,1,1"}.Concat(Enumerable.Range(1, 30).Select(Function(k) "1,1," & k & "," & (60 + k Mod 5))))
+        WriteFiles("HR_(BPM).dat")
+        monitortype = "1"
+        Draw()
+        Assert.That(form121.Visible, [Is].True)
+        Assert.That(StartDataPoint, [Is].EqualTo(1))
+        Assert.That(LastDataPoint, [Is].EqualTo(30))
+    End Sub
 End Class

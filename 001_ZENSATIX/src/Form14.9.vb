@@ -503,18 +503,18 @@ Err_Renamed:
         End If
         If Val(monitortype) <> 0 Then
             If summarychart = "" Then
-                ' Mid(…, 7, 4) yields the year only when day and month are two characters
-                ' each. "05-03-2021" gives 2021, but "5-3-2021" gives 21.
-                StartDataPoint = Val(Mid(startdate, 7, 4))
-                LastDataPoint = Val(Mid(lastdat, 7, 4))
+                ' The year is the part after the last "-", whatever the width of day and
+                ' month: "05-03-2021" and "5-3-2021" both give 2021.
+                StartDataPoint = Val(Mid(startdate, InStrRev(startdate, "-") + 1))
+                LastDataPoint = Val(Mid(lastdat, InStrRev(lastdat, "-") + 1))
                 ' Both dates are cleared after use, so the next call must read them again.
                 startdate = ""
                 lastdat = ""
             End If
         ElseIf datesare = "yearly" Then
-            StartDataPoint = Val(Mid(startdate, 7, 4))
+            StartDataPoint = Val(Mid(startdate, InStrRev(startdate, "-") + 1))
             startdate = ""
-            LastDataPoint = Val(Mid(lastdat, 7, 4))
+            LastDataPoint = Val(Mid(lastdat, InStrRev(lastdat, "-") + 1))
             lastdat = ""
         End If
         ' The value range is split into eight steps. For example, sh 1200 and sl 400 give 100
