@@ -9,9 +9,9 @@ Partial Public Class Form14
 		Dim k, LastTIME As Object
 		k = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
 		LastTIME = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
-		' Math.Abs makes a wrap past midnight look like a large gap, so the wait ends early then.
+		' The seconds waited are counted modulo a day, so a wait across midnight lasts its full time.
 		' TimeString steps in whole seconds.
-		Do While Math.Abs(LastTIME - k) < XTIMEDelay
+		Do While (LastTIME - k + 86400) Mod 86400 < XTIMEDelay
 			LastTIME = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
 			' DoEvents keeps the form responsive during this busy wait.
 			System.Windows.Forms.Application.DoEvents()
