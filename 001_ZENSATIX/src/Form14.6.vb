@@ -376,12 +376,13 @@ Partial Public Class Form14
 ' Errors after labels 10303, 10304, 5583 or 5586 skip the failing statement and carry on; a data
 ' mail that the server refuses or cannot take leaves the data to be sent again. An error after
 ' 10306 jumps to 10307 so the port is closed. Any other error, such as a missing or short LOGON
-' or emailadd.exe, ends the method with file 1 closed.
+' or emailadd.exe, ends the method with file 1 closed. The error is read before events run: a
+' timer's routine run by DoEvents clears it.
 eventerror4:
-        Application.DoEvents()
         If Erl() = 5586 And TypeOf Err.GetException() Is SmtpException And subjecthead = "[" & zensatix & " Data] " Then sentonce = "no"
         If Erl() = 10303 Or Erl() = 10304 Or Erl() = 5583 Or Erl() = 5586 Then Resume Next
         If Erl() = 10306 Then Resume 10307
+        Application.DoEvents()
         FileClose(1)
     End Sub
 
