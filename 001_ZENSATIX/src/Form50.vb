@@ -1062,8 +1062,8 @@ L11:    ' end of special wait error trap
         elapsedtimein = next234
         ' A busy wait with DoEvents, so the countdown in TextBox1 repaints. It then goes back to
         ' L2 for the second length check.
-        Do While elapsedtimein - next234 < wait
-            TextBox1.Text = "Checking to see if a monitor for " & customname & " is running " & Str(wait - (elapsedtimein - next234)) & " seconds." & vbCrLf
+        Do While (elapsedtimein - next234 + 86400) Mod 86400 < wait
+            TextBox1.Text = "Checking to see if a monitor for " & customname & " is running " & Str(wait - (elapsedtimein - next234 + 86400) Mod 86400) & " seconds." & vbCrLf
             elapsedtimein = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
             System.Windows.Forms.Application.DoEvents()
         Loop
