@@ -1106,7 +1106,7 @@ L12:
             Resume Next
         End If
 
-        ' Labels 112, 114, 117, 1114, 1117, 1204 and 1206 all follow this pattern. While K is
+        ' Labels 112, 114, 117, 120, 1114, 1117, 1120, 1204 and 1206 all follow this pattern. While K is
         ' nonzero, the step retries from its label. Then the user is asked: Cancel closes the
         ' form, and any other answer resets K to 10 for another round.
         If Erl() = 112 And K Then
@@ -1153,6 +1153,7 @@ L12:
         End If
 
         If Erl() = 120 And K Then
+            K = K - 1
             Resume L5
         End If
         If Erl() = 120 Then
@@ -1195,6 +1196,7 @@ L12:
         End If
 
         If Erl() = 1120 And K Then
+            K = K - 1
             Resume L8
         End If
         If Erl() = 1120 Then
