@@ -116,6 +116,27 @@ Public Class OutputWindowTests
     End Sub
 
     <Test>
+    Public Sub SavedLooksComeBackWhereTheDecimalSeparatorIsAComma()
+        Dim folder As String = WorkFolder()
+        Dim window As ZENSATIX.Form2 = LookAt(folder, "report.txt", "text")
+        ' The window's own font is 8.25 points unscaled, saved as " 8.25".
+        window.mnuFormatS.PerformClick()
+        Dim size As Single = window.TextBox3.Font.Size
+        window.Close()
+        Dim restored As ZENSATIX.Form2 = LookAt(folder, "report.txt", "text")
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            restored.mnuFormatA.PerformClick()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.That(restored.Font.Size, [Is].EqualTo(8.25 * ZENSATIX.Module1.rsf).Within(0.1))
+        Assert.That(restored.TextBox3.Font.Size, [Is].EqualTo(size).Within(0.1))
+        restored.Close()
+    End Sub
+
+    <Test>
     Public Sub MainMenuPrintAndCopyTakeAllOutputWindowsAfterAClickOnTheDisplayArea()
         Dim folder As String = WorkFolder()
         Dim marker As String = "ALLWINDOWS" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()

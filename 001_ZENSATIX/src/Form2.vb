@@ -133,7 +133,7 @@ errhandl:
         BackColor = ColorTranslator.FromOle(fbcolor)
         ' The saved size is unscaled, so it is multiplied by rsf here. For example, 8 with rsf
         ' 1.25 gives 10 points.
-        Font = New Font(fname, (fsize * rsf))
+        Font = New Font(fname, (Val(fsize) * rsf))
         ' The style goes on in a second step, on top of the font built from name and size.
         Font = New Font(Font, fstyle)
         ForeColor = ColorTranslator.FromOle(ffcolor)
@@ -142,7 +142,7 @@ errhandl:
         myArray = Split(inputq, ",")
         fbcolor = myArray(0) : fname = myArray(1) : fsize = myArray(2) : fstyle = myArray(3) : ffcolor = myArray(6)
         TextBox1.BackColor = ColorTranslator.FromOle(fbcolor)
-        TextBox1.Font = New Font(fname, (fsize * rsf))
+        TextBox1.Font = New Font(fname, (Val(fsize) * rsf))
         TextBox1.Font = New Font(TextBox1.Font, fstyle)
         TextBox1.ForeColor = ColorTranslator.FromOle(ffcolor)
         inputq = LineInput(100)
@@ -151,7 +151,7 @@ errhandl:
 
         fbcolor = myArray(0) : fname = myArray(1) : fsize = myArray(2) : fstyle = myArray(3) : ffcolor = myArray(6)
         TextBox2.BackColor = ColorTranslator.FromOle(fbcolor)
-        TextBox2.Font = New Font(fname, (fsize * rsf))
+        TextBox2.Font = New Font(fname, (Val(fsize) * rsf))
         TextBox2.Font = New Font(TextBox2.Font, fstyle)
         TextBox2.ForeColor = ColorTranslator.FromOle(ffcolor)
         inputq = LineInput(100)
@@ -160,7 +160,7 @@ errhandl:
 
         fbcolor = myArray(0) : fname = myArray(1) : fsize = myArray(2) : fstyle = myArray(3) : ffcolor = myArray(6)
         TextBox3.BackColor = ColorTranslator.FromOle(fbcolor)
-        TextBox3.Font = New Font(fname, (fsize * rsf))
+        TextBox3.Font = New Font(fname, (Val(fsize) * rsf))
         TextBox3.Font = New Font(TextBox3.Font, fstyle)
         TextBox3.ForeColor = ColorTranslator.FromOle(ffcolor)
         FileClose(100)
