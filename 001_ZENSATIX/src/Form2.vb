@@ -65,6 +65,8 @@ Public Class Form2
             fileToPrint.Close()
         End If
 errhandl:
+        ' An error in printing comes here past the Close above; the reader is closed here too.
+        If fileToPrint IsNot Nothing Then fileToPrint.Close()
     End Sub
 
    
@@ -442,6 +444,7 @@ errhandl:
         End If
         fileToPrint.Close()
 errhandl:
+        If fileToPrint IsNot Nothing Then fileToPrint.Close()
     End Sub
 
     Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
