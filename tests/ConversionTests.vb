@@ -173,6 +173,26 @@ Public Class ConversionTests
     End Sub
 
     <Test>
+    Public Sub CustomizeRestoresTheSizesWhereTheDecimalSeparatorIsAComma()
+        WorkFolder()
+        Dim screen As ZENSATIX.Form4 = Conversion()
+        ' The form's 8.25 and TextBox1's 13.5 points, unscaled, are saved with a period.
+        screen.mnuS.PerformClick()
+        Dim sizes As Single() = {screen.Font.Size, screen.TextBox1.Font.Size}
+        screen.Button2.PerformClick()
+        Dim restored As ZENSATIX.Form4 = Conversion()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            restored.mnuFormatA.PerformClick()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.That({restored.Font.Size, restored.TextBox1.Font.Size}, [Is].EqualTo(sizes).Within(0.1))
+        restored.Button2.PerformClick()
+    End Sub
+
+    <Test>
     Public Sub CloseEndsTheScreen()
         Dim screen As ZENSATIX.Form4 = Conversion()
         screen.Button2.PerformClick()
