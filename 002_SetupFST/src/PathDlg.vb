@@ -28,7 +28,7 @@ Public Class PathDlg
                 Temp_Path = Mid(Temp_Path, 1, Len(Temp_Path) - 1)
             End If
         Else
-            MsgBox("Not a valid path." & vbCrLf & "Format is: c:\FolderName where foldername is constructed from the letters a-z.", MsgBoxStyle.Exclamation, Me.Text)
+            ' The message comes once, from the refusal below.
             IsValidPath = False
         End If
         I = 3
