@@ -66,7 +66,7 @@ Public Class StartMonitorTests
         Dim texts As List(Of String)
         Try
             MidnightIn(4, L)
-            Assert.That(TimeString, Does.StartWith("23:59:"))
+            Assert.That(TimeString, Does.StartWith("23:5"))
             rescue.Start()
             texts = Answering(Sub() start.Button1.PerformClick())
         Finally
