@@ -32,8 +32,8 @@ Partial Public Class Form17
     Friend WithEvents ComboBox8 As System.Windows.Forms.ComboBox
     Friend WithEvents ComboBox12 As System.Windows.Forms.ComboBox
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' On any runtime error, pending window messages are processed and execution continues with
-        ' the statement after the one that failed.
+        ' On a runtime error outside the rewrite of Client.his, pending window messages are
+        ' processed and execution continues with the statement after the one that failed.
         On Error GoTo err_Renamed
         Deletename = 0 : ComboBox1.Text = TextBox8.Text
         Dim find, Canonicalstr As String : Dim found As Integer : Dim Answer As Single : Dim namefind As String
@@ -44,6 +44,8 @@ Partial Public Class Form17
         ' An empty name gives "|" here, and a name with a leading space is also rejected.
         If namefind = " " Or namefind = "|" Then MsgBox("No name was selected", MsgBoxStyle.Exclamation, Module1.zensatix) : Exit Sub
         namefind = Mid(find, 1, InStr(find, "|") - 1) : found = 0
+        ' Until Client.his is replaced, an error leaves it and the client's folder as they are.
+        On Error GoTo unchanged
         FileOpen(1, Launchdir + "\Client.his", OpenMode.Input) : FileOpen(2, "temporar", OpenMode.Output)
         ' The first line is copied across without decoding or name matching, so it is never
         ' treated as a client record.
@@ -64,16 +66,19 @@ Partial Public Class Form17
             End If
         End While
         ' Both files must be closed before the temporary copy replaces Client.his.
-        FileClose(1, 2) : FileCopy("temporar", Launchdir + "\Client.his") : Kill("temporar")
+        FileClose(1, 2) : FileCopy("temporar", Launchdir + "\Client.his") : On Error GoTo err_Renamed : Kill("temporar")
         If found = 0 Then MsgBox("Name '" + namefind + "' was not found and no name was deleted.", MsgBoxStyle.Information, Module1.zensatix)
         Label23_Click(Nothing, Nothing)
-        Kill(Launchdir + "\" + Customfolder + "\*.*")
+        ' Only a deleted name's folder goes; a name not found shares at most its folder name.
+        If found = 1 Then Kill(Launchdir + "\" + Customfolder + "\*.*")
         ' RmDir only removes an empty folder, so its files are deleted first.
-        RmDir(Launchdir + "\" + Customfolder)
+        If found = 1 Then RmDir(Launchdir + "\" + Customfolder)
         Label10_Click(Nothing, Nothing)
         ComboBox1_SelectedIndexChanged(Nothing, Nothing)
         ComboBox2_SelectedIndexChanged(Nothing, Nothing)
         Exit Sub
+unchanged:
+        FileClose(1, 2) : MsgBox(Err.Description + Chr(13) + Chr(10) + "No name was deleted.", MsgBoxStyle.Exclamation, Module1.zensatix) : Exit Sub
 err_Renamed:
         Windows.Forms.Application.DoEvents() : Resume Next
     End Sub
@@ -121,6 +126,8 @@ err_Renamed:
         ' The check above counted leading spaces, so it is repeated after trimming. For example, "
         ' abcde" passes at 8 characters but is only 5 once trimmed.
         If Len(namefind) < 8 Then MsgBox("Name must be at least 8 characters long", MsgBoxStyle.Exclamation, Module1.zensatix) : Exit Sub
+        ' Until Client.his is replaced, an error leaves it as it is.
+        On Error GoTo unchanged
         found = 0 : add = "" : FileOpen(1, Launchdir + "\Client.his", OpenMode.Input) : FileOpen(2, "temporar", OpenMode.Output)
         Dim Canonicalstr As String = namefind
         ' The new name, encoded with the +7 shift, replaces the old first line of the file. The
@@ -144,7 +151,7 @@ err_Renamed:
                 For I = 1 To Len(Canonicalstr) : Mid(Canonicalstr, I, 1) = Chr(Asc(Mid(Canonicalstr, I, 1)) + 7) : Next I : PrintLine(2, Canonicalstr)
             End If
         End While
-        FileClose(1, 2) : FileCopy("temporar", Launchdir + "\Client.his") : Kill("temporar")
+        FileClose(1, 2) : FileCopy("temporar", Launchdir + "\Client.his") : On Error GoTo err_Renamed : Kill("temporar")
         If found = 0 Then
             ' The default record is chosen by the monitor type range. Outside 1 to 30 only the
             ' bare name is appended, and because it has no "|" the next rewrite drops it.
@@ -160,6 +167,8 @@ err_Renamed:
         End If
         Label10_Click(Nothing, Nothing)
         Exit Sub
+unchanged:
+        FileClose(1, 2) : MsgBox(Err.Description + Chr(13) + Chr(10) + "No name was added.", MsgBoxStyle.Exclamation, Module1.zensatix) : Exit Sub
 err_Renamed:
         Windows.Forms.Application.DoEvents() : Resume Next
 
