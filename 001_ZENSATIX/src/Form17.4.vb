@@ -402,6 +402,8 @@ ENDEXE:
 
         update12 = 0
 
+        ' Until Client.his is replaced, an error stops the save and leaves it as it is.
+        On Error GoTo unsaved
         FileOpen(1, launchdir & "\Client.his", OpenMode.Input)
         FileOpen(2, launchdir & "\temporar", OpenMode.Output)
 
@@ -435,6 +437,7 @@ ENDEXE:
         End If
         FileClose(1, 2)
         FileCopy(launchdir & "\temporar", launchdir & "\Client.his")
+        On Error GoTo oops
         Kill(launchdir & "\temporar")
         '******************UPDATE EXTERNAL CLIENTS LIST****************************************
         If update12 = 0 Then
@@ -447,6 +450,21 @@ ENDEXE:
             FileClose(1)
         End If
         '******************UPDATE EXTERNAL CLIENTS LIST****************************************
+        ' FILES is written for the type first, so the limits below go to this type's data files.
+        If InStr(customtype, "1") <> 0 Then
+            FileOpen(1, launchdir & "\" & "FILES", OpenMode.Output)
+            PrintLine(1, "1")
+            PrintLine(1, "HR_(BPM)" & ".dat")
+            FileClose(1)
+        End If
+
+        If InStr(customtype, "2") <> 0 Then
+            FileOpen(1, launchdir & "\" & "FILES", OpenMode.Output)
+            PrintLine(1, "2")
+            PrintLine(1, "SpO2%" & ".dat")
+            PrintLine(1, "HR_(BPM)" & ".dat")
+            FileClose(1)
+        End If
         FileOpen(1, launchdir & "\files", OpenMode.Input)
         Input(1, numberoffiles)
         FileClose(1)
@@ -470,6 +488,7 @@ ENDEXE:
 
             If kfiles <> "" And upln1 <> "" And upup1 <> "" Then
                 update12 = 0
+                On Error GoTo unsaved
                 FileOpen(1, launchdir & "\limits.lim", OpenMode.Input)
                 FileOpen(2, launchdir & "\temporar", OpenMode.Output)
                 Do While Not EOF(1)
@@ -482,6 +501,7 @@ ENDEXE:
                 Loop
                 FileClose(1, 2)
                 FileCopy(launchdir & "\temporar", launchdir & "\limits.lim")
+                On Error GoTo oops
                 Kill(launchdir & "\temporar")
                 If update12 = 0 Then
                     FileOpen(1, launchdir & "\limits.lim", OpenMode.Append)
@@ -531,20 +551,6 @@ ENDEXE:
         FileOpen(1, launchdir & "\rundes", OpenMode.Output)
         PrintLine(1, runitdes)
         FileClose(1)
-        If InStr(customtype, "1") <> 0 Then
-            FileOpen(1, launchdir & "\" & "FILES", OpenMode.Output)
-            PrintLine(1, "1")
-            PrintLine(1, "HR_(BPM)" & ".dat")
-            FileClose(1)
-        End If
-
-        If InStr(customtype, "2") <> 0 Then
-            FileOpen(1, launchdir & "\" & "FILES", OpenMode.Output)
-            PrintLine(1, "2")
-            PrintLine(1, "SpO2%" & ".dat")
-            PrintLine(1, "HR_(BPM)" & ".dat")
-            FileClose(1)
-        End If
 
         Label24_Click(Nothing, Nothing)
         '*************HERE NEW FILE IS OPENED*********************************
@@ -614,6 +620,10 @@ ENDEXE:
             End
         End If
 
+        Exit Sub
+unsaved:
+        FileClose(1, 2, 3)
+        MsgBox(Err.Description & vbCrLf & "The settings were not saved.", MsgBoxStyle.Exclamation, zensatix)
         Exit Sub
 oops:
         Application.DoEvents()
