@@ -198,6 +198,8 @@ Partial Public Class Form17
             Next
             If InStr(S, "|") <> 0 Then
                 ComboBox1.Items.Add(Mid(S, 1, InStr(S, "|") - 1))
+                ' The first listed record stands until one matches the first line.
+                If ComboBox1.Items.Count = 1 Then corporatestring = S
                 prefix8 = S
                 ' Field 1 is the name and field 2 is social. The loop then drops fields 2 to 5,
                 ' leaving field 6, the same field later read as customserial, to be stored as the
@@ -230,8 +232,8 @@ Partial Public Class Form17
         lastname = firstname + 14
         If lastname > numberofnames Then lastname = numberofnames
 
-        ' If no record matched, the first listed name is chosen. With an empty list, Items(0)
-        ' raises an error and the name from the first line stays.
+        ' If no record matched, the first listed name is chosen, with its record. With an empty
+        ' list, Items(0) raises an error and the name from the first line stays.
         If found = 0 Then
             ComboBox1.Text = CStr(ComboBox1.Items(0))
         End If
@@ -532,10 +534,10 @@ Partial Public Class Form17
 
                 S = Mid(S, InStr(S, "|") + 1)
 
-                ' The optional automatic-search and number-search pair is assumed present if
-                ' "AUTO", "R" or "T" occurs anywhere in the rest of the record, not only in the
-                ' next field.
-                If InStr(S, "AUTO") > 0 Or InStr(S, "R") > 0 Or InStr(S, "T") > 0 Then
+                ' The optional automatic-search and number-search pair is taken as present if
+                ' "AUTO", "R" or "T" occurs in the next field.
+                prefix8 = Mid(S, 1, InStr(S, "|") - 1)
+                If InStr(prefix8, "AUTO") > 0 Or InStr(prefix8, "R") > 0 Or InStr(prefix8, "T") > 0 Then
                     customautomaticsearch = Mid(S, 1, InStr(S, "|") - 1)
 
                     S = Mid(S, InStr(S, "|") + 1)
