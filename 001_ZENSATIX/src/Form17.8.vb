@@ -88,7 +88,7 @@ Partial Public Class Form17
         "The preselected choices that follow are for a person who is at rest, sitting down or sleeping. " & _
         "If the person being monitored will be walking around or exercising, their pulse will normally rise far above their resting pulse. " & _
         "In that case select the WALK ABOUT MODE. This will avoid excessive false alarms from occurring. " & _
-        "The lower pulse limit will be set to 50 bpm, but there will be no effective upper limit. " & _
+        "The lower pulse limit will be set to " & t2 & " bpm, but there will be no effective upper limit. " & _
         "An alarm will still be activated if there is a large sudden change (increase or decrease), greater than the preset limits on the standard deviation chart."
         t4 = ""
         t1 = "Heart rate chart control limits:"
@@ -112,7 +112,7 @@ Partial Public Class Form17
         If ComboBox4.Text = "Over 16 years old" And RadioButton1.Checked = True Then t4 = " 50 to 90"
         If ComboBox4.Text = "Over 16 years old" And RadioButton2.Checked = True Then t4 = " 55 to 95"
         If ComboBox4.Text = "Walk about mode" And RadioButton1.Checked = True Then t4 = " 50 to 250"
-        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then t4 = " 50 to 250"
+        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then t4 = " 55 to 250"
         t5 = t3 & vbCrLf & vbCrLf & t1 & t4 & " bpm"
         ' The same customtype rule decides which stored limits are heart rate and which are
         ' oxygen. When both digits are present, the "2" text replaces the "1" text.
@@ -153,7 +153,7 @@ Partial Public Class Form17
         "The preselected choices that follow are for a person who is at rest, sitting down or sleeping. " & _
         "If the person being monitored will be walking around or exercising, their pulse will normally rise far above their resting pulse. " & _
         "In that case select the WALK ABOUT MODE. This will avoid excessive false alarms from occurring. " & _
-        "The lower pulse limit will be set to 50 bpm, but there will be no effective upper limit. " & _
+        "The lower pulse limit will be set to " & t2 & " bpm, but there will be no effective upper limit. " & _
         "An alarm will still be activated if there is a large sudden change (increase or decrease), greater than the preset limits on the standard deviation chart."
         t4 = ""
         t1 = "Heart rate chart control limits:"
@@ -174,7 +174,7 @@ Partial Public Class Form17
         If ComboBox4.Text = "Over 16 years old" And RadioButton1.Checked = True Then t4 = " 50 to 90"
         If ComboBox4.Text = "Over 16 years old" And RadioButton2.Checked = True Then t4 = " 55 to 95"
         If ComboBox4.Text = "Walk about mode" And RadioButton1.Checked = True Then t4 = " 50 to 250"
-        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then t4 = " 50 to 250"
+        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then t4 = " 55 to 250"
         t5 = t3 & vbCrLf & vbCrLf & t1 & t4 & " bpm"
         If InStr(customtype, "1") <> 0 Then t6 = vbCrLf & vbCrLf & "The current settings are Heart rate: " & lowerlimit1 & " to " & upperlimit1 & " bpm"
         If InStr(customtype, "2") <> 0 Then t6 = vbCrLf & vbCrLf & "The current settings are" & vbCrLf & _
@@ -211,7 +211,7 @@ Partial Public Class Form17
         ' Walk about mode uses 250 as the upper bound for both sexes. This is the "no effective
         ' upper limit" described in the help text.
         If ComboBox4.Text = "Walk about mode" And RadioButton1.Checked = True Then lower = "50" : upper = "250"
-        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then lower = "50" : upper = "250"
+        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then lower = "55" : upper = "250"
         ' Where the limits go depends on customtype. With "1", lowerlimit1/upperlimit1 hold the
         ' heart rate. With "2", they hold oxygen saturation fixed at 94 to 100, and
         ' lowerlimit2/upperlimit2 hold the heart rate. If customtype contains both digits, the "2"
@@ -235,7 +235,7 @@ Partial Public Class Form17
         "The preselected choices that follow are for a person who is at rest, sitting down or sleeping. " & _
         "If the person being monitored will be walking around or exercising, their pulse will normally rise far above their resting pulse. " & _
         "In that case select the WALK ABOUT MODE. This will avoid excessive false alarms from occurring. " & _
-        "The lower pulse limit will be set to 50 bpm, but there will be no effective upper limit. " & _
+        "The lower pulse limit will be set to " & t2 & " bpm, but there will be no effective upper limit. " & _
         "An alarm will still be activated if there is a large sudden change (increase or decrease), greater than the preset limits on the standard deviation chart."
         t4 = ""
         t1 = "Heart rate chart control limits:"
@@ -256,7 +256,7 @@ Partial Public Class Form17
         If ComboBox4.Text = "Over 16 years old" And RadioButton1.Checked = True Then t4 = " 50 to 90"
         If ComboBox4.Text = "Over 16 years old" And RadioButton2.Checked = True Then t4 = " 55 to 95"
         If ComboBox4.Text = "Walk about mode" And RadioButton1.Checked = True Then t4 = " 50 to 250"
-        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then t4 = " 50 to 250"
+        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then t4 = " 55 to 250"
         t5 = t3 & vbCrLf & vbCrLf & t1 & t4 & " bpm"
         If InStr(customtype, "1") <> 0 Then t6 = vbCrLf & vbCrLf & "The current settings are Heart rate: " & lowerlimit1 & " to " & upperlimit1 & " bpm"
         If InStr(customtype, "2") <> 0 Then t6 = vbCrLf & vbCrLf & "The current settings are" & vbCrLf & _

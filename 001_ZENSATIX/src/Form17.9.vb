@@ -306,9 +306,9 @@ Partial Public Class Form17
         If ComboBox4.Text = "Over 16 years old" And RadioButton1.Checked = True Then a1 = "50" : a2 = "90"
         If ComboBox4.Text = "Over 16 years old" And RadioButton2.Checked = True Then a1 = "55" : a2 = "95"
         ' Walk about mode uses an upper limit of 250, which in effect removes the upper alarm.
-        ' Only the lower limit of 50 still applies.
+        ' Only the lower limit still applies: 50, or 55 for RadioButton2, as the help text says.
         If ComboBox4.Text = "Walk about mode" And RadioButton1.Checked = True Then a1 = "50" : a2 = "250"
-        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then a1 = "50" : a2 = "250"
+        If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then a1 = "55" : a2 = "250"
         TextBox1.Text = UserChoice & vbCrLf & vbCrLf & namefound & a1 & " " & a2 & " bpm"
         ' A type 1 device has one channel, so the pulse limits go into set 1.
         If InStr(customtype, "1") Then lowerlimit1 = a1 : upperlimit1 = a2
