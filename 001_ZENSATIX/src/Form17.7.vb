@@ -25,6 +25,8 @@ Partial Public Class Form17
         If custombaudrate = "115200" Then baud = "9"
 
 
+        ' An error (a LOGON of fewer than nine lines) closes both files and leaves LOGON as it is.
+        On Error GoTo shut
         FileOpen(1, launchdir & "\LOGON", OpenMode.Input)
         FileOpen(2, launchdir & "\temporar", OpenMode.Output)
 
@@ -251,6 +253,9 @@ Partial Public Class Form17
 
         ' FileCopy replaces LOGON with the rewritten lines. The scratch file is left in place.
         FileCopy(launchdir & "\temporar", launchdir & "\LOGON")
+        Exit Sub
+shut:
+        FileClose(1, 2)
 
     End Sub
 
