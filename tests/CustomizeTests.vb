@@ -46,6 +46,11 @@ Public Class CustomizeTests
         Return File.ReadAllText(Path.Combine(folder, name))
     End Function
 
+    ' Client.his keeps every line with each character shifted up by 7.
+    Private Sub WriteClients(ByVal ParamArray lines As String())
+        File.WriteAllLines(Path.Combine(folder, "Client.his"), lines.Select(Function(l) New String(l.Select(Function(c) Chr(Asc(c) + 7)).ToArray())))
+    End Sub
+
     <Test>
     Public Sub CustomizeOpensLaidOutWithTheDemoClient()
         Dim seen As New List(Of String)
@@ -262,5 +267,87 @@ Public Class CustomizeTests
         Assert.That(screen.TextBox1.Text, Does.EndWith("Heart rate chart control limits: 50 to 90 bpm" & vbCrLf & vbCrLf & "The current settings are Heart rate: 50 to 90 bpm"))
         Raise(screen.GroupBox1, "OnMouseMove", hover)
         Assert.That(screen.TextBox1.Text, Does.StartWith("General instructions."))
+    End Sub
+
+    <Test>
+    Public Sub WalkAboutModeKeepsTheFemaleLowerLimitThatItsHelpGives()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        screen.RadioButton2.PerformClick()
+        screen.ComboBox4.Text = "Walk about mode"
+        Assert.That(screen.TextBox1.Text, Does.Contain("The lower pulse limit will be set to 55 bpm"))
+        Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(Saved("limits.lim"), Does.StartWith("HR_(BPM) 55 250" & vbCrLf))
+        ' The same limit when Female is clicked after the age group.
+        screen.RadioButton1.PerformClick()
+        screen.RadioButton2.PerformClick()
+        Raise(screen.Label8, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 1, 1, 0))
+        Assert.That(screen.TextBox1.Text, Does.Contain("The lower pulse limit will be set to 55 bpm").And.Contain("control limits: 55 to 250 bpm"))
+        Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(Saved("limits.lim"), Does.StartWith("HR_(BPM) 55 250" & vbCrLf))
+    End Sub
+
+    <Test>
+    Public Sub StoredSettingsAreShownAsTheyWereSaved()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        screen.ComboBox3.Text = "05"
+        screen.ComboBox7.Text = "10"
+        screen.ComboBox6.Text = "30"
+        Answering(Sub() screen.Button3.PerformClick())
+        screen.Close()
+        ' A first line that names no client: the first client is shown with its own settings.
+        Dim lines As String() = File.ReadAllLines(Path.Combine(folder, "Client.his"))
+        lines(0) = ""
+        File.WriteAllLines(Path.Combine(folder, "Client.his"), lines)
+        screen = Customize()
+        Assert.That({screen.TextBox8.Text, screen.ComboBox3.Text, screen.ComboBox7.Text, screen.ComboBox6.Text}, [Is].EqualTo({"Demo Patient", "05", "10", "30"}))
+        screen.Close()
+        ' A record in the older form, without the search pair, whose e-mail holds a capital R.
+        WriteClients("Old Record Person", "Old Record Person||||1 Wireless heart monitor|05|||Yes|Yes|7|Number of breaches|4|9|30|Minutes|0||Ruth@example.org|||||||||||03|19200|||||||||||||||||||||||||1,1,1|0a")
+        screen = Customize()
+        Assert.That({screen.TextBox8.Text, screen.ComboBox10.Text, screen.ComboBox5.Text, screen.ComboBox7.Text, screen.ComboBox6.Text}, [Is].EqualTo({"Old Record Person", "7", "Number of breaches", "4", "9"}))
+    End Sub
+
+    <Test>
+    Public Sub ChangingTheMonitorTypeSavesTheLimitsOfItsDataFiles()
+        Dim screen As ZENSATIX.Form17 = Customize()
+        screen.ComboBox2.Text = "2 Wireless pulse oximeter"
+        Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(Saved("FILES"), [Is].EqualTo("2" & vbCrLf & "SpO2%.dat" & vbCrLf & "HR_(BPM).dat" & vbCrLf))
+        ' Back to the heart monitor on the same screen: the heart rate limits go to HR_(BPM).
+        screen.ComboBox2.SelectedIndex = 0
+        screen.ComboBox4.Text = "Newborn"
+        Answering(Sub() screen.Button3.PerformClick())
+        Assert.That(Saved("FILES"), [Is].EqualTo("1" & vbCrLf & "HR_(BPM).dat" & vbCrLf))
+        Assert.That(Saved("limits.lim"), Does.StartWith("HR_(BPM) 70 170" & vbCrLf))
+    End Sub
+
+    <Test>
+    Public Sub DeletingANameNotInTheListKeepsTheFolderOfTheNameThatSharesIt()
+        edition = "PROFESSIONAL EDITION"
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Answering(Sub() screen.Button3.PerformClick())
+        screen.TextBox8.Text = "Demo Patients"
+        Dim seen As List(Of String) = Answering(Sub() screen.Button1.PerformClick(), Answer(DialogResult.Yes))
+        Assert.That(seen.Last(), Does.Contain("Name 'Demo Patients' was not found and no name was deleted."))
+        Assert.That(File.Exists(Path.Combine(folder, "DteamPoa", "rundes")), [Is].True)
+    End Sub
+
+    ' A file that cannot be read stops the job with a message, in place of looping for ever.
+    <Test, Timeout(20000)>
+    Public Sub AFileThatCannotBeReadStopsSaveDeleteAndAdd()
+        edition = "PROFESSIONAL EDITION"
+        Dim screen As ZENSATIX.Form17 = Customize()
+        Answering(Sub() screen.Button3.PerformClick())
+        File.Delete(Path.Combine(folder, "limits.lim"))
+        Assert.That(Answering(Sub() screen.Button3.PerformClick(), Answer(DialogResult.Yes)).Last(), Does.Contain("The settings were not saved."))
+        Dim before As String = Saved("Client.his")
+        Using other As New FileStream(Path.Combine(folder, "Client.his"), FileMode.Open, FileAccess.Read, FileShare.None)
+            Dim seen As List(Of String) = Answering(Sub() screen.Button1.PerformClick(), Answer(DialogResult.Yes))
+            Assert.That(seen.Last(), Does.Contain("No name was deleted."))
+            screen.TextBox8.Text = "Second Person"
+            Assert.That(Answering(Sub() screen.Button2.PerformClick()).Single(), Does.Contain("No name was added."))
+        End Using
+        Assert.That(Saved("Client.his"), [Is].EqualTo(before))
+        Assert.That(File.Exists(Path.Combine(folder, "DteamPoa", "rundes")), [Is].True)
     End Sub
 End Class
