@@ -99,6 +99,27 @@ Public Class ForecastTests
         Assert.That(File.Exists("RESID2") And File.Exists("FITTED2"))
     End Sub
 
+    ' Window 1 of SALES (points 45 to 108) as Form7 leaves it in WORK1: its discrete Fourier
+    ' transform, Int(64/2)+1 lines "re,im".
+    <Test>
+    Public Sub AWindowOf64PointsIsTransformedWhole()
+        Dim main As ZENSATIX.Form1 = Folder(64)
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), [Is].Empty)
+        Dim rows As String() = File.ReadAllLines("SALES.DAT")
+        Dim work As String() = File.ReadAllLines("WORK1")
+        For k As Integer = 0 To 32
+            Dim re As Double = 0, im As Double = 0
+            For j As Integer = 0 To 63
+                Dim x As Double = Val(rows(2 + 44 + j).Split(","c)(3))
+                re += x * Math.Cos(2 * Math.PI * j * k / 64)
+                im -= x * Math.Sin(2 * Math.PI * j * k / 64)
+            Next
+            Dim line As String() = work(k).Split(","c)
+            Assert.That(Val(line(0)), [Is].EqualTo(re).Within(1.0), "re " & k)
+            Assert.That(Val(line(1)), [Is].EqualTo(im).Within(1.0), "im " & k)
+        Next
+    End Sub
+
     <Test>
     Public Sub AFileInErrorOpensInFileOperationsWhereItIsCorrectedAndSaved()
         Dim main As ZENSATIX.Form1 = Folder(12)

@@ -435,7 +435,7 @@ NextIw:
 ' Twiddles are rotated by 45 degrees using rthlf.
 NextL:
         lIdx = lIdx + np1tw
-        If lIdx > np1 Then GoTo 3290
+        If lIdx > lmax Then GoTo 3290
 2360:   m = lIdx
 2370:   If mmax - np1 <= 0 Then GoTo 2610
 2380:   fval = 4
