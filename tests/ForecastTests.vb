@@ -120,6 +120,19 @@ Public Class ForecastTests
         Next
     End Sub
 
+    ' SALES grows from 201 to 320 with a spread of ten times the fourth root of its level; the code
+    ' "0*" asks Model Parameters for the power exponent that steadies the spread, near 1 - 1/4
+    ' (0.64 for these 120 points).
+    <Test>
+    Public Sub AnEstimatedPowerExponentSteadiesTheSpread()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Series("SALES.DAT", "120,108,12,0*,18", Function(i) 200 + i + 10 * (200 + i) ^ 0.25 * Math.Sin(i * 1.7))
+        Answering(Sub() main.mnuCalculateModel.PerformClick())
+        ' The parameter file's header keeps the code that the model was calculated with.
+        Dim code As String = File.ReadAllLines("SP.PW")(0).Split(","c)(1).Split("+"c)(0)
+        Assert.That(Val(Mid(code, 2)), [Is].InRange(0.55, 0.8))
+    End Sub
+
     <Test>
     Public Sub AFileInErrorOpensInFileOperationsWhereItIsCorrectedAndSaved()
         Dim main As ZENSATIX.Form1 = Folder(12)

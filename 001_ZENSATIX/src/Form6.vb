@@ -1096,7 +1096,7 @@ L50:
                 Else
 2940:
                     ylog = Math.Log(zpt)
-                    ylogs = 2 * ylog
+                    ylogs = ylog * ylog
                     rlog = Math.Log(oval(i))
 2950:
                     xpt = xpt + ylog * rlog
