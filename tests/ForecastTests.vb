@@ -133,6 +133,16 @@ Public Class ForecastTests
         Assert.That(Val(Mid(code, 2)), [Is].InRange(0.55, 0.8))
     End Sub
 
+    ' A folder named WORK1 stands where the transformed series is written.
+    <Test>
+    Public Sub AWorkFileThatCannotBeWrittenIsReported()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Directory.CreateDirectory("WORK1")
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), Has.Some.Contains("disk drive may be full"))
+        Assert.That(errors, [Is].EqualTo(1))
+        Assert.That(Directory.GetFiles(".", "*.PW"), [Is].Empty)
+    End Sub
+
     <Test>
     Public Sub AFileInErrorOpensInFileOperationsWhereItIsCorrectedAndSaved()
         Dim main As ZENSATIX.Form1 = Folder(12)

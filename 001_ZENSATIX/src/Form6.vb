@@ -1174,7 +1174,6 @@ L57:
         If Erl() = 980 Then Resume L14
 3710:
         If Erl() = 1120 Then Resume L22
-        If Erl() = 1200 Then Resume L25
         If Erl() = 1300 Then Resume L29
         If Erl() = 2215 Then Resume L33
         If Erl() = 2216 And Err.Number <> 53 Then Resume L34
