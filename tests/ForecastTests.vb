@@ -133,6 +133,22 @@ Public Class ForecastTests
         Assert.That(Val(Mid(code, 2)), [Is].InRange(0.55, 0.8))
     End Sub
 
+    ' PRICE runs from -92 to -44; its code "0t" divides each value, shifted by the offset that
+    ' makes it positive, by the square root of its position. The fitted values come back on the
+    ' scale of the data (not hundreds below it).
+    <Test>
+    Public Sub FittedValuesOfANegativeSeriesDividedByPositionAreOnItsScale()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Series("PRICE.DAT", "120,108,12,0t,18", Function(i) -80 + 0.2 * i + 10 * Math.Cos(i * Math.PI / 6) + 2 * Math.Cos(i * 2.3))
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), [Is].Empty)
+        Dim rows As String() = File.ReadAllLines("PRICE.DAT")
+        Dim fitted As String() = File.ReadAllLines("FITTED2")
+        ' Fitted value I (after FITTED2's name line) stands at position 12 + 1 + I.
+        For I As Integer = 1 To 108 - 12 - 1
+            Assert.That(Val(fitted(I)), [Is].EqualTo(Val(rows(1 + 13 + I).Split(","c)(3))).Within(20.0), "position " & (13 + I))
+        Next
+    End Sub
+
     ' A folder named WORK1 stands where the transformed series is written.
     <Test>
     Public Sub AWorkFileThatCannotBeWrittenIsReported()

@@ -1061,15 +1061,15 @@ UndoTransforms:
             If p1 <> 0 Then
 5380:           jf = (mf - 1) * NO
                 For I = 1 To NO
-                    ' Inverse of the forward transform: (p*y)^(1/p) - offset, times position^root.
-                    ' y = 8 with p = 0.5 gives 4^2 = 16. Fitted values sit at series position t +
-                    ' 1 + I.
-                    df(jf + I) = (((pti(mf) * df(jf + I)) ^ (1 / pti(mf))) - offset(mf)) * ((t + 1 + I) ^ root(mf))
+                    ' Inverse of the forward transform: (p*y*position^root)^(1/p) - offset.
+                    ' y = 8 with p = 0.5 and root 0 gives 4^2 = 16. Fitted values sit at series
+                    ' position t + 1 + I.
+                    df(jf + I) = ((pti(mf) * df(jf + I) * ((t + 1 + I) ^ root(mf))) ^ (1 / pti(mf))) - offset(mf)
                 Next I
             Else
 5400:           For I = 1 To nr
                     J = (mf - 1) * nr + I
-                    df(J) = (((pti(mf) * df(J)) ^ (1 / pti(mf))) - offset(mf)) * ((nh + I) ^ root(mf))
+                    df(J) = ((pti(mf) * df(J) * ((nh + I) ^ root(mf))) ^ (1 / pti(mf))) - offset(mf)
                 Next I
             End If
 5410:   Next mf
