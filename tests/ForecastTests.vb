@@ -159,6 +159,15 @@ Public Class ForecastTests
         Assert.That(Directory.GetFiles(".", "*.PW"), [Is].Empty)
     End Sub
 
+    ' A folder named RESID2 stands where the fit writes the residuals of PRICE.
+    <Test>
+    Public Sub AResidualFileThatCannotBeWrittenIsReported()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Directory.CreateDirectory("RESID2")
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), Has.Some.Contains("disk drive may be full"))
+        Assert.That(errors, [Is].EqualTo(1))
+    End Sub
+
     <Test>
     Public Sub AFileInErrorOpensInFileOperationsWhereItIsCorrectedAndSaved()
         Dim main As ZENSATIX.Form1 = Folder(12)

@@ -2520,29 +2520,29 @@ ErrorHandler:
             Resume 150
         End If
         If Erl() = 1532 And Err.Number <> 53 Then Resume 1532
-        If Erl() = 1535 Then Resume 1535
+        If Erl() = 1535 Then Resume 15470
         If Erl() = 555 And Err.Number <> 53 Then Resume 555
         If Erl() = 1630 Then Resume 1630
         If Erl() = 1165 And Err.Number <> 53 Then Resume 1165
-        If Erl() = 2370 Then Resume 2370
-        If Erl() = 2400 Then Resume 2400
-        If Erl() = 2405 Then Resume 2405
+        If Erl() = 2370 Then Resume 15470
+        If Erl() = 2400 Then Resume 15470
+        If Erl() = 2405 Then Resume 15470
         If Erl() = 1390 Then Resume 1390
         If Erl() = 2480 Then Resume 2480
-        If Erl() = 2360 Then Resume 2360
+        If Erl() = 2360 Then Resume 15470
         If Erl() = 5420 And Err.Number <> 53 Then Resume 5420
         If Erl() = 6485 Then
             FileClose(tf + 2 + mf)
-            Resume 6485
+            Resume 15470
         End If
-        If Erl() = 6486 Then Resume 6486
-        If Erl() = 6730 Then Resume 6730
+        If Erl() = 6486 Then Resume 15470
+        If Erl() = 6730 Then Resume 15470
         If Erl() = 6731 Then
             FileClose(102)
-            Resume 6731
+            Resume 15470
         End If
-        If Erl() = 7185 Then Resume 7185
-        If Erl() = 8651 Then Resume 8651
+        If Erl() = 7185 Then Resume 15470
+        If Erl() = 8651 Then Resume 15470
         ' Failures in the power or fitting steps keep the plain fitted values (w = 1, q = 0)
         ' instead of stopping the run.
         If Erl() = 5690 Or Erl() = 5700 Then
