@@ -957,7 +957,7 @@ ErrorHandler:
 6370:   nowTime = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
         ' TimeString has one-second resolution, so the wait lasts between 4 and 5 seconds of real
         ' time.
-        If nowTime - startTime >= waitTime Then GoTo 6390
+        If (nowTime - startTime + 86400) Mod 86400 >= waitTime Then GoTo 6390
 6380:   GoTo 6370
 6390:   If CallFrom = 60001 Then
             CallFrom = 0

@@ -2622,7 +2622,7 @@ ErrorHandler:
         ' Busy-waits d seconds, comparing seconds since midnight taken from TimeString.
         Do
 15610:      xtime2 = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
-        Loop Until xtime2 - xtime1 >= d
+        Loop Until (xtime2 - xtime1 + 86400) Mod 86400 >= d
 15620:  If CallFrom = 14520 Then CallFrom = 0 : GoTo 14521
         If CallFrom = 2310 Then CallFrom = 0 : GoTo 2311
     End Sub

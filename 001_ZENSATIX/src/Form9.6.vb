@@ -196,6 +196,7 @@ eRRORhANDLER:
         xtime1 = (Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2)))
         While (xtime2 - xtime1) < d
             xtime2 = (Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2)))
+            If xtime2 < xtime1 Then xtime2 = xtime2 + 86400
         End While
     End Sub
 
