@@ -149,6 +149,16 @@ Public Class ForecastTests
         Next
     End Sub
 
+    ' PRICE crosses zero, so some of its percentage errors run to thousands.
+    <Test>
+    Public Sub ASeriesCrossingZeroIsFitted()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Series("PRICE.DAT", "120,108,12,01,18", Function(i) -20 + 0.2 * i + 10 * Math.Cos(i * Math.PI / 6) + 2 * Math.Cos(i * 2.3))
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), [Is].Empty)
+        Assert.That(errors, [Is].EqualTo(0))
+        Assert.That(form28.TextBox3.Text, Does.Contain("ANALYSIS OF VARIANCE").And.Contain(" 9999.999"))
+    End Sub
+
     ' A folder named WORK1 stands where the transformed series is written.
     <Test>
     Public Sub AWorkFileThatCannotBeWrittenIsReported()

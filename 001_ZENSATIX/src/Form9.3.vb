@@ -1353,12 +1353,13 @@ ResidualsDone:
                 ' for the second chart.
                 fw1(jf + I) = df(jf + I)
                 form2textbox3 = form2textbox3 & Space(9 - Len(Format(dt(ja + I), "####0.000"))) & Format(dt(ja + I), "####0.000") & "  "
-                ' A zero actual value would divide by zero, so its percentage error is shown as
-                ' 9999.999.
+                ' A zero actual value would divide by zero, and a percentage wider than its 8
+                ' columns would not fit, so either is shown as 9999.999.
                 If zi(ja + I) = 0 Then
                     x = 9999.999
                 Else
                     x = (dt(ja + I) * 100) / zi(ja + I)
+                    If x > 9999.999 Or x < -999.999 Then x = 9999.999
                 End If
 6280:           form2textbox3 = form2textbox3 & Space(8 - Len(Format(x, "###0.000"))) & Format(x, "###0.000") & vbNewLine
             Next I
