@@ -99,6 +99,85 @@ Public Class ForecastTests
         Assert.That(File.Exists("RESID2") And File.Exists("FITTED2"))
     End Sub
 
+    ' Window 1 of SALES (points 45 to 108) as Form7 leaves it in WORK1: its discrete Fourier
+    ' transform, Int(64/2)+1 lines "re,im".
+    <Test>
+    Public Sub AWindowOf64PointsIsTransformedWhole()
+        Dim main As ZENSATIX.Form1 = Folder(64)
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), [Is].Empty)
+        Dim rows As String() = File.ReadAllLines("SALES.DAT")
+        Dim work As String() = File.ReadAllLines("WORK1")
+        For k As Integer = 0 To 32
+            Dim re As Double = 0, im As Double = 0
+            For j As Integer = 0 To 63
+                Dim x As Double = Val(rows(2 + 44 + j).Split(","c)(3))
+                re += x * Math.Cos(2 * Math.PI * j * k / 64)
+                im -= x * Math.Sin(2 * Math.PI * j * k / 64)
+            Next
+            Dim line As String() = work(k).Split(","c)
+            Assert.That(Val(line(0)), [Is].EqualTo(re).Within(1.0), "re " & k)
+            Assert.That(Val(line(1)), [Is].EqualTo(im).Within(1.0), "im " & k)
+        Next
+    End Sub
+
+    ' SALES grows from 201 to 320 with a spread of ten times the fourth root of its level; the code
+    ' "0*" asks Model Parameters for the power exponent that steadies the spread, near 1 - 1/4
+    ' (0.64 for these 120 points).
+    <Test>
+    Public Sub AnEstimatedPowerExponentSteadiesTheSpread()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Series("SALES.DAT", "120,108,12,0*,18", Function(i) 200 + i + 10 * (200 + i) ^ 0.25 * Math.Sin(i * 1.7))
+        Answering(Sub() main.mnuCalculateModel.PerformClick())
+        ' The parameter file's header keeps the code that the model was calculated with.
+        Dim code As String = File.ReadAllLines("SP.PW")(0).Split(","c)(1).Split("+"c)(0)
+        Assert.That(Val(Mid(code, 2)), [Is].InRange(0.55, 0.8))
+    End Sub
+
+    ' PRICE runs from -92 to -44; its code "0t" divides each value, shifted by the offset that
+    ' makes it positive, by the square root of its position. The fitted values come back on the
+    ' scale of the data (not hundreds below it).
+    <Test>
+    Public Sub FittedValuesOfANegativeSeriesDividedByPositionAreOnItsScale()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Series("PRICE.DAT", "120,108,12,0t,18", Function(i) -80 + 0.2 * i + 10 * Math.Cos(i * Math.PI / 6) + 2 * Math.Cos(i * 2.3))
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), [Is].Empty)
+        Dim rows As String() = File.ReadAllLines("PRICE.DAT")
+        Dim fitted As String() = File.ReadAllLines("FITTED2")
+        ' Fitted value I (after FITTED2's name line) stands at position 12 + 1 + I.
+        For I As Integer = 1 To 108 - 12 - 1
+            Assert.That(Val(fitted(I)), [Is].EqualTo(Val(rows(1 + 13 + I).Split(","c)(3))).Within(20.0), "position " & (13 + I))
+        Next
+    End Sub
+
+    ' PRICE crosses zero, so some of its percentage errors run to thousands.
+    <Test>
+    Public Sub ASeriesCrossingZeroIsFitted()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Series("PRICE.DAT", "120,108,12,01,18", Function(i) -20 + 0.2 * i + 10 * Math.Cos(i * Math.PI / 6) + 2 * Math.Cos(i * 2.3))
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), [Is].Empty)
+        Assert.That(errors, [Is].EqualTo(0))
+        Assert.That(form28.TextBox3.Text, Does.Contain("ANALYSIS OF VARIANCE").And.Contain(" 9999.999"))
+    End Sub
+
+    ' A folder named WORK1 stands where the transformed series is written.
+    <Test>
+    Public Sub AWorkFileThatCannotBeWrittenIsReported()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Directory.CreateDirectory("WORK1")
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), Has.Some.Contains("disk drive may be full"))
+        Assert.That(errors, [Is].EqualTo(1))
+        Assert.That(Directory.GetFiles(".", "*.PW"), [Is].Empty)
+    End Sub
+
+    ' A folder named RESID2 stands where the fit writes the residuals of PRICE.
+    <Test>
+    Public Sub AResidualFileThatCannotBeWrittenIsReported()
+        Dim main As ZENSATIX.Form1 = Folder(12)
+        Directory.CreateDirectory("RESID2")
+        Assert.That(Answering(Sub() main.mnuCalculateModel.PerformClick()), Has.Some.Contains("disk drive may be full"))
+        Assert.That(errors, [Is].EqualTo(1))
+    End Sub
+
     <Test>
     Public Sub AFileInErrorOpensInFileOperationsWhereItIsCorrectedAndSaved()
         Dim main As ZENSATIX.Form1 = Folder(12)

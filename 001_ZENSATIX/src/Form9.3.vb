@@ -1061,15 +1061,15 @@ UndoTransforms:
             If p1 <> 0 Then
 5380:           jf = (mf - 1) * NO
                 For I = 1 To NO
-                    ' Inverse of the forward transform: (p*y)^(1/p) - offset, times position^root.
-                    ' y = 8 with p = 0.5 gives 4^2 = 16. Fitted values sit at series position t +
-                    ' 1 + I.
-                    df(jf + I) = (((pti(mf) * df(jf + I)) ^ (1 / pti(mf))) - offset(mf)) * ((t + 1 + I) ^ root(mf))
+                    ' Inverse of the forward transform: (p*y*position^root)^(1/p) - offset.
+                    ' y = 8 with p = 0.5 and root 0 gives 4^2 = 16. Fitted values sit at series
+                    ' position t + 1 + I.
+                    df(jf + I) = ((pti(mf) * df(jf + I) * ((t + 1 + I) ^ root(mf))) ^ (1 / pti(mf))) - offset(mf)
                 Next I
             Else
 5400:           For I = 1 To nr
                     J = (mf - 1) * nr + I
-                    df(J) = (((pti(mf) * df(J)) ^ (1 / pti(mf))) - offset(mf)) * ((nh + I) ^ root(mf))
+                    df(J) = ((pti(mf) * df(J) * ((nh + I) ^ root(mf))) ^ (1 / pti(mf))) - offset(mf)
                 Next I
             End If
 5410:   Next mf
@@ -1353,12 +1353,13 @@ ResidualsDone:
                 ' for the second chart.
                 fw1(jf + I) = df(jf + I)
                 form2textbox3 = form2textbox3 & Space(9 - Len(Format(dt(ja + I), "####0.000"))) & Format(dt(ja + I), "####0.000") & "  "
-                ' A zero actual value would divide by zero, so its percentage error is shown as
-                ' 9999.999.
+                ' A zero actual value would divide by zero, and a percentage wider than its 8
+                ' columns would not fit, so either is shown as 9999.999.
                 If zi(ja + I) = 0 Then
                     x = 9999.999
                 Else
                     x = (dt(ja + I) * 100) / zi(ja + I)
+                    If x > 9999.999 Or x < -999.999 Then x = 9999.999
                 End If
 6280:           form2textbox3 = form2textbox3 & Space(8 - Len(Format(x, "###0.000"))) & Format(x, "###0.000") & vbNewLine
             Next I
@@ -2520,29 +2521,29 @@ ErrorHandler:
             Resume 150
         End If
         If Erl() = 1532 And Err.Number <> 53 Then Resume 1532
-        If Erl() = 1535 Then Resume 1535
+        If Erl() = 1535 Then Resume 15470
         If Erl() = 555 And Err.Number <> 53 Then Resume 555
         If Erl() = 1630 Then Resume 1630
         If Erl() = 1165 And Err.Number <> 53 Then Resume 1165
-        If Erl() = 2370 Then Resume 2370
-        If Erl() = 2400 Then Resume 2400
-        If Erl() = 2405 Then Resume 2405
+        If Erl() = 2370 Then Resume 15470
+        If Erl() = 2400 Then Resume 15470
+        If Erl() = 2405 Then Resume 15470
         If Erl() = 1390 Then Resume 1390
         If Erl() = 2480 Then Resume 2480
-        If Erl() = 2360 Then Resume 2360
+        If Erl() = 2360 Then Resume 15470
         If Erl() = 5420 And Err.Number <> 53 Then Resume 5420
         If Erl() = 6485 Then
             FileClose(tf + 2 + mf)
-            Resume 6485
+            Resume 15470
         End If
-        If Erl() = 6486 Then Resume 6486
-        If Erl() = 6730 Then Resume 6730
+        If Erl() = 6486 Then Resume 15470
+        If Erl() = 6730 Then Resume 15470
         If Erl() = 6731 Then
             FileClose(102)
-            Resume 6731
+            Resume 15470
         End If
-        If Erl() = 7185 Then Resume 7185
-        If Erl() = 8651 Then Resume 8651
+        If Erl() = 7185 Then Resume 15470
+        If Erl() = 8651 Then Resume 15470
         ' Failures in the power or fitting steps keep the plain fitted values (w = 1, q = 0)
         ' instead of stopping the run.
         If Erl() = 5690 Or Erl() = 5700 Then
@@ -2622,7 +2623,7 @@ ErrorHandler:
         ' Busy-waits d seconds, comparing seconds since midnight taken from TimeString.
         Do
 15610:      xtime2 = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
-        Loop Until xtime2 - xtime1 >= d
+        Loop Until (xtime2 - xtime1 + 86400) Mod 86400 >= d
 15620:  If CallFrom = 14520 Then CallFrom = 0 : GoTo 14521
         If CallFrom = 2310 Then CallFrom = 0 : GoTo 2311
     End Sub
