@@ -336,6 +336,15 @@ Public Class HistoryTests
         Assert.That(history.Button12.Enabled, [Is].True)
     End Sub
 
+    <Test, Timeout(20000)>
+    Public Sub AClientPickedOnceTheClientListIsGoneIsRefused()
+        Session()
+        Dim history As Form51 = OpenHistory()
+        File.Delete(Path.Combine(L, "Client.his"))
+        Assert.That(Answering(Sub() history.ComboBox3.SelectedIndex = 1), Has.Some.Contains("There are no items to review"))
+        Assert.That(history.Button1.Enabled Or history.Button5.Enabled Or history.Button6.Enabled, [Is].False)
+    End Sub
+
     <Test>
     Public Sub EmailDataTwiceInASessionSendsEachItsMessage()
         Session()

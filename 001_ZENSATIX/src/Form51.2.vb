@@ -109,8 +109,8 @@ hell:
     End Sub
     Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
 
-        ' Errors are skipped line by line, so deleting files that don't exist, or a missing
-        ' Client.his, does not stop the handler.
+        ' Errors are skipped line by line, so deleting files that don't exist does not stop the
+        ' handler. A missing Client.his is reported under label 30 below.
         On Error Resume Next
         Dim b As String
         b = ""
@@ -146,6 +146,7 @@ hell:
         End If
         Dim x As Integer
         x = 0
+        On Error GoTo hell
 30:     FileOpen(1, launchdir & "\Client.his", OpenMode.Input)
         Dim c As String
         FileClose(1)
@@ -157,8 +158,8 @@ hell:
             c = LineInput(1)
             For I = 1 To Len(c)
                 ' Each character is shifted down by 7 code points to decode it, so a stored code
-                ' 72 becomes 65. A code below 7 gives an invalid Chr argument, and On Error Resume
-                ' Next skips that character unchanged.
+                ' 72 becomes 65. A code below 7 gives an invalid Chr argument, and the handler's
+                ' Resume Next skips that character unchanged.
                 Mid(c, I, 1) = Chr(Asc(Mid(c, I, 1)) - 7)
             Next
             If InStr(c, "|", CompareMethod.Binary) <> 0 Then
@@ -194,6 +195,7 @@ hell:
             Exit Sub
         End If
 
+hell:
         If Erl() = 30 Then
             ComboBox1.Text = ""
             MsgBox("There are no items to review. Click on main menu Customize and make the appropriate selections before continuing.", MsgBoxStyle.Critical, zensatix)
