@@ -46,6 +46,7 @@ Public Class HistoryTests
         Module1.ChartScroll = 0
         Module1.StartRecord = 0
         Module1.EndRecord = 0
+        Module1.reportchart = "" : Module1.summarychart = ""
         File.WriteAllText(Path.Combine(L, "rundes"), "ZENSATIX.  Monitoring: " & Person & ".  By: Dr Ames" & vbCrLf)
         File.Copy(Path.Combine(L, "rundes"), Path.Combine(F, "rundes"))
         File.WriteAllText(Path.Combine(L, "FILES"), "1" & vbCrLf & "HR_(BPM).dat" & vbCrLf)
@@ -169,13 +170,12 @@ Public Class HistoryTests
         history.ComboBox1.SelectedIndex = 0
         Assert.That(Answering(Sub() history.Button1.PerformClick()), [Is].Empty)
         Assert.That(Module1.continuereport, [Is].EqualTo("P"))
-        ' Beats 1 to 30; the noise filter compares each beat with the one before, so the first
-        ' one is left out.
+        ' Beats 1 to 30, the first one too: with no noise filter no beat is left out.
         Dim chart As String() = File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))
-        Assert.That(chart.Take(3), [Is].EqualTo({"Most recent history (Recorded data)", "29,29,1,1,1", "01,01,0001," & Mid(chart(2), 12)}))
-        Assert.That(chart.Length, [Is].EqualTo(31))
+        Assert.That(chart.Take(3), [Is].EqualTo({"Most recent history (Recorded data)", "30,30,1,1,1", "01,01,0001," & Mid(chart(2), 12)}))
+        Assert.That(chart.Length, [Is].EqualTo(32))
         Assert.That(chart.Skip(2).Select(Function(x) Val(Mid(x, 12))), [Is].All.InRange(60, 60.001))
-        Assert.That({chartplan, startdate, starttime, lasttime, Summaryname}, [Is].EqualTo({"F", "03-01-2024", "10:05:02am", "10:05:30am", Person}))
+        Assert.That({chartplan, startdate, starttime, lasttime, Summaryname}, [Is].EqualTo({"F", "03-01-2024", "10:05:01am", "10:05:30am", Person}))
         Assert.That(chartheight, [Is].EqualTo(5950))
 
         Assert.That(File.Exists(Path.Combine(F, "HOLD.TMP")) Or File.Exists(Path.Combine(F, "download.his")), [Is].False)
@@ -184,6 +184,30 @@ Public Class HistoryTests
         Answering(Sub() history.Button2.PerformClick())
         Assert.That(Opened(Of Form14)(), [Is].Not.Null)
         Assert.That(form121.Visible And form121.PictureBox1.Image IsNot Nothing, [Is].True)
+    End Sub
+
+    <Test>
+    Public Sub ARangeAcrossAnAlarmPlotsEachBeatOnce()
+        Session()
+        Dim history As Form51 = OpenHistory()
+        ' Beats 29 and 30, the alarm, beats 31 to 33.
+        history.VScrollBar2.Value = 30
+        history.VScrollBar4.Value = 35
+        Assert.That(Answering(Sub() history.Button1.PerformClick()), [Is].Empty)
+        Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith("5,5,"))
+    End Sub
+
+    <Test>
+    Public Sub AFiveMinutelyChartEndsWithTheNewestMinutes()
+        Session()
+        ' A beat every 2 seconds from 10:00:00 to 10:21:58: groups of five minutes, the last of two.
+        Dim beats = Enumerable.Range(0, 660).Select(Function(k) Format(Date.Today.AddHours(10).AddSeconds(2 * k), "HH:mm:ss") & " 03-01-2024 30")
+        WriteStored(Path.Combine(F, "download.arc"), {"", "Start recording"}.Concat(beats).ToArray())
+        Dim history As Form51 = OpenHistory()
+        history.ComboBox1.SelectedIndex = 2
+        Assert.That(Answering(Sub() history.Button1.PerformClick()), [Is].Empty)
+        Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith("5,5,"))
+        Assert.That(lasttime, [Is].EqualTo("10:21:58am"))
     End Sub
 
     ' A pulse oximeter records the heart rate and the oxygen saturation: its chart is plotted
@@ -217,7 +241,7 @@ Public Class HistoryTests
         For Each start As Integer In {3, 4}
             ClickArrow(bar, 1)
             Assert.That({Module1.StartRecord, Module1.EndRecord}, [Is].EqualTo({start, 31}))
-            Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith(31 - start & ","))
+            Assert.That(File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))(1), Does.StartWith(32 - start & ","))
         Next
         Assert.That(Opened(Of Form51)(), [Is].Null, "history")
         Assert.That(form121.Visible, [Is].True, "chart")

@@ -206,6 +206,9 @@ Partial Public Class Form51
                     Next K
                 End If
 
+                ' The look-ahead above read later records into arrayline; the event line is
+                ' written, not the data line after it.
+                FileGet(1, arrayline, I)
             End If
 
 12:         PrintLine(2, arrayline)
@@ -305,8 +308,9 @@ Partial Public Class Form51
                     z9 = Mid(z9, InStr(z9, " ") + 1)
                     ' Readings are checked against the previous line's reading, which is kept in
                     ' iA even when that line is rejected. With a 10% filter and a previous reading
-                    ' of 80, only 72 to 88 pass. One failing variable drops the whole line.
-                    If testitem < xlower * iA(m) Or testitem > xupper * iA(m) Then inrange = 0
+                    ' of 80, only 72 to 88 pass. One failing variable drops the whole line. The
+                    ' first line, or one after a zero reading, has nothing to be checked against.
+                    If iA(m) <> 0 And (testitem < xlower * iA(m) Or testitem > xupper * iA(m)) Then inrange = 0
                     iA(m) = testitem
                 Next m
                 If inrange Then
@@ -625,6 +629,20 @@ Partial Public Class Form51
                     End If
                 End If
             Loop
+            ' The last open group is written here with its own count, as in the first pass.
+            If formlsthr Then
+                nrecords = nrecords + 1
+                If summarychart = "Average values" Then
+                    For m = 1 To vsize
+                        z(m) = 1000 * z(m) / formlsthr
+                    Next m
+                End If
+                Print(2, arrayline)
+                For m = 1 To vsize
+                    Print(2, Mid(Str(Format(z(m), "#000.000")), 2) & " ")
+                Next m
+                PrintLine(2, "")
+            End If
 
         End If
         FileClose()
