@@ -318,6 +318,17 @@ Public Class HistoryTests
     End Sub
 
     <Test>
+    Public Sub EmailThatCannotBeSentIsReportedAndStaysOnOffer()
+        Session()
+        File.WriteAllText(Path.Combine(F, "LOGON"), StrDup(8, vbCrLf) & Space(34) & "doctor@example.org" & vbCrLf)
+        ' No mail server listens on port 1.
+        File.WriteAllLines(Path.Combine(F, "emailadd.exe"), {"localhost:1 zensatix@localhost ward5 pass", "Ward 5"})
+        Dim history As Form51 = OpenHistory()
+        Assert.That(Answering(Sub() history.Button6.PerformClick()), Has.Some.Contains("The data were not emailed"))
+        Assert.That(history.Button6.Enabled, [Is].True)
+    End Sub
+
+    <Test>
     Public Sub DeleteKeepsTheRecordsFromStartAtOn()
         Session()
         Dim stored As String() = File.ReadAllLines(Path.Combine(F, "download.arc"))

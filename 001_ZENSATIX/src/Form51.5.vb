@@ -11,7 +11,7 @@ Partial Public Class Form51
 
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         ' Errors jump to ender, which branches on Erl(), the last numbered label passed. Keep the
-        ' labels 600, 900 and 1201 in front of the statements they guard.
+        ' labels 600, 900, 1100 and 1201 in front of the statements they guard.
         On Error GoTo ender
         Dim tim As Single, t As Single, passwd As String = ""
         If EndRecord = 0 Then
@@ -156,14 +156,14 @@ Partial Public Class Form51
         SMTP.Credentials = New System.Net.NetworkCredential(userid, psswrd)
         ' Resolved against the folder set by ChDir.
         M1.Attachments.Add(New System.Net.Mail.Attachment("message.txt"))
-        SMTP.Send(M1)
+1100:   SMTP.Send(M1)
         ' Disposing the attachments releases message.txt for the next Email data.
         M1.Attachments.Dispose()
         tries = 0
 1201:   msgg = ""
         tries = tries + 1
         ' The wait loop returns to 1202. With t at zero, it ends once the clock has moved on by
-        ' one second.
+        ' one second; the difference is counted modulo a day, so midnight does not stop it.
         GoTo 5581
 1202:   FileOpen(1, "emailout.exe", OpenMode.Input)
         msgg = LineInput(1)
@@ -178,7 +178,7 @@ Partial Public Class Form51
 5581:   duration = (Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2)))
 5591:   Do
 5601:       tim = (Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2)))
-5611:       If tim - duration > t Then Exit Do
+5611:       If (tim - duration + 86400) Mod 86400 > t Then Exit Do
 5621:       Application.DoEvents()
 5631:   Loop
 5641:   GoTo 1202
@@ -189,6 +189,13 @@ ender:  If Erl() = 1201 And tries < 10 Then
             Resume 1201
         End If
         Me.Cursor = Cursors.Arrow
+        ' A mail that was not sent is reported, its attachment released, and Email data stays
+        ' on offer.
+        If Erl() = 1100 Then
+            M1.Attachments.Dispose()
+            MsgBox("The data were not emailed: " & Err().Description & " Click on main menu CUSTOMIZE and check the email addresses.", MsgBoxStyle.Critical, zensatix)
+            Exit Sub
+        End If
         If Erl() = 600 Then
             MsgBox("There are no items to review. Click on main menu Customize and make the appropriate selections before continuing.", MsgBoxStyle.Critical, zensatix)
             Button1.Enabled = False
