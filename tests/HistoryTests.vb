@@ -145,6 +145,22 @@ Public Class HistoryTests
     End Sub
 
     <Test>
+    Public Sub AWindowClosedAndOpenedAgainKeepsItsRange()
+        Session()
+        ' 31 beats: the work file left behind is 3996 bytes long, which shares no set bit with
+        ' its 32 records.
+        WriteStored(Path.Combine(F, "download.arc"), {"", "Start recording"}.Concat(Archive().Skip(2).Take(30)).Concat({"10:05:31 03-01-2024 60"}).ToArray())
+        Dim history As Form51 = OpenHistory()
+        history.VScrollBar2.Value = 5
+        history.VScrollBar4.Value = 25
+        history.Button5.PerformClick()
+        Answering(Sub() history.Close())
+        Assert.That(New FileInfo(Path.Combine(F, "history.tmp")).Length, [Is].EqualTo(3996))
+        history = OpenHistory()
+        Assert.That({history.VScrollBar2.Value, history.VScrollBar4.Value}, [Is].EqualTo({5, 25}))
+    End Sub
+
+    <Test>
     Public Sub AStartBeforeTheFirstRecordStartsTheRangeOnIt()
         Session()
         Dim history As Form51 = OpenHistory()

@@ -59,9 +59,9 @@ Partial Public Class Form51
             v4 = Y
         End If
 
-        ' Integer And is bitwise here. The cache is reused only when the file length and record
-        ' count share a set bit; otherwise the archive is decoded again.
-        If tmpLength And TotalRecords Then
+        ' The cache is reused when it exists and a record count was saved with it; otherwise the
+        ' archive is decoded again.
+        If tmpLength <> 0 AndAlso TotalRecords <> 0 Then
             GoTo skipdat
         End If
         If ChartScroll = 0 Then
@@ -170,11 +170,11 @@ Partial Public Class Form51
                                         newmessage = newmessage - K * 60
                                         olddata = olddata + K
                                         If olddata > 59 Then
-                                            K = Int(60 / olddata)
+                                            K = Int(olddata / 60)
                                             olddata = olddata - K * 60
                                             hours = hours + K
                                             If hours > 23 Then
-                                                K = Int(24 / hours)
+                                                K = Int(hours / 24)
                                                 hours = hours - K * 24
                                             End If
                                         End If
