@@ -176,6 +176,7 @@ OOPS:
         End
         Exit Sub
 OOPS:
+        FileClose(1, 3)
         MsgBox("The delete operation failed.")
     End Sub
 

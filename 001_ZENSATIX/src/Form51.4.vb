@@ -124,7 +124,8 @@ Partial Public Class Form51
         GroupBox2.Visible = False
         Label10_Click(Nothing, Nothing)
 1:
-
+        ' An unreadable client.exe lands here with file 1 still open.
+        FileClose(1)
     End Sub
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
