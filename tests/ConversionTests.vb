@@ -181,13 +181,7 @@ Public Class ConversionTests
         Dim sizes As Single() = {screen.Font.Size, screen.TextBox1.Font.Size}
         screen.Button2.PerformClick()
         Dim restored As ZENSATIX.Form4 = Conversion()
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            restored.mnuFormatA.PerformClick()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
+        WithCommaDecimals(Sub() restored.mnuFormatA.PerformClick())
         Assert.That({restored.Font.Size, restored.TextBox1.Font.Size}, [Is].EqualTo(sizes).Within(0.1))
         restored.Button2.PerformClick()
     End Sub

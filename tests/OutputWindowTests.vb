@@ -124,13 +124,7 @@ Public Class OutputWindowTests
         Dim size As Single = window.TextBox3.Font.Size
         window.Close()
         Dim restored As ZENSATIX.Form2 = LookAt(folder, "report.txt", "text")
-        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Try
-            restored.mnuFormatA.PerformClick()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = culture
-        End Try
+        WithCommaDecimals(Sub() restored.mnuFormatA.PerformClick())
         Assert.That(restored.Font.Size, [Is].EqualTo(8.25 * ZENSATIX.Module1.rsf).Within(0.1))
         Assert.That(restored.TextBox3.Font.Size, [Is].EqualTo(size).Within(0.1))
         restored.Close()

@@ -72,4 +72,15 @@ Public Module Program
                    Return DialogResult.OK
                End Function
     End Function
+
+    ' Runs action where the decimal separator is a comma (German), then puts the culture back.
+    Public Sub WithCommaDecimals(ByVal action As Action)
+        Dim culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            action()
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
 End Module
