@@ -16,16 +16,12 @@ Public Class ForecastOutputTests
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), name)
         Next
         Dim value As Func(Of Integer, Double) = Function(i) level + level / 100 * Math.Sin(i * Math.PI / 6) + i
-        Dim rows As New System.Text.StringBuilder("SALES.DAT monthly" & vbLf & "120,108,12,01,18" & vbLf)
+        ForecastTests.Series("SALES.DAT", "120,108,12,01,18", value)
         Dim work As New System.Text.StringBuilder, flags As New System.Text.StringBuilder
-        For i As Integer = 1 To 120
-            rows.Append(((i - 1) Mod 12 + 1).ToString("00") & ",15," & (2010 + (i - 1) \ 12) & "," & Number(value(i)) & vbLf)
-        Next
         For k As Integer = 1 To 18
-            work.Append(Number(value(108 + k) + 3).PadLeft(11) & vbLf)
+            work.Append(ForecastTests.Number(value(108 + k) + 3).PadLeft(11) & vbLf)
             flags.Append("0" & vbLf)
         Next
-        File.WriteAllText("SALES.DAT", rows.ToString())
         File.WriteAllText("WORK1", work.ToString())
         File.WriteAllText("WRK1", flags.ToString())
         File.WriteAllText("FILES", "1" & vbLf & "SALES.DAT" & vbLf)
@@ -33,12 +29,8 @@ Public Class ForecastOutputTests
         File.WriteAllText("LINK", ",3,0," & lag & ",120,108,12,01,18,0,0" & vbLf)
         File.WriteAllText("DATES", String.Join(vbLf, Enumerable.Range(1, 18).Select(Function(k) ((k - 1) Mod 12 + 1).ToString("00") & ",15," & (2019 + (k - 1) \ 12))) & vbLf)
         ' The parameters: 7 weights, the matrix W and the mean square error.
-        File.WriteAllText("SALES.PW", "12,01+,SALES.DAT*" & vbLf & String.Concat(Enumerable.Repeat("0.1,0" & vbLf, 7)) & "0" & vbLf & Number(level / 10) & vbLf)
+        File.WriteAllText("SALES.PW", "12,01+,SALES.DAT*" & vbLf & String.Concat(Enumerable.Repeat("0.1,0" & vbLf, 7)) & "0" & vbLf & ForecastTests.Number(level / 10) & vbLf)
         Return main
-    End Function
-
-    Private Shared Function Number(ByVal value As Double) As String
-        Return value.ToString("0.00000", Globalization.CultureInfo.InvariantCulture)
     End Function
 
     ' Form10 as saving a forecast runs it; the texts of its dialogs.

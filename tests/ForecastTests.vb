@@ -23,7 +23,7 @@ Public Class ForecastTests
         Return main
     End Function
 
-    Private Shared Sub Series(ByVal name As String, ByVal control As String, ByVal value As Func(Of Integer, Double))
+    Friend Shared Sub Series(ByVal name As String, ByVal control As String, ByVal value As Func(Of Integer, Double))
         Dim text As New System.Text.StringBuilder(name & " monthly" & vbLf & control & vbLf)
         For i As Integer = 1 To 120
             text.Append(((i - 1) Mod 12 + 1).ToString("00") & ",15," & (2010 + (i - 1) \ 12) & "," & Number(value(i)) & vbLf)
@@ -31,7 +31,7 @@ Public Class ForecastTests
         File.WriteAllText(name, text.ToString())
     End Sub
 
-    Private Shared Function Number(ByVal value As Double) As String
+    Friend Shared Function Number(ByVal value As Double) As String
         Return value.ToString("0.00000", Globalization.CultureInfo.InvariantCulture)
     End Function
 

@@ -486,4 +486,48 @@ Public Class MonitorTests
         Application.DoEvents()
         Assert.That(File.ReadAllText(Path.Combine(ZENSATIX.Module1.launchdir, "folders.exe")), [Is].Empty)
     End Sub
+
+    ' The clock passes midnight a few seconds from now: a time zone (made by zic) whose offset is
+    ' one minute more from then on, so 23:59:ss is followed by 00:00:ss.
+    Private Shared Sub MidnightIn(ByVal seconds As Integer, ByVal folder As String)
+        Dim jump As Date = Date.UtcNow.AddSeconds(seconds)
+        Dim before As Integer = ((23 * 60 + 59) - (jump.Hour * 60 + jump.Minute) + 1440) Mod 1440
+        If before > 720 Then before -= 1440
+        Dim offset As Func(Of Integer, String) = Function(m) If(m < 0, "-", "") & (Math.Abs(m) \ 60) & ":" & (Math.Abs(m) Mod 60).ToString("00")
+        File.WriteAllText(Path.Combine(folder, "zone.txt"), "Zone Test/Midnight " & offset(before) & " - TST " & jump.ToString("yyyy MMM dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "u" & vbLf & vbTab & offset(before + 1) & " - TSU" & vbLf)
+        Process.Start("zic", "-d """ & folder & """ """ & Path.Combine(folder, "zone.txt") & """").WaitForExit()
+        Environment.SetEnvironmentVariable("TZ", Path.Combine(folder, "Test", "Midnight"))
+        TimeZoneInfo.ClearCachedData()
+    End Sub
+
+    <Test>
+    Public Sub TheWaitForARunningMonitorEndsWhenItPassesMidnight()
+        NewClient()
+        File.WriteAllText("folders.exe", "AHBGCFDE,Left over" & vbCrLf)
+        StartMain().mnuStartMonitor.PerformClick()
+        Dim start As ZENSATIX.Form50 = ZENSATIX.My.MyProject.Forms.Form50
+        ' Should the wait not end, the test ends it after 30 seconds, so that it fails in place of hanging.
+        Dim stuck As Boolean = False
+        Dim rescue As New System.Windows.Forms.Timer With {.Interval = 30000}
+        AddHandler rescue.Tick, Sub()
+                                    rescue.Stop()
+                                    stuck = True
+                                    GetType(ZENSATIX.Form50).GetField("wait", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(start, -86400)
+                                End Sub
+        Dim zone As String = Environment.GetEnvironmentVariable("TZ")
+        Dim texts As List(Of String)
+        Try
+            MidnightIn(4, folder)
+            Assert.That(TimeString, Does.StartWith("23:5"))
+            rescue.Start()
+            texts = Answering(Sub() start.Button1.PerformClick())
+        Finally
+            rescue.Stop()
+            Environment.SetEnvironmentVariable("TZ", zone)
+            TimeZoneInfo.ClearCachedData()
+        End Try
+        Assert.That(String.Join("|", texts), Does.Contain("will now check to see if the monitor for ABCDEFGH Client has been stopped"))
+        Assert.That(stuck, [Is].False, "the wait went on past midnight")
+        Assert.That(Application.OpenForms.OfType(Of ZENSATIX.PulseMonitor)().Any(), [Is].True)
+    End Sub
 End Class
