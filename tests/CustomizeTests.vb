@@ -338,6 +338,9 @@ Public Class CustomizeTests
         edition = "PROFESSIONAL EDITION"
         Dim screen As ZENSATIX.Form17 = Customize()
         Answering(Sub() screen.Button3.PerformClick())
+        File.Delete(Path.Combine(folder, "SPCALARM"))
+        Assert.That(Answering(Sub() screen.Button3.PerformClick(), Answer(DialogResult.Yes)).Last(), Does.Contain("The settings were not saved."))
+        Assert.That(File.Exists(Path.Combine(folder, "SPCALARM")), [Is].False)
         File.Delete(Path.Combine(folder, "limits.lim"))
         Assert.That(Answering(Sub() screen.Button3.PerformClick(), Answer(DialogResult.Yes)).Last(), Does.Contain("The settings were not saved."))
         Dim before As String = Saved("Client.his")

@@ -214,6 +214,19 @@ Public Class HistoryTests
     End Sub
 
     <Test>
+    Public Sub ATimeBetweenRecordsAfterAZeroIsPlotted()
+        Session()
+        ' Beats 7 and 8 are spikes of 600000 a minute: beat 8 comes in the millisecond of beat 7.
+        WriteStored(Path.Combine(F, "download.arc"), Archive().Take(12).Select(Function(x) If(x Like "*:0[78] * 60", x & "0000", x)).ToArray())
+        Dim history As Form51 = OpenHistory()
+        history.ComboBox2.SelectedIndex = 1
+        Assert.That(Answering(Sub() history.Button1.PerformClick()), [Is].Empty)
+        ' The first beat has no earlier time; each of the others is plotted.
+        Dim chart As String() = File.ReadAllLines(Path.Combine(F, "HR_(BPM).dat"))
+        Assert.That(chart.Skip(2).Select(Function(x) Val(Mid(x, 12))), [Is].EqualTo({1000, 1000, 1000, 1000, 1000, 1, 0, 1000, 1000}).Within(1))
+    End Sub
+
+    <Test>
     Public Sub AFiveMinutelyChartEndsWithTheNewestMinutes()
         Session()
         ' A beat every 2 seconds from 10:00:00 to 10:21:58: groups of five minutes, the last of two.

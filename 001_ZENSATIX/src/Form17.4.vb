@@ -402,7 +402,8 @@ ENDEXE:
 
         update12 = 0
 
-        ' Until Client.his is replaced, an error stops the save and leaves it as it is.
+        ' From here until the client's folder is made, an error stops the save, and the files
+        ' not yet written are left as they are.
         On Error GoTo unsaved
         FileOpen(1, launchdir & "\Client.his", OpenMode.Input)
         FileOpen(2, launchdir & "\temporar", OpenMode.Output)
@@ -437,7 +438,7 @@ ENDEXE:
         End If
         FileClose(1, 2)
         FileCopy(launchdir & "\temporar", launchdir & "\Client.his")
-        On Error GoTo oops
+        On Error GoTo unsaved
         Kill(launchdir & "\temporar")
         '******************UPDATE EXTERNAL CLIENTS LIST****************************************
         If update12 = 0 Then
@@ -501,7 +502,7 @@ ENDEXE:
                 Loop
                 FileClose(1, 2)
                 FileCopy(launchdir & "\temporar", launchdir & "\limits.lim")
-                On Error GoTo oops
+                On Error GoTo unsaved
                 Kill(launchdir & "\temporar")
                 If update12 = 0 Then
                     FileOpen(1, launchdir & "\limits.lim", OpenMode.Append)
@@ -572,6 +573,8 @@ ENDEXE:
 
         Label23_Click(Nothing, Nothing)
 
+        ' The folder of a client saved before is already there.
+        On Error GoTo oops
 90:
         MkDir(launchdir & "\" & Customfolder)
 93:

@@ -310,9 +310,9 @@ Partial Public Class Form51
                     ' iA even when that line is rejected. With a 10% filter and a previous reading
                     ' of 80, only 72 to 88 pass. One failing variable drops the whole line. A
                     ' reading after none (the first line) or after a zero has nothing to be
-                    ' checked against and passes, save a first time between records, which has
-                    ' no earlier time to be measured from.
-                    If (iA(m) <> 0 Or summarychart = "Time between records") And (testitem < xlower * iA(m) Or testitem > xupper * iA(m)) Then inrange = 0
+                    ' checked against and passes, save a first time between records (Records
+                    ' still -1), which has no earlier time to be measured from.
+                    If (iA(m) <> 0 Or Records = -1) And (testitem < xlower * iA(m) Or testitem > xupper * iA(m)) Then inrange = 0
                     iA(m) = testitem
                 Next m
                 If inrange Then
