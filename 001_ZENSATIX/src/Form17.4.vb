@@ -438,7 +438,6 @@ ENDEXE:
         End If
         FileClose(1, 2)
         FileCopy(launchdir & "\temporar", launchdir & "\Client.his")
-        On Error GoTo unsaved
         Kill(launchdir & "\temporar")
         '******************UPDATE EXTERNAL CLIENTS LIST****************************************
         If update12 = 0 Then
@@ -489,7 +488,6 @@ ENDEXE:
 
             If kfiles <> "" And upln1 <> "" And upup1 <> "" Then
                 update12 = 0
-                On Error GoTo unsaved
                 FileOpen(1, launchdir & "\limits.lim", OpenMode.Input)
                 FileOpen(2, launchdir & "\temporar", OpenMode.Output)
                 Do While Not EOF(1)
@@ -502,7 +500,6 @@ ENDEXE:
                 Loop
                 FileClose(1, 2)
                 FileCopy(launchdir & "\temporar", launchdir & "\limits.lim")
-                On Error GoTo unsaved
                 Kill(launchdir & "\temporar")
                 If update12 = 0 Then
                     FileOpen(1, launchdir & "\limits.lim", OpenMode.Append)
