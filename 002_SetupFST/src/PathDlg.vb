@@ -1,7 +1,7 @@
 Imports System.IO
 Public Class PathDlg
 
-    Private Sub PATH_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PathDlg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Scale factors are relative to 640x480; a 1280x960 screen gives rsx = rsy = 2.
         rsx = Screen.PrimaryScreen.Bounds.Width / 640
         rsy = Screen.PrimaryScreen.Bounds.Height / 480
@@ -13,12 +13,9 @@ Public Class PathDlg
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         On Error GoTo vberror 'Abort validation on error.
 
-        Dim EnteredPath As String
-        EnteredPath = TextBox1.Text
-
         Dim Temp_Path As String
         IsValidPath = True
-        Temp_Path = EnteredPath
+        Temp_Path = TextBox1.Text
         ' Empty input makes Asc raise an error, so the handler jumps to vberror and ends with no
         ' message.
         If Asc(UCase(Mid(Temp_Path, 1, 1))) < Asc("A") Or Asc(UCase(Mid(Temp_Path, 1, 1))) > Asc("Z") Then IsValidPath = False
@@ -46,8 +43,7 @@ Public Class PathDlg
         If IsValidPath = True Then
             ' DestPath always ends in one backslash: "D:\Apps" gives "D:\Apps\" and inDrive.Tag
             ' "D:".
-            DestPath = Temp_Path
-            DestPath = DestPath & "\"
+            DestPath = Temp_Path & "\"
             inDrive.Tag = Strings.Left(DestPath, 2)
             outPath.Tag = DestPath
             outButton.Tag = "continue"
