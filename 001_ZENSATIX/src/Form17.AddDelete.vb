@@ -39,7 +39,7 @@ Partial Public Class Form17
         Dim find, Canonicalstr As String : Dim found As Integer : Dim Answer As Single : Dim namefind As String
         Answer = MsgBox("Are you sure that you want to delete " + ComboBox1.Text + "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.Critical, Module1.zensatix)
         ' 7 is the value MsgBox returns for No.
-        If Answer = 7 Then Exit Sub
+        If Answer = MsgBoxResult.No Then Exit Sub
         Deletename = 1 : find = ComboBox1.Text + "|" : namefind = Mid(find, 1, 1)
         ' An empty name gives "|" here, and a name with a leading space is also rejected.
         If namefind = " " Or namefind = "|" Then MsgBox("No name was selected", MsgBoxStyle.Exclamation, Module1.zensatix) : Exit Sub

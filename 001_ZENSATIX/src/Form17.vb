@@ -54,7 +54,7 @@ Partial Public Class Form17
             FileOpen(1, launchdir & "\client.exe", OpenMode.Input)
             stored = LineInput(1)
             FileClose(1)
-            If entry <> stored Then MsgBox("Invalid password", 48, zensatix) : Exit Sub
+            If entry <> stored Then MsgBox("Invalid password", MsgBoxStyle.Exclamation, zensatix) : Exit Sub
             password = TextBox5.Text
             TextBox5.Text = "" : TextBox6.Text = ""
             If Button3.Enabled = False Then
@@ -69,8 +69,8 @@ Partial Public Class Form17
             TextBox5.Focus()
             Exit Sub
         End If
-        If Len(TextBox5.Text) < 4 And TextBox5.Text <> "no" Then MsgBox("Password must be at least 4 characters long.", 48, zensatix) : Exit Sub
-        If TextBox6.Text <> TextBox5.Text Then MsgBox("The two passwords are not the same.", 48, zensatix) : Exit Sub
+        If Len(TextBox5.Text) < 4 And TextBox5.Text <> "no" Then MsgBox("Password must be at least 4 characters long.", MsgBoxStyle.Exclamation, zensatix) : Exit Sub
+        If TextBox6.Text <> TextBox5.Text Then MsgBox("The two passwords are not the same.", MsgBoxStyle.Exclamation, zensatix) : Exit Sub
         FileOpen(1, launchdir & "\client.exe", OpenMode.Output)
         PrintLine(1, entry)
         FileClose(1)
