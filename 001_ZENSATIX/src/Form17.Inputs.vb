@@ -295,9 +295,7 @@ Partial Public Class Form17
     ''' as changed and writes the signal file.
     ''' </summary>
     Private Sub TextBox2_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox2.TextChanged
-        Dim t1 As String
-        t1 = "Social security number of person being monitored."
-        TextBox1.Text = t1
+        TextBox1.Text = "Social security number of person being monitored."
         anyaccept = 1
         ' Any error from here on, such as a missing launch folder, a locked file or file number 1
         ' already being open, jumps to label 11. The signal is then skipped without a message, and

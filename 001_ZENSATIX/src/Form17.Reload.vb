@@ -12,8 +12,7 @@ Partial Public Class Form17
         ' remaining fields at the defaults set below.
         On Error GoTo MyErrorHandler
         Dim old1limit, old2limit, old3limit, old4limit, old5limit, old6limit, old7limit As String
-        Dim S, newstandard, newalarm, newdisplayunits As String
-        Dim newnosignal, newtimebefore, newtimebetween, newdisplay As String
+        Dim S As String
         Dim ptr, X As Integer
         Dim corporatestring As String
         Dim prefix8 As String
@@ -345,8 +344,7 @@ Partial Public Class Form17
         ComboBox13.Items.Add("28800")
         ComboBox13.Items.Add("115200")
 
-        newstandard = "3"
-        ComboBox10.Text = newstandard
+        ComboBox10.Text = "3"
 
         ComboBox10.Items.Add("1")
         ComboBox10.Items.Add("2")
@@ -360,8 +358,7 @@ Partial Public Class Form17
         ComboBox10.Items.Add("10")
         ComboBox10.Items.Add("100")
 
-        newalarm = "Duration of breaches"
-        ComboBox5.Text = newalarm
+        ComboBox5.Text = "Duration of breaches"
         ComboBox5.Items.Add("Number of breaches")
         ComboBox5.Items.Add("Duration of breaches")
         ' At this point ComboBox5 always holds the default. The same test is repeated after the
@@ -375,8 +372,7 @@ Partial Public Class Form17
             Label14.Text = "Minutes"
         End If
 
-        newtimebetween = "1"
-        ComboBox7.Text = newtimebetween
+        ComboBox7.Text = "1"
 
         ComboBox7.Items.Add("1")
         ComboBox7.Items.Add("2")
@@ -393,8 +389,7 @@ Partial Public Class Form17
         ComboBox7.Items.Add("25")
         ComboBox7.Items.Add("30")
 
-        newnosignal = "5"
-        ComboBox12.Text = newnosignal
+        ComboBox12.Text = "5"
 
         ComboBox12.Items.Add("5")
         ComboBox12.Items.Add("6")
@@ -403,8 +398,7 @@ Partial Public Class Form17
         ComboBox12.Items.Add("9")
         ComboBox12.Items.Add("10")
 
-        newtimebefore = "1"
-        ComboBox6.Text = newtimebefore
+        ComboBox6.Text = "1"
 
         ComboBox6.Items.Add("1")
         ComboBox6.Items.Add("2")
@@ -419,8 +413,7 @@ Partial Public Class Form17
         ComboBox6.Items.Add("30")
         ComboBox6.Items.Add("60")
 
-        newdisplay = "1"
-        ComboBox8.Text = newdisplay
+        ComboBox8.Text = "1"
 
         ComboBox8.Items.Add("Most recent data only")
         ComboBox8.Items.Add("10")
@@ -434,8 +427,7 @@ Partial Public Class Form17
         ComboBox8.Items.Add("50")
         ComboBox8.Items.Add("55")
 
-        newdisplayunits = "Hours"
-        ComboBox9.Text = newdisplayunits
+        ComboBox9.Text = "Hours"
         ComboBox9.Items.Add("Minutes")
         ComboBox9.Items.Add("Hours")
 
