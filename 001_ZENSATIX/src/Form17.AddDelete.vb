@@ -36,7 +36,7 @@ Partial Public Class Form17
         ' processed and execution continues with the statement after the one that failed.
         On Error GoTo err_Renamed
         Deletename = 0 : ComboBox1.Text = TextBox8.Text
-        Dim find, Canonicalstr As String : Dim found As Integer : Dim Answer As Single : Dim namefind As String
+        Dim find, clientline As String : Dim found As Integer : Dim Answer As Single : Dim namefind As String
         Answer = MsgBox("Are you sure that you want to delete " + ComboBox1.Text + "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.Critical, Module1.zensatix)
         ' 7 is the value MsgBox returns for No.
         If Answer = MsgBoxResult.No Then Exit Sub
@@ -49,19 +49,19 @@ Partial Public Class Form17
         FileOpen(1, Launchdir + "\Client.his", OpenMode.Input) : FileOpen(2, "temporar", OpenMode.Output)
         ' The first line is copied across without decoding or name matching, so it is never
         ' treated as a client record.
-        Canonicalstr = LineInput(1) : PrintLine(2, Canonicalstr)
-        While EOF(1) = 0 : Canonicalstr = LineInput(1)
+        clientline = LineInput(1) : PrintLine(2, clientline)
+        While EOF(1) = 0 : clientline = LineInput(1)
             ' Each record is stored with every character code shifted up by 7; this undoes the
             ' shift, so "H" (72) reads back as "A" (65).
-            For I = 1 To Len(Canonicalstr) : Mid(Canonicalstr, I, 1) = Chr(Asc(Mid(Canonicalstr, I, 1)) - 7) : Next I
+            For I = 1 To Len(clientline) : Mid(clientline, I, 1) = Chr(Asc(Mid(clientline, I, 1)) - 7) : Next I
             ' Decoded lines without "|" are not written back, so they are removed along with the
             ' deleted name.
-            If InStr(Canonicalstr, "|") Then
+            If InStr(clientline, "|") Then
                 ' Every record whose name matches is dropped, not just the first.
-                If namefind = Mid(Canonicalstr, 1, InStr(Canonicalstr, "|") - 1) Then found = 1
-                If namefind <> Mid(Canonicalstr, 1, InStr(Canonicalstr, "|") - 1) Then
-                    For I = 1 To Len(Canonicalstr) : Mid(Canonicalstr, I, 1) = Chr(Asc(Mid(Canonicalstr, I, 1)) + 7) : Next I
-                    PrintLine(2, Canonicalstr)
+                If namefind = Mid(clientline, 1, InStr(clientline, "|") - 1) Then found = 1
+                If namefind <> Mid(clientline, 1, InStr(clientline, "|") - 1) Then
+                    For I = 1 To Len(clientline) : Mid(clientline, I, 1) = Chr(Asc(Mid(clientline, I, 1)) + 7) : Next I
+                    PrintLine(2, clientline)
                 End If
             End If
         End While
@@ -129,26 +129,26 @@ err_Renamed:
         ' Until Client.his is replaced, an error leaves it as it is.
         On Error GoTo unchanged
         found = 0 : add = "" : FileOpen(1, Launchdir + "\Client.his", OpenMode.Input) : FileOpen(2, "temporar", OpenMode.Output)
-        Dim Canonicalstr As String = namefind
+        Dim clientline As String = namefind
         ' The new name, encoded with the +7 shift, replaces the old first line of the file. The
         ' old first line is read next and discarded.
-        For I = 1 To Len(Canonicalstr) : Mid(Canonicalstr, I, 1) = Chr(Asc(Mid(Canonicalstr, I, 1)) + 7) : Next I
-        PrintLine(2, Canonicalstr)
-        Canonicalstr = LineInput(1)
-        While EOF(1) = 0 : Canonicalstr = LineInput(1)
-            For I = 1 To Len(Canonicalstr) : Mid(Canonicalstr, I, 1) = Chr(Asc(Mid(Canonicalstr, I, 1)) - 7) : Next I
+        For I = 1 To Len(clientline) : Mid(clientline, I, 1) = Chr(Asc(Mid(clientline, I, 1)) + 7) : Next I
+        PrintLine(2, clientline)
+        clientline = LineInput(1)
+        While EOF(1) = 0 : clientline = LineInput(1)
+            For I = 1 To Len(clientline) : Mid(clientline, I, 1) = Chr(Asc(Mid(clientline, I, 1)) - 7) : Next I
             ' As in deletion, decoded lines without "|" are dropped from the rewritten file.
-            If InStr(Canonicalstr, "|") Then
+            If InStr(clientline, "|") Then
                 ' An exact match is kept as it is, and no new record is appended for it.
-                If namefind = Mid(Canonicalstr, 1, InStr(Canonicalstr, "|") - 1) Then
+                If namefind = Mid(clientline, 1, InStr(clientline, "|") - 1) Then
                     found = 1
-                ElseIf Mid(namefind, 1, 8) = Mid(Canonicalstr, 1, 8) Then
-                    MsgBox("The First 8 characters of two names:" + Chr(13) + Chr(10) + namefind + Chr(13) + Chr(10) + Mid(Canonicalstr, 1, InStr(Canonicalstr, "|") - 1) + Chr(13) + Chr(10) + "may not be the same.", MsgBoxStyle.Exclamation, Module1.zensatix)
+                ElseIf Mid(namefind, 1, 8) = Mid(clientline, 1, 8) Then
+                    MsgBox("The First 8 characters of two names:" + Chr(13) + Chr(10) + namefind + Chr(13) + Chr(10) + Mid(clientline, 1, InStr(clientline, "|") - 1) + Chr(13) + Chr(10) + "may not be the same.", MsgBoxStyle.Exclamation, Module1.zensatix)
                     ' The method returns before the copy step, so Client.his is left unchanged.
                     FileClose(1, 2) : Exit Sub
                 End If
                 ' Records are re-encoded with the same +7 shift before they are written back.
-                For I = 1 To Len(Canonicalstr) : Mid(Canonicalstr, I, 1) = Chr(Asc(Mid(Canonicalstr, I, 1)) + 7) : Next I : PrintLine(2, Canonicalstr)
+                For I = 1 To Len(clientline) : Mid(clientline, I, 1) = Chr(Asc(Mid(clientline, I, 1)) + 7) : Next I : PrintLine(2, clientline)
             End If
         End While
         FileClose(1, 2) : FileCopy("temporar", Launchdir + "\Client.his") : On Error GoTo err_Renamed : Kill("temporar")
@@ -159,11 +159,11 @@ err_Renamed:
             If Val(monitortype) >= 11 And Val(monitortype) <= 20 Then namefind = namefind + "||||11 Statistical Process Control|" + customserial + "|||Yes|Yes|3|Number of breaches|1|1|Most recent data only|Minutes|0|||||||||||||" + custommodem + "|" + custombaudrate + "|||||||||||||||||||||||||1,1,1|0a"
             If Val(monitortype) >= 21 And Val(monitortype) <= 30 Then namefind = namefind + "||||21 Audit download file|" + customserial + "|||Yes|Yes|3|Number of breaches|1|1|Most recent data only|Minutes|0|||||||||||||" + custommodem + "|" + custombaudrate + "|||||||||||||||||||||||||1,1,1|0a"
             addaccept = 1
-            Canonicalstr = namefind
-            For I = 1 To Len(Canonicalstr) : Mid(Canonicalstr, I, 1) = Chr(Asc(Mid(Canonicalstr, I, 1)) + 7) : Next I
+            clientline = namefind
+            For I = 1 To Len(clientline) : Mid(clientline, I, 1) = Chr(Asc(Mid(clientline, I, 1)) + 7) : Next I
             ' The file is reopened in Append mode after the rewrite, so the new record goes after
             ' all existing lines.
-            FileOpen(1, Launchdir + "\Client.his", OpenMode.Append) : PrintLine(1, Canonicalstr) : FileClose(1)
+            FileOpen(1, Launchdir + "\Client.his", OpenMode.Append) : PrintLine(1, clientline) : FileClose(1)
         End If
         Label10_Click(Nothing, Nothing)
         Exit Sub
