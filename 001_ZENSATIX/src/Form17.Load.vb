@@ -148,8 +148,8 @@ Partial Public Class Form17
         Label28.Font = New Font(Label28.Font.Name, 6.6 * rsf)
         ComboBox13.SetBounds(2496 * rrsx, 4224 * rrsy, 780 * rrsx, 10 * rrsy)
         ComboBox13.Font = New Font(ComboBox13.Font.Name, 6.6 * rsf)
-        Dim bttmp As String
-        Dim olist As Object
+        Dim storedpassword As String
+        Dim colorvalue As Object
         If Licensee <> "" Then
             Me.BackColor = form1.BackColor : Label1.BackColor = form1.BackColor : Label4.BackColor = form1.BackColor : Label5.BackColor = form1.BackColor
             Label6.BackColor = form1.BackColor : Label7.BackColor = form1.BackColor : Label9.BackColor = form1.BackColor
@@ -160,36 +160,36 @@ Partial Public Class Form17
             GroupBox3.BackColor = form1.BackColor
             GroupBox5.BackColor = form1.BackColor : CheckBox1.BackColor = form1.BackColor : CheckBox2.BackColor = form1.BackColor
             If CorporateBackColor <> "BLUE" And CorporateBackColor <> "RED" And CorporateBackColor <> "BLACK" And CorporateBackColor <> "LIGHT BLUE" Then
-                olist = &H80000008 : Me.ForeColor = ColorTranslator.FromOle(olist) : Label1.ForeColor = ColorTranslator.FromOle(olist) : Label4.ForeColor = ColorTranslator.FromOle(olist) : Label5.ForeColor = ColorTranslator.FromOle(olist)
-                Label6.ForeColor = ColorTranslator.FromOle(olist) : Label7.ForeColor = ColorTranslator.FromOle(olist) : Label9.ForeColor = ColorTranslator.FromOle(olist)
-                Label11.ForeColor = ColorTranslator.FromOle(olist) : Label12.ForeColor = ColorTranslator.FromOle(olist) : Label13.ForeColor = ColorTranslator.FromOle(olist)
-                Label14.ForeColor = ColorTranslator.FromOle(olist) : Label15.ForeColor = ColorTranslator.FromOle(olist) : Label16.ForeColor = ColorTranslator.FromOle(olist)
-                Label22.ForeColor = ColorTranslator.FromOle(olist) : Label26.ForeColor = ColorTranslator.FromOle(olist) : Label27.ForeColor = ColorTranslator.FromOle(olist) : Label28.ForeColor = ColorTranslator.FromOle(olist)
-                GroupBox1.ForeColor = ColorTranslator.FromOle(olist) : GroupBox2.ForeColor = ColorTranslator.FromOle(olist)
-                GroupBox3.ForeColor = ColorTranslator.FromOle(olist)
-                GroupBox5.ForeColor = ColorTranslator.FromOle(olist) : CheckBox1.ForeColor = ColorTranslator.FromOle(olist) : CheckBox2.ForeColor = ColorTranslator.FromOle(olist)
+                colorvalue = &H80000008 : Me.ForeColor = ColorTranslator.FromOle(colorvalue) : Label1.ForeColor = ColorTranslator.FromOle(colorvalue) : Label4.ForeColor = ColorTranslator.FromOle(colorvalue) : Label5.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label6.ForeColor = ColorTranslator.FromOle(colorvalue) : Label7.ForeColor = ColorTranslator.FromOle(colorvalue) : Label9.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label11.ForeColor = ColorTranslator.FromOle(colorvalue) : Label12.ForeColor = ColorTranslator.FromOle(colorvalue) : Label13.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label14.ForeColor = ColorTranslator.FromOle(colorvalue) : Label15.ForeColor = ColorTranslator.FromOle(colorvalue) : Label16.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label22.ForeColor = ColorTranslator.FromOle(colorvalue) : Label26.ForeColor = ColorTranslator.FromOle(colorvalue) : Label27.ForeColor = ColorTranslator.FromOle(colorvalue) : Label28.ForeColor = ColorTranslator.FromOle(colorvalue)
+                GroupBox1.ForeColor = ColorTranslator.FromOle(colorvalue) : GroupBox2.ForeColor = ColorTranslator.FromOle(colorvalue)
+                GroupBox3.ForeColor = ColorTranslator.FromOle(colorvalue)
+                GroupBox5.ForeColor = ColorTranslator.FromOle(colorvalue) : CheckBox1.ForeColor = ColorTranslator.FromOle(colorvalue) : CheckBox2.ForeColor = ColorTranslator.FromOle(colorvalue)
             End If
             If CorporateBackColor = "BLUE" Or CorporateBackColor = "RED" Or CorporateBackColor = "BLACK" Or CorporateBackColor = "LIGHT BLUE" Then
-                olist = RGB(255, 255, 0) : Me.ForeColor = ColorTranslator.FromOle(olist) : Label1.ForeColor = ColorTranslator.FromOle(olist) : Label4.ForeColor = ColorTranslator.FromOle(olist) : Label5.ForeColor = ColorTranslator.FromOle(olist)
-                Label6.ForeColor = ColorTranslator.FromOle(olist) : Label7.ForeColor = ColorTranslator.FromOle(olist) : Label9.ForeColor = ColorTranslator.FromOle(olist)
-                Label11.ForeColor = ColorTranslator.FromOle(olist) : Label12.ForeColor = ColorTranslator.FromOle(olist) : Label13.ForeColor = ColorTranslator.FromOle(olist)
-                Label14.ForeColor = ColorTranslator.FromOle(olist) : Label15.ForeColor = ColorTranslator.FromOle(olist) : Label16.ForeColor = ColorTranslator.FromOle(olist)
-                Label22.ForeColor = ColorTranslator.FromOle(olist) : Label26.ForeColor = ColorTranslator.FromOle(olist) : Label27.ForeColor = ColorTranslator.FromOle(olist) : Label28.ForeColor = ColorTranslator.FromOle(olist)
-                GroupBox1.ForeColor = ColorTranslator.FromOle(olist) : GroupBox2.ForeColor = ColorTranslator.FromOle(olist)
-                GroupBox3.ForeColor = ColorTranslator.FromOle(olist)
-                GroupBox5.ForeColor = ColorTranslator.FromOle(olist) : CheckBox1.ForeColor = ColorTranslator.FromOle(olist) : CheckBox2.ForeColor = ColorTranslator.FromOle(olist)
+                colorvalue = RGB(255, 255, 0) : Me.ForeColor = ColorTranslator.FromOle(colorvalue) : Label1.ForeColor = ColorTranslator.FromOle(colorvalue) : Label4.ForeColor = ColorTranslator.FromOle(colorvalue) : Label5.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label6.ForeColor = ColorTranslator.FromOle(colorvalue) : Label7.ForeColor = ColorTranslator.FromOle(colorvalue) : Label9.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label11.ForeColor = ColorTranslator.FromOle(colorvalue) : Label12.ForeColor = ColorTranslator.FromOle(colorvalue) : Label13.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label14.ForeColor = ColorTranslator.FromOle(colorvalue) : Label15.ForeColor = ColorTranslator.FromOle(colorvalue) : Label16.ForeColor = ColorTranslator.FromOle(colorvalue)
+                Label22.ForeColor = ColorTranslator.FromOle(colorvalue) : Label26.ForeColor = ColorTranslator.FromOle(colorvalue) : Label27.ForeColor = ColorTranslator.FromOle(colorvalue) : Label28.ForeColor = ColorTranslator.FromOle(colorvalue)
+                GroupBox1.ForeColor = ColorTranslator.FromOle(colorvalue) : GroupBox2.ForeColor = ColorTranslator.FromOle(colorvalue)
+                GroupBox3.ForeColor = ColorTranslator.FromOle(colorvalue)
+                GroupBox5.ForeColor = ColorTranslator.FromOle(colorvalue) : CheckBox1.ForeColor = ColorTranslator.FromOle(colorvalue) : CheckBox2.ForeColor = ColorTranslator.FromOle(colorvalue)
             End If
         End If
         previousname = ""
 L0:
 8:      FileOpen(1, launchdir & "\client.exe", OpenMode.Input)
-        bttmp = LineInput(1)
+        storedpassword = LineInput(1)
         FileClose(1)
-        For I = 1 To Len(bttmp)
-            Mid(bttmp, I, 1) = Chr(Asc(Mid(bttmp, I, 1)) - 7)
+        For I = 1 To Len(storedpassword)
+            Mid(storedpassword, I, 1) = Chr(Asc(Mid(storedpassword, I, 1)) - 7)
         Next I
 
-        If Len(bttmp) >= 4 And bttmp <> password Then
+        If Len(storedpassword) >= 4 And storedpassword <> password Then
             Button1.Enabled = False
             Button2.Enabled = False : Button3.Enabled = False : Button4.Enabled = False : Button5.Enabled = False
             VScrollBar1.Enabled = False
