@@ -6,13 +6,13 @@ Partial Public Class Form17
     Private Sub Button3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.Click
         ChDir(launchdir)
         On Error GoTo oops
-        Dim cc, kfiles, alarm, runitdes As String
+        Dim record, kfiles, alarm, runitdes As String
         Dim a, r, swapped, numberoffiles As Integer
         Dim onumber(1000), countnumbers, seperate As Integer
-        Dim n3, n4, p, upln1, upup1 As String
-        Dim update11 As String
-        Dim update12 As Integer
-        kfiles = "" : upln1 = "" : upup1 = "" : alarm = ""
+        Dim phonefield, phonenumber, p, lower, upper As String
+        Dim recordname As String
+        Dim replaced As Integer
+        kfiles = "" : lower = "" : upper = "" : alarm = ""
         Button5.Enabled = False
         customname = TextBox8.Text
         customsocial = TextBox2.Text
@@ -224,23 +224,23 @@ Partial Public Class Form17
         End If
 
         '******************CANADIANS CELL PHONE EXCEPTION!*****************************************************
-        n3 = customphonenumberr
-        n4 = n3
-        I = InStr(n3, "@")
+        phonefield = customphonenumberr
+        phonenumber = phonefield
+        I = InStr(phonefield, "@")
         If I > 0 Then
-            n4 = ""
-            J = InStr(n3, Chr(32))
+            phonenumber = ""
+            J = InStr(phonefield, Chr(32))
             If J > 0 Then
-                n4 = Mid(n3, 1, J)
+                phonenumber = Mid(phonefield, 1, J)
             End If
         End If
-        If I > 0 And J = 0 Then n4 = ""
+        If I > 0 And J = 0 Then phonenumber = ""
         '******************CANADIANS CELL PHONE EXCEPTION!*****************************************************
 
         If MyPulseBatch = "" Then
             If edition = "ADVANCED EDITION" Or _
                 edition = "PROFESSIONAL EDITION" Then
-                If n4 = "" And I = 0 Then
+                If phonenumber = "" And I = 0 Then
                     customautomaticphone = "No"
                     CheckBox1.Checked = False
                     a = MsgBox("WARNING! Neither a remote phone number nor a remote email address was specified, therefore the automatic phone/email alarm is off. Continue to save?", vbCritical + vbYesNo + vbQuestion, zensatix)
@@ -322,7 +322,7 @@ Partial Public Class Form17
 ENDEXE:
 
         '******************UPDATE EXTERNAL CLIENTS LIST****************************************
-        cc = customname & "|" _
+        record = customname & "|" _
     & customsocial & "|" _
     & customaddress & "|" _
     & customcare & "|" _
@@ -342,31 +342,31 @@ ENDEXE:
     & customtimebetween & "|" _
     & customdisplay & "|" _
     & customdisplayunits
-        cc = cc & "|" & customprint
+        record = record & "|" & customprint
 
         '********************customphonnumbers********************************
 
-        cc = cc & "|" & customphoneprefixr & "|" _
+        record = record & "|" & customphoneprefixr & "|" _
     & customphonenumberr & "|" _
     & customphoneprefixL & "|" _
     & customphonenumberL
 
-        cc = cc & "|" & customphoneprefixr2 & "|" _
+        record = record & "|" & customphoneprefixr2 & "|" _
      & customphonenumberr2
-        cc = cc & "|" & customphoneprefixr3 & "|" _
+        record = record & "|" & customphoneprefixr3 & "|" _
      & customphonenumberr3
-        cc = cc & "|" & customphoneprefixr4 & "|" _
+        record = record & "|" & customphoneprefixr4 & "|" _
      & customphonenumberr4
-        cc = cc & "|" & customphoneprefixr5 & "|" _
+        record = record & "|" & customphoneprefixr5 & "|" _
      & customphonenumberr5
 
         '********************************************modemphone numbers****************************
-        cc = cc & "|" & custommodem & "|" _
+        record = record & "|" & custommodem & "|" _
             & custombaudrate & "|" _
              & customfaxprefix & "|" _
               & customfaxnumber & "|" _
                & customemail
-        cc = cc & "|" & customvariable1 _
+        record = record & "|" & customvariable1 _
 & "|" & customvariable2 _
 & "|" & customvariable3 _
 & "|" & customvariable4 _
@@ -392,15 +392,15 @@ ENDEXE:
                         & "|" & customdob
 
         '***********PREVENTING 'client.his' from beging contaminated inside*************
-        update11 = Mid(cc, 1, 1)
-        If update11 = Chr(32) Or update11 = Chr(124) Then
+        recordname = Mid(record, 1, 1)
+        If recordname = Chr(32) Or recordname = Chr(124) Then
             MsgBox("No name was selected", MsgBoxStyle.Exclamation, zensatix)
             Exit Sub
         End If
         '***********PREVENTING 'client.his' from beging contaminated inside*************
-        update11 = Mid(cc, 1, InStr(cc, "|") - 1)
+        recordname = Mid(record, 1, InStr(record, "|") - 1)
 
-        update12 = 0
+        replaced = 0
 
         ' From here until the client's folder is made, an error stops the save, and the files
         ' not yet written are left as they are.
@@ -424,9 +424,9 @@ ENDEXE:
                 Next I
 
                 If InStr(p, "|") Then
-                    If update11 = Mid(p, 1, InStr(p, "|") - 1) Then
-                        p = cc
-                        update12 = 1
+                    If recordname = Mid(p, 1, InStr(p, "|") - 1) Then
+                        p = record
+                        replaced = 1
                     End If
                     '*********ENCRYPTING the line that is going to be inserted into client.his**************
                     For I = 1 To Len(p)
@@ -440,8 +440,8 @@ ENDEXE:
         FileCopy(launchdir & "\temporar", launchdir & "\Client.his")
         Kill(launchdir & "\temporar")
         '******************UPDATE EXTERNAL CLIENTS LIST****************************************
-        If update12 = 0 Then
-            p = cc
+        If replaced = 0 Then
+            p = record
             For I = 1 To Len(p)
                 Mid(p, I, 1) = Chr(Asc(Mid(p, I, 1)) + 7)
             Next I
@@ -478,32 +478,32 @@ ENDEXE:
             Input(3, kfiles)
 
             kfiles = Mid(kfiles, 1, InStr(kfiles, ".") - 1)
-            If a = 1 Then upln1 = lowerlimit1 : upup1 = upperlimit1
-            If a = 2 Then upln1 = lowerlimit2 : upup1 = upperlimit2
-            If a = 3 Then upln1 = lowerlimit3 : upup1 = upperlimit3
-            If a = 4 Then upln1 = lowerlimit4 : upup1 = upperlimit4
-            If a = 5 Then upln1 = lowerlimit5 : upup1 = upperlimit5
-            If a = 6 Then upln1 = lowerlimit6 : upup1 = upperlimit6
-            If a = 7 Then upln1 = lowerlimit7 : upup1 = upperlimit7
+            If a = 1 Then lower = lowerlimit1 : upper = upperlimit1
+            If a = 2 Then lower = lowerlimit2 : upper = upperlimit2
+            If a = 3 Then lower = lowerlimit3 : upper = upperlimit3
+            If a = 4 Then lower = lowerlimit4 : upper = upperlimit4
+            If a = 5 Then lower = lowerlimit5 : upper = upperlimit5
+            If a = 6 Then lower = lowerlimit6 : upper = upperlimit6
+            If a = 7 Then lower = lowerlimit7 : upper = upperlimit7
 
-            If kfiles <> "" And upln1 <> "" And upup1 <> "" Then
-                update12 = 0
+            If kfiles <> "" And lower <> "" And upper <> "" Then
+                replaced = 0
                 FileOpen(1, launchdir & "\limits.lim", OpenMode.Input)
                 FileOpen(2, launchdir & "\temporar", OpenMode.Output)
                 Do While Not EOF(1)
                     p = LineInput(1)
                     If InStr(p, kfiles) Then
-                        p = kfiles & " " & upln1 & " " & upup1
-                        update12 = 1
+                        p = kfiles & " " & lower & " " & upper
+                        replaced = 1
                     End If
                     PrintLine(2, p)
                 Loop
                 FileClose(1, 2)
                 FileCopy(launchdir & "\temporar", launchdir & "\limits.lim")
                 Kill(launchdir & "\temporar")
-                If update12 = 0 Then
+                If replaced = 0 Then
                     FileOpen(1, launchdir & "\limits.lim", OpenMode.Append)
-                    PrintLine(1, kfiles & " " & upln1 & " " & upup1)
+                    PrintLine(1, kfiles & " " & lower & " " & upper)
                     FileClose(1)
                 End If
             End If
