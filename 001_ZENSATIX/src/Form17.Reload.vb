@@ -14,8 +14,8 @@ Partial Public Class Form17
         Dim old1limit, old2limit, old3limit, old4limit, old5limit, old6limit, old7limit As String
         Dim S As String
         Dim ptr, X As Integer
-        Dim corporatestring As String
-        Dim prefix8 As String
+        Dim clientrecord As String
+        Dim field As String
         Dim comma1 As String
         Dim found, count As Integer
         Dim colorvalue As Object
@@ -64,7 +64,7 @@ Partial Public Class Form17
         save7upperlimit = ""
 
         comma1 = ""
-        corporatestring = ""
+        clientrecord = ""
 
 
         Text = zensatix + "- (Customize)"
@@ -198,26 +198,26 @@ Partial Public Class Form17
             If InStr(S, "|") <> 0 Then
                 ComboBox1.Items.Add(Mid(S, 1, InStr(S, "|") - 1))
                 ' The first listed record stands until one matches the first line.
-                If ComboBox1.Items.Count = 1 Then corporatestring = S
-                prefix8 = S
+                If ComboBox1.Items.Count = 1 Then clientrecord = S
+                field = S
                 ' Field 1 is the name and field 2 is social. The loop then drops fields 2 to 5,
                 ' leaving field 6, the same field later read as customserial, to be stored as the
                 ' port.
-                prefix8 = Mid(prefix8, InStr(prefix8, "|") + 1)
+                field = Mid(field, InStr(field, "|") + 1)
                 ' Each Mid here needs a '|' after the field. Without one the length is -1, which
                 ' raises an error, and the handler skips to the next statement.
-                social(numberofnames) = Mid(prefix8, 1, InStr(prefix8, "|") - 1)
+                social(numberofnames) = Mid(field, 1, InStr(field, "|") - 1)
                 For I = 1 To 4
-                    prefix8 = Mid(prefix8, InStr(prefix8, "|") + 1)
+                    field = Mid(field, InStr(field, "|") + 1)
                 Next
-                prefix8 = Mid(prefix8, 1, InStr(prefix8, "|") - 1)
+                field = Mid(field, 1, InStr(field, "|") - 1)
                 customername(numberofnames) = Mid(S, 1, InStr(S, "|") - 1)
-                portnumber(numberofnames) = prefix8
+                portnumber(numberofnames) = field
 
 
                 ' If several records carry the same name, the last one read is the one used.
                 If ComboBox1.Text = Mid(S, 1, InStr(S, "|") - 1) Then
-                    corporatestring = S
+                    clientrecord = S
                     found = 1
                 End If
 
@@ -488,8 +488,8 @@ Partial Public Class Form17
             customtype = "21 Auditor"
         End If
         If ComboBox1.Text <> "" Then
-            If InStr(corporatestring, "|") <> 0 Then
-                S = corporatestring
+            If InStr(clientrecord, "|") <> 0 Then
+                S = clientrecord
                 count = 0
                 ' The number of '|' separators decides below whether the record holds the
                 ' no-signal field.
@@ -528,8 +528,8 @@ Partial Public Class Form17
 
                 ' The optional automatic-search and number-search pair is taken as present if
                 ' "AUTO", "R" or "T" occurs in the next field.
-                prefix8 = Mid(S, 1, InStr(S, "|") - 1)
-                If InStr(prefix8, "AUTO") > 0 Or InStr(prefix8, "R") > 0 Or InStr(prefix8, "T") > 0 Then
+                field = Mid(S, 1, InStr(S, "|") - 1)
+                If InStr(field, "AUTO") > 0 Or InStr(field, "R") > 0 Or InStr(field, "T") > 0 Then
                     customautomaticsearch = Mid(S, 1, InStr(S, "|") - 1)
 
                     S = Mid(S, InStr(S, "|") + 1)
@@ -582,14 +582,14 @@ Partial Public Class Form17
                 S = Mid(S, InStr(S, "|") + 1)
 
                 customtoemailr = ""
-                prefix8 = customphonenumberr
+                field = customphonenumberr
                 ' An entry containing '@' is also kept as an email target. If a space comes before
                 ' the '@', only the text after the first space is kept, so "X Y@Z" gives "Y@Z".
-                J = InStr(prefix8, "@")
+                J = InStr(field, "@")
                 If J > 0 Then
-                    customtoemailr = prefix8
-                    I = InStr(prefix8, " ")
-                    If I > 0 And I < J Then customtoemailr = Mid(prefix8, I + 1)
+                    customtoemailr = field
+                    I = InStr(field, " ")
+                    If I > 0 And I < J Then customtoemailr = Mid(field, I + 1)
                 End If
                 customphoneprefixL = Mid(S, 1, InStr(S, "|") - 1)
                 S = Mid(S, InStr(S, "|") + 1)
@@ -597,12 +597,12 @@ Partial Public Class Form17
                 customphonenumberL = Mid(S, 1, InStr(S, "|") - 1)
                 S = Mid(S, InStr(S, "|") + 1)
                 customtoemailL = ""
-                prefix8 = customphonenumberL
-                J = InStr(prefix8, "@")
+                field = customphonenumberL
+                J = InStr(field, "@")
                 If J > 0 Then
-                    customtoemailL = prefix8
-                    I = InStr(prefix8, " ")
-                    If I > 0 And I < J Then customtoemailL = Mid(prefix8, I + 1)
+                    customtoemailL = field
+                    I = InStr(field, " ")
+                    If I > 0 And I < J Then customtoemailL = Mid(field, I + 1)
                 End If
 
 
@@ -612,12 +612,12 @@ Partial Public Class Form17
                 customphonenumberr2 = Mid(S, 1, InStr(S, "|") - 1)
                 S = Mid(S, InStr(S, "|") + 1)
                 customtoemailr2 = ""
-                prefix8 = customphonenumberr2
-                J = InStr(prefix8, "@")
+                field = customphonenumberr2
+                J = InStr(field, "@")
                 If J > 0 Then
-                    customtoemailr2 = prefix8
-                    I = InStr(prefix8, " ")
-                    If I > 0 And I < J Then customtoemailr2 = Mid(prefix8, I + 1)
+                    customtoemailr2 = field
+                    I = InStr(field, " ")
+                    If I > 0 And I < J Then customtoemailr2 = Mid(field, I + 1)
                 End If
 
                 customphoneprefixr3 = Mid(S, 1, InStr(S, "|") - 1)
@@ -626,12 +626,12 @@ Partial Public Class Form17
                 customphonenumberr3 = Mid(S, 1, InStr(S, "|") - 1)
                 S = Mid(S, InStr(S, "|") + 1)
                 customtoemailr3 = ""
-                prefix8 = customphonenumberr3
-                J = InStr(prefix8, "@")
+                field = customphonenumberr3
+                J = InStr(field, "@")
                 If J > 0 Then
-                    customtoemailr3 = prefix8
-                    I = InStr(prefix8, " ")
-                    If I > 0 And I < J Then customtoemailr3 = Mid(prefix8, I + 1)
+                    customtoemailr3 = field
+                    I = InStr(field, " ")
+                    If I > 0 And I < J Then customtoemailr3 = Mid(field, I + 1)
                 End If
 
                 customphoneprefixr4 = Mid(S, 1, InStr(S, "|") - 1)
@@ -640,12 +640,12 @@ Partial Public Class Form17
                 customphonenumberr4 = Mid(S, 1, InStr(S, "|") - 1)
                 S = Mid(S, InStr(S, "|") + 1)
                 customtoemailr4 = ""
-                prefix8 = customphonenumberr4
-                J = InStr(prefix8, "@")
+                field = customphonenumberr4
+                J = InStr(field, "@")
                 If J > 0 Then
-                    customtoemailr4 = prefix8
-                    I = InStr(prefix8, " ")
-                    If I > 0 And I < J Then customtoemailr4 = Mid(prefix8, I + 1)
+                    customtoemailr4 = field
+                    I = InStr(field, " ")
+                    If I > 0 And I < J Then customtoemailr4 = Mid(field, I + 1)
                 End If
 
                 customphoneprefixr5 = Mid(S, 1, InStr(S, "|") - 1)
@@ -654,12 +654,12 @@ Partial Public Class Form17
                 customphonenumberr5 = Mid(S, 1, InStr(S, "|") - 1)
                 S = Mid(S, InStr(S, "|") + 1)
                 customtoemailr5 = ""
-                prefix8 = customphonenumberr5
-                J = InStr(prefix8, "@")
+                field = customphonenumberr5
+                J = InStr(field, "@")
                 If J > 0 Then
-                    customtoemailr5 = prefix8
-                    I = InStr(prefix8, " ")
-                    If I > 0 And I < J Then customtoemailr5 = Mid(prefix8, I + 1)
+                    customtoemailr5 = field
+                    I = InStr(field, " ")
+                    If I > 0 And I < J Then customtoemailr5 = Mid(field, I + 1)
                 End If
 
                 custommodem = Mid(S, 1, InStr(S, "|") - 1)
