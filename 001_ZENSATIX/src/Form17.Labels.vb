@@ -171,53 +171,53 @@ aaa:
     End Sub
     Private Sub Label24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label24.Click
         On Error GoTo aaa                                           '16/03/2007
-        Dim str1 As String
-        str1 = customphonenumberr
-        I = InStr(str1, "@")
+        Dim phonefield As String
+        phonefield = customphonenumberr
+        I = InStr(phonefield, "@")
         If I > 0 Then
             customphonenumberr = ""
-            J = InStr(str1, " ")
-            If J > 0 Then customphonenumberr = Mid(str1, 1, J)
+            J = InStr(phonefield, " ")
+            If J > 0 Then customphonenumberr = Mid(phonefield, 1, J)
         End If
         If I > 0 And J = 0 Then customphonenumberr = ""
-        str1 = customphonenumberL
-        I = InStr(str1, "@")
+        phonefield = customphonenumberL
+        I = InStr(phonefield, "@")
         If I > 0 Then
             customphonenumberL = ""
-            J = InStr(str1, " ")
-            If J > 0 Then customphonenumberL = Mid(str1, 1, J)
+            J = InStr(phonefield, " ")
+            If J > 0 Then customphonenumberL = Mid(phonefield, 1, J)
         End If
         If I > 0 And J = 0 Then customphonenumberL = ""
-        str1 = customphonenumberr2
-        I = InStr(str1, "@")
+        phonefield = customphonenumberr2
+        I = InStr(phonefield, "@")
         If I > 0 Then
             customphonenumberr2 = ""
-            J = InStr(str1, " ")
-            If J > 0 Then customphonenumberr2 = Mid(str1, 1, J)
+            J = InStr(phonefield, " ")
+            If J > 0 Then customphonenumberr2 = Mid(phonefield, 1, J)
         End If
         If I > 0 And J = 0 Then customphonenumberr2 = ""
-        str1 = customphonenumberr3
-        I = InStr(str1, "@")
+        phonefield = customphonenumberr3
+        I = InStr(phonefield, "@")
         If I > 0 Then
             customphonenumberr3 = ""
-            J = InStr(str1, " ")
-            If J > 0 Then customphonenumberr3 = Mid(str1, 1, J)
+            J = InStr(phonefield, " ")
+            If J > 0 Then customphonenumberr3 = Mid(phonefield, 1, J)
         End If
         If I > 0 And J = 0 Then customphonenumberr3 = ""
-        str1 = customphonenumberr4
-        I = InStr(str1, "@")
+        phonefield = customphonenumberr4
+        I = InStr(phonefield, "@")
         If I > 0 Then
             customphonenumberr4 = ""
-            J = InStr(str1, " ")
-            If J > 0 Then customphonenumberr4 = Mid(str1, 1, J)
+            J = InStr(phonefield, " ")
+            If J > 0 Then customphonenumberr4 = Mid(phonefield, 1, J)
         End If
         If I > 0 And J = 0 Then customphonenumberr4 = ""
-        str1 = customphonenumberr5
-        I = InStr(str1, "@")
+        phonefield = customphonenumberr5
+        I = InStr(phonefield, "@")
         If I > 0 Then
             customphonenumberr5 = ""
-            J = InStr(str1, " ")
-            If J > 0 Then customphonenumberr5 = Mid(str1, 1, J)
+            J = InStr(phonefield, " ")
+            If J > 0 Then customphonenumberr5 = Mid(phonefield, 1, J)
         End If
         If I > 0 And J = 0 Then customphonenumberr5 = ""
         Exit Sub
