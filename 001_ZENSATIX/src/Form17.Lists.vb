@@ -267,7 +267,7 @@ Partial Public Class Form17
         ' ComboBox7 is reset to 15 and then lowered for young children: 1 up to 4 years and 10 for
         ' 4-6 years.
         ComboBox7.Text = "15"
-        Dim T As Integer, UserChoice, namefound As String, T1 As String
+        Dim T As Integer, helptext, namefound As String, T1 As String
         T = 0
         For I = 1 To ComboBox1.Items.Count + 1
             If ComboBox1.Text = ComboBox1.Items(I - 1) Then
@@ -278,7 +278,7 @@ Partial Public Class Form17
         ' RadioButton2. If neither is checked it stays empty.
         If RadioButton1.Checked = True Then rest = "50"
         If RadioButton2.Checked = True Then rest = "55"
-        UserChoice = "Age group and sex of person being monitored." & vbCrLf & vbCrLf & "Normal pulse varies depending on age and sex. The preselected choices that follow are for a person who is at rest, sitting down or sleeping." & _
+        helptext = "Age group and sex of person being monitored." & vbCrLf & vbCrLf & "Normal pulse varies depending on age and sex. The preselected choices that follow are for a person who is at rest, sitting down or sleeping." & _
         " If the person being monitored will be walking around or exercising, their pulse will normally rise far above their resting pulse. In that case select the WALK ABOUT MODE." _
         & " This will avoid excessive false alarms from occurring. The lower pulse limit will be set to " & rest & " bpm, but there will be no effective upper limit. An alarm will still be activated" & _
         " if there is a large sudden change (increase or decrease), greater than the preset limits on the standard deviation chart."
@@ -309,7 +309,7 @@ Partial Public Class Form17
         ' Only the lower limit still applies: 50, or 55 for RadioButton2, as the help text says.
         If ComboBox4.Text = "Walk about mode" And RadioButton1.Checked = True Then a1 = "50" : a2 = "250"
         If ComboBox4.Text = "Walk about mode" And RadioButton2.Checked = True Then a1 = "55" : a2 = "250"
-        TextBox1.Text = UserChoice & vbCrLf & vbCrLf & namefound & a1 & " " & a2 & " bpm"
+        TextBox1.Text = helptext & vbCrLf & vbCrLf & namefound & a1 & " " & a2 & " bpm"
         ' A type 1 device has one channel, so the pulse limits go into set 1.
         If InStr(customtype, "1") Then lowerlimit1 = a1 : upperlimit1 = a2
         ' A type 2 device uses set 1 for SpO2 with a fixed 94-100 range, and the pulse limits move
