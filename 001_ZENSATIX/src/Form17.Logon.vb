@@ -275,17 +275,17 @@ shut:
 
     Private Sub Label28_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label28.MouseMove
 
-        Dim a As String
+        Dim helptext As String
 
-        a = "BAUD RATE - The BAUD RATE is determined as follows." & vbCrLf & vbCrLf
-        a = a & "Before April 2008, Baud Rate =4800 for all short range monitors" & vbCrLf
-        a = a & "After April 2008, Baud Rate =1200 for all short range monitors" & vbCrLf & vbCrLf
-        a = a & "If the long  range monitor repeater is unmarked, Baud Rate =4800" & vbCrLf & vbCrLf
-        a = a & "If the long  range monitor repeater is marked with an 8 digit code" & vbCrLf
-        a = a & "     if the first digit is 3, baud rate =  1200" & vbCrLf
-        a = a & "     if the first digit is 5, baud rate =  4800" & vbCrLf & vbCrLf
-        a = a & "The bluetooth mid range monitor baud rate = 115200" & vbCrLf
-        TextBox1.Text = a
+        helptext = "BAUD RATE - The BAUD RATE is determined as follows." & vbCrLf & vbCrLf
+        helptext = helptext & "Before April 2008, Baud Rate =4800 for all short range monitors" & vbCrLf
+        helptext = helptext & "After April 2008, Baud Rate =1200 for all short range monitors" & vbCrLf & vbCrLf
+        helptext = helptext & "If the long  range monitor repeater is unmarked, Baud Rate =4800" & vbCrLf & vbCrLf
+        helptext = helptext & "If the long  range monitor repeater is marked with an 8 digit code" & vbCrLf
+        helptext = helptext & "     if the first digit is 3, baud rate =  1200" & vbCrLf
+        helptext = helptext & "     if the first digit is 5, baud rate =  4800" & vbCrLf & vbCrLf
+        helptext = helptext & "The bluetooth mid range monitor baud rate = 115200" & vbCrLf
+        TextBox1.Text = helptext
 
     End Sub
 
@@ -313,11 +313,11 @@ shut:
 
     Private Sub Label5_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Label5.MouseMove
 
-        Dim a As String
+        Dim helptext As String
 
-        a = "Type of sensor/monitor." & vbCrLf & vbCrLf
-        a = a & "1-Wireless heart monitor (chest strap sensor/transmitter)" & vbCrLf
-        TextBox1.Text = a
+        helptext = "Type of sensor/monitor." & vbCrLf & vbCrLf
+        helptext = helptext & "1-Wireless heart monitor (chest strap sensor/transmitter)" & vbCrLf
+        TextBox1.Text = helptext
 
     End Sub
 
