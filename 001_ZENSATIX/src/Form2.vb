@@ -39,8 +39,7 @@ Public Class Form2
         ' This local dialog hides the PrintDialog1 field. Only the document is shared with it.
         Dim PrintDialog1 As New PrintDialog()
         PrintDialog1.Document = PrintDocument1
-        Dim result As DialogResult = PrintDialog1.ShowDialog()
-        If (result = DialogResult.OK) Then
+        If PrintDialog1.ShowDialog() = DialogResult.OK Then
             Dim fromPage As Integer = PrintDialog1.PrinterSettings.FromPage
             Dim toPage As Integer = PrintDialog1.PrinterSettings.ToPage
             Dim Copies As Integer = PrintDialog1.PrinterSettings.Copies
@@ -202,8 +201,7 @@ errhandl:
     Private Sub mnuFormatB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormatB.Click
         On Error GoTo errhandl
 
-        Dim result As DialogResult = ColorDialog1.ShowDialog()
-        If result = DialogResult.OK Then
+        If ColorDialog1.ShowDialog() = DialogResult.OK Then
             TextBox3.BackColor = ColorDialog1.Color
             savetext = ""
         End If
