@@ -44,18 +44,18 @@ Public Class Form2
             Dim toPage As Integer = PrintDialog1.PrinterSettings.ToPage
             Dim Copies As Integer = PrintDialog1.PrinterSettings.Copies
 
-            Dim p_line As String
-            p_line = TextBox3.Text
+            Dim printText As String
+            printText = TextBox3.Text
             ' Prints at a fixed 9 points, keeping the name and style of the window font.
             printFont = New Font(TextBox3.Font.Name, 9, TextBox3.Font.Style)
             If TextBox3.SelectedText <> "" Then
-                p_line = TextBox3.SelectedText
+                printText = TextBox3.SelectedText
             End If
 
             ' The text goes through a file so that PrintPage can read it one line at a time. A
             ' selection, if any, replaces the whole text.
             writer = New System.IO.StreamWriter("temp.exe")
-            writer.WriteLine(p_line)
+            writer.WriteLine(printText)
             writer.Close()
             fileToPrint = New System.IO.StreamReader("temp.exe")
             ' Mono's preview leaves its own controller on the document: printing takes the printer's.
@@ -343,8 +343,8 @@ errhandl:
     Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         On Error GoTo errhandl
 
-        Dim i As Single
-        i = 0
+        Dim y As Single
+        y = 0
         Dim RowCount As Integer = 0
         ' The page is drawn in points, which Mono's printing honours as .NET does; the margins are in
         ' hundredths of an inch, and 100 of them make 72 points.
@@ -352,17 +352,17 @@ errhandl:
         Dim left As Single = e.MarginBounds.Left * 0.72
         Dim top As Single = e.MarginBounds.Top * 0.72
         Dim line As String = Nothing
-        Dim RemainingLines As Single = 0
-        RemainingLines = e.MarginBounds.Height * 0.72 / printFont.GetHeight(e.Graphics)
+        Dim linesPerPage As Single = 0
+        linesPerPage = e.MarginBounds.Height * 0.72 / printFont.GetHeight(e.Graphics)
         ' Print each line of the file.
-        While (RowCount < RemainingLines)
+        While (RowCount < linesPerPage)
             line = fileToPrint.ReadLine()
             If line Is Nothing Then
                 Exit While
             End If
-            i = top + (RowCount * printFont.GetHeight(e.Graphics))
+            y = top + (RowCount * printFont.GetHeight(e.Graphics))
             e.Graphics.DrawString(line, printFont, _
-                    Brushes.Black, left, i, _
+                    Brushes.Black, left, y, _
                     New StringFormat())
             RowCount = RowCount + 1
         End While
@@ -423,14 +423,14 @@ errhandl:
     Private Sub mnuPrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPrintPreview.Click
         On Error GoTo errhandl
 
-        Dim p_line As String
-        p_line = TextBox3.Text
+        Dim printText As String
+        printText = TextBox3.Text
         printFont = New Font(TextBox3.Font.Name, 9, TextBox3.Font.Style)
         If TextBox3.SelectedText <> "" Then
-            p_line = TextBox3.SelectedText
+            printText = TextBox3.SelectedText
         End If
         writer = New System.IO.StreamWriter("temp.exe")
-        writer.WriteLine(p_line)
+        writer.WriteLine(printText)
         writer.Close()
         ' The preview builds its pages by reading this same reader.
         fileToPrint = New System.IO.StreamReader("temp.exe")
