@@ -122,7 +122,6 @@ L0:     If Err.Number Then Resume Next
         Dim folder, reply, field, record, masterLine, baseName, symbolType, symbol As String
         Dim openFlag, highFlag, lowFlag, closeFlag, volumeFlag, interestFlag, upticFlag As String
         Dim openValue, highValue, lowValue, closeValue, volumeValue, interestValue As Single
-        Dim dialogAnswer As DialogResult
         Dim dateValue, yearValue As Single
         periodCode = ""
         noFlag = ""
@@ -148,8 +147,7 @@ L0:     If Err.Number Then Resume Next
         OpenFileDialog1.InitialDirectory = CurDir()
         OpenFileDialog1.Filter = "DIALDATA|c:\DIALDATA\DTU\MASTER.ASC|DOWNLOAD|" & launchdir & "\DOWNLOAD|Other Files(*. )|*.*"
         OpenFileDialog1.FilterIndex = 1
-        dialogAnswer = OpenFileDialog1.ShowDialog
-        If dialogAnswer <> DialogResult.OK Then Exit Sub
+        If OpenFileDialog1.ShowDialog <> DialogResult.OK Then Exit Sub
         fileName = OpenFileDialog1.FileName
         ' The DOWNLOAD, MASTER.ASC and BASENAME tests match in any case; the path keeps its own.
         drive = ""
@@ -1256,8 +1254,7 @@ L0:     If Err.Number Then Resume Next
 
     Private Sub mnuFormatB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFormatB.Click
         On Error GoTo L0
-        Dim Table2 As DialogResult = ColorDialog1.ShowDialog
-        If Table2 <> DialogResult.OK Then Exit Sub
+        If ColorDialog1.ShowDialog <> DialogResult.OK Then Exit Sub
         If savetext = "form4" Then Me.BackColor = ColorDialog1.Color
         If savetext = "form4.textbox1" Then TextBox1.BackColor = ColorDialog1.Color
         If savetext = "form4.textbox2" Then TextBox2.BackColor = ColorDialog1.Color
