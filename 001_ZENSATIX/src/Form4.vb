@@ -17,8 +17,8 @@ Public Class Form4
     Dim tick As Int32
     Dim time1 As Int32
     Dim time2 As Int32
-    Dim timer3 As Int32
-    Dim b As String
+    Dim quotient As Int32
+    Dim tickerText As String
     Private Sub Form4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo L0
         ' A nonzero monitortype skips all layout, text and showing.
@@ -34,9 +34,9 @@ Public Class Form4
         TextBox1.SetBounds(8 * rsx, 8 * rsy, 449 * rsx, 57 * rsy)
         ' A font built from a name and size alone has regular style, so the earlier style is put
         ' back.
-        Dim A As Object = TextBox1.Font.Style
+        Dim earlierStyle As Object = TextBox1.Font.Style
         TextBox1.Font = New Drawing.Font(TextBox1.Font.Name, 13.5 * rsf)
-        TextBox1.Font = New Drawing.Font(TextBox1.Font, A)
+        TextBox1.Font = New Drawing.Font(TextBox1.Font, earlierStyle)
         TextBox2.SetBounds(8 * rsx, 75 * rsy, 449 * rsx, 89 * rsy)
         TextBox2.Font = New Drawing.Font(TextBox2.Font.Name, 8 * rsf)
         TextBox3.SetBounds(8 * rsx, 168 * rsy, 553 * rsx, 41 * rsy)
@@ -50,8 +50,8 @@ Public Class Form4
         savetext = "form4"
         ' custom = 1 applies the styling saved in prop4.exe.
         If custom = 1 Then mnuFormatA_Click(Nothing, Nothing)
-        Dim lastcharacter As String = Chr(13)
-        lastcharacter = lastcharacter + Chr(10)
+        Dim lineBreak As String = Chr(13)
+        lineBreak = lineBreak + Chr(10)
         TextBox1.Text = ""
         TextBox2.Text = ""
         TextBox3.Text = ""
@@ -59,7 +59,7 @@ Public Class Form4
         TextBox5.Text = ""
         TextBox6.Text = ""
         TextBox1.Text = "Source data may be downloaded from DIAL/DATA"
-        TextBox2.Text = "Newly created file names will be constructed from the SYMBOL" + lastcharacter + "(daily closing values) or SYMBOL + W(weekly average) or M(monthly average)" + lastcharacter + "+ V(volume) or U(open interest for commodities and options or uptic volume for stocks) +.DAT, and stored in the folder: " + launchdir
+        TextBox2.Text = "Newly created file names will be constructed from the SYMBOL" + lineBreak + "(daily closing values) or SYMBOL + W(weekly average) or M(monthly average)" + lineBreak + "+ V(volume) or U(open interest for commodities and options or uptic volume for stocks) +.DAT, and stored in the folder: " + launchdir
         If monitor = 0 Then Me.Show()
         ' One tick fills the tickers at once instead of waiting for the timer.
         Timer1_Tick(Nothing, Nothing)
@@ -1143,59 +1143,59 @@ L0:     If Err.Number Then Resume Next
         FileOpen(1, "prop4.exe", OpenMode.Input)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
-        Dim fl As Object = myArray(0)
-        Dim ff As String = myArray(1)
-        Dim es As Object = myArray(2)
-        Dim rt As Object = myArray(3)
-        Dim tr As Object = myArray(6)
-        Me.BackColor = ColorTranslator.FromOle(fl)
-        Me.Font = New Drawing.Font(ff, Val(es) * rsf)
-        Me.Font = New Drawing.Font(Me.Font, rt)
-        Me.ForeColor = ColorTranslator.FromOle(tr)
+        Dim fbcolor As Object = myArray(0)
+        Dim fname As String = myArray(1)
+        Dim fsize As Object = myArray(2)
+        Dim fstyle As Object = myArray(3)
+        Dim ffcolor As Object = myArray(6)
+        Me.BackColor = ColorTranslator.FromOle(fbcolor)
+        Me.Font = New Drawing.Font(fname, Val(fsize) * rsf)
+        Me.Font = New Drawing.Font(Me.Font, fstyle)
+        Me.ForeColor = ColorTranslator.FromOle(ffcolor)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
-        fl = myArray(0)
-        ff = myArray(1)
-        es = myArray(2)
-        rt = myArray(3)
-        tr = myArray(6)
-        TextBox1.BackColor = ColorTranslator.FromOle(fl)
-        TextBox1.Font = New Drawing.Font(ff, Val(es) * rsf)
-        TextBox1.Font = New Drawing.Font(TextBox1.Font, rt)
-        TextBox1.ForeColor = ColorTranslator.FromOle(tr)
+        fbcolor = myArray(0)
+        fname = myArray(1)
+        fsize = myArray(2)
+        fstyle = myArray(3)
+        ffcolor = myArray(6)
+        TextBox1.BackColor = ColorTranslator.FromOle(fbcolor)
+        TextBox1.Font = New Drawing.Font(fname, Val(fsize) * rsf)
+        TextBox1.Font = New Drawing.Font(TextBox1.Font, fstyle)
+        TextBox1.ForeColor = ColorTranslator.FromOle(ffcolor)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
-        fl = myArray(0)
-        ff = myArray(1)
-        es = myArray(2)
-        rt = myArray(3)
-        tr = myArray(6)
-        TextBox2.BackColor = ColorTranslator.FromOle(fl)
-        TextBox2.Font = New Drawing.Font(ff, Val(es) * rsf)
-        TextBox2.Font = New Drawing.Font(TextBox2.Font, rt)
-        TextBox2.ForeColor = ColorTranslator.FromOle(tr)
+        fbcolor = myArray(0)
+        fname = myArray(1)
+        fsize = myArray(2)
+        fstyle = myArray(3)
+        ffcolor = myArray(6)
+        TextBox2.BackColor = ColorTranslator.FromOle(fbcolor)
+        TextBox2.Font = New Drawing.Font(fname, Val(fsize) * rsf)
+        TextBox2.Font = New Drawing.Font(TextBox2.Font, fstyle)
+        TextBox2.ForeColor = ColorTranslator.FromOle(ffcolor)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
-        fl = myArray(0)
-        ff = myArray(1)
-        es = myArray(2)
-        rt = myArray(3)
-        tr = myArray(6)
-        TextBox3.BackColor = ColorTranslator.FromOle(fl)
-        TextBox3.Font = New Drawing.Font(ff, Val(es) * rsf)
-        TextBox3.Font = New Drawing.Font(TextBox3.Font, rt)
-        TextBox3.ForeColor = ColorTranslator.FromOle(tr)
+        fbcolor = myArray(0)
+        fname = myArray(1)
+        fsize = myArray(2)
+        fstyle = myArray(3)
+        ffcolor = myArray(6)
+        TextBox3.BackColor = ColorTranslator.FromOle(fbcolor)
+        TextBox3.Font = New Drawing.Font(fname, Val(fsize) * rsf)
+        TextBox3.Font = New Drawing.Font(TextBox3.Font, fstyle)
+        TextBox3.ForeColor = ColorTranslator.FromOle(ffcolor)
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
-        fl = myArray(0)
-        ff = myArray(1)
-        es = myArray(2)
-        rt = myArray(3)
-        tr = myArray(6)
-        TextBox4.BackColor = ColorTranslator.FromOle(fl)
-        TextBox4.Font = New Drawing.Font(ff, Val(es) * rsf)
-        TextBox4.Font = New Drawing.Font(TextBox4.Font, rt)
-        TextBox4.ForeColor = ColorTranslator.FromOle(tr)
+        fbcolor = myArray(0)
+        fname = myArray(1)
+        fsize = myArray(2)
+        fstyle = myArray(3)
+        ffcolor = myArray(6)
+        TextBox4.BackColor = ColorTranslator.FromOle(fbcolor)
+        TextBox4.Font = New Drawing.Font(fname, Val(fsize) * rsf)
+        TextBox4.Font = New Drawing.Font(TextBox4.Font, fstyle)
+        TextBox4.ForeColor = ColorTranslator.FromOle(ffcolor)
         FileClose(1)
 ' Any error resumes at the next step. A missing file leaves the current styling in place.
 L0:     If Err.Number Then Resume Next
@@ -1223,8 +1223,8 @@ L0:     If Err.Number Then Resume Next
             FontDialog1.MaxSize = 8
             FontDialog1.MinSize = 8
         End If
-        Dim Table2 As DialogResult = FontDialog1.ShowDialog
-        If Table2 <> DialogResult.OK Then Exit Sub
+        Dim result As DialogResult = FontDialog1.ShowDialog
+        If result <> DialogResult.OK Then Exit Sub
         If savetext = "form4" Then
             Me.Font = New Drawing.Font(FontDialog1.Font.Name, FontDialog1.Font.Size * rsf, FontDialog1.Font.Style)
             Me.ForeColor = FontDialog1.Color
@@ -1285,19 +1285,19 @@ L0:
         ' one only at 8.
         ticking = ticking + 1
         If ticking = 10 Then ticking = 1
-        b = " IBM  AT&T CocaCL  Disney  GM  WalMart  FedExp  ProcGm  GTE GenDyn  KnghtR  Ford  Kmart  Penny  GenElec  Exxon....  AT&T GenElec  CocaCL  IBM  Disney  GM  FedExp  ProcGm  WalMart  GenDyn  KnghtR  GTE  Ford  Kmart  Penny  Exxon...."
-        timer3 = Int(ticking / 4)
-        If timer3 * 4 = ticking Then
+        tickerText = " IBM  AT&T CocaCL  Disney  GM  WalMart  FedExp  ProcGm  GTE GenDyn  KnghtR  Ford  Kmart  Penny  GenElec  Exxon....  AT&T GenElec  CocaCL  IBM  Disney  GM  FedExp  ProcGm  WalMart  GenDyn  KnghtR  GTE  Ford  Kmart  Penny  Exxon...."
+        quotient = Int(ticking / 4)
+        If quotient * 4 = ticking Then
             ticker = ticker + 1
             ' Dropping leading characters scrolls the text. ticker wraps at 105 and tick at 57.
-            TextBox6.Text = Mid(b, ticker)
+            TextBox6.Text = Mid(tickerText, ticker)
             If ticker = 105 Then ticker = 1
         End If
-        b = " DJIA  TRAN  UTIL  OEX  S&P500  NYSE  AMEX  XOI  XMI....  DJIA  TRAN  UTIL  OEX  S&P500  NYSE  AMEX  XOI  XMI...."
-        timer3 = Int(ticking / 8)
-        If timer3 * 8 = ticking Then
+        tickerText = " DJIA  TRAN  UTIL  OEX  S&P500  NYSE  AMEX  XOI  XMI....  DJIA  TRAN  UTIL  OEX  S&P500  NYSE  AMEX  XOI  XMI...."
+        quotient = Int(ticking / 8)
+        If quotient * 8 = ticking Then
             tick = tick + 1
-            TextBox5.Text = Mid(b, tick)
+            TextBox5.Text = Mid(tickerText, tick)
             If tick = 57 Then tick = 1
         End If
     End Sub
