@@ -41,8 +41,7 @@ Public Class MonitorTests
 
     ' A client as Customize leaves it: the program's files in a fresh folder, and the client's folder.
     Private Function NewClient(Optional ByVal nosignal As String = "5", Optional ByVal line9 As String = "") As String
-        Dim L As String = WorkFolder()
-        folder = Path.Combine(L, "AHBGCFDE")
+        folder = Path.Combine(WorkFolder(), "AHBGCFDE")
         Directory.CreateDirectory(folder)
         File.WriteAllText("rundes", "ZENSATIX.  Monitoring: " & Name & ".  By: Carer Name" & vbCrLf)
         File.WriteAllLines("Client.his", {Shift(Name, 7), Shift(Name & "|1|Street|Carer Name|1 Wireless heart monitor|04|40|Male|Yes|No|Age: 40", 7)})
@@ -374,9 +373,9 @@ Public Class MonitorTests
 
     <Test>
     Public Sub TheAlarmComesAfterTheNumberOfBreachesSetOnCustomize()
-        Dim L As String = WorkFolder()
+        Dim programFolder As String = WorkFolder()
         For Each name As String In {"Client.dem", "LOGON", "SPCALARM", "limits.lim", "history.exe", "f.exe", "T.EXE", "LINK"}
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), Path.Combine(L, name))
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), Path.Combine(programFolder, name))
         Next
         Answering(Sub() StartMain().mnuCustomize.PerformClick())
         Dim screen As ZENSATIX.Form17 = ZENSATIX.My.MyProject.Forms.Form17
@@ -385,7 +384,7 @@ Public Class MonitorTests
         screen.CheckBox2.Checked = False
         Answering(Sub() screen.Button3.PerformClick())
         screen.Button5.PerformClick()
-        folder = Path.Combine(L, "DteamPoa")
+        folder = Path.Combine(programFolder, "DteamPoa")
         Dim device As Process = Stand("monitor-device.sh", Path.Combine(folder, "COM1"))
         StartMonitor("Create new chart")
         Send(device, "72", "130", "131", "132", "133", "134", "135")
