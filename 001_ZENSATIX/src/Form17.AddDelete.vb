@@ -38,7 +38,6 @@ Partial Public Class Form17
         Deletename = 0 : ComboBox1.Text = TextBox8.Text
         Dim find, clientline As String : Dim found As Integer : Dim Answer As Single : Dim namefind As String
         Answer = MsgBox("Are you sure that you want to delete " + ComboBox1.Text + "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.Critical, Module1.zensatix)
-        ' 7 is the value MsgBox returns for No.
         If Answer = MsgBoxResult.No Then Exit Sub
         Deletename = 1 : find = ComboBox1.Text + "|" : namefind = Mid(find, 1, 1)
         ' An empty name gives "|" here, and a name with a leading space is also rejected.
