@@ -22,28 +22,28 @@ Partial Public Class Form14
 
         ' A runtime error skips to the next line, so x keeps whatever value it last held.
         On Error Resume Next
-        If fly = "R" And x = 0 Then MsgBox(message & " The data file contains a zero.", 0, "Reciprocals") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "R" And x = 0 Then MsgBox(message & " The data file contains a zero.", MsgBoxStyle.OkOnly, "Reciprocals") : fly = "" : PictureBox1_Click(Nothing, Nothing)
         ' These limits hold the result to about 10000 at most. 21.5443 cubed, 99.999 squared and
         ' 464.1588 to the power 1.5 are each close to 10000.
-        If fly = "e1" Then If Math.Abs(x) > 21.5443 Then MsgBox(message & message2, 0, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "e2" Then If Math.Abs(x) > 99.999 Then MsgBox(message & message2, 0, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e1" Then If Math.Abs(x) > 21.5443 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e2" Then If Math.Abs(x) > 99.999 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
         ' A fractional power of a negative number has no real result, so these transforms reject
         ' negatives before the size check.
-        If fly = "e3" Or fly = "e4" Or fly = "e5" Or fly = "e8" Or fly = "e9" Or fly = "e10" Then If x < 0 Then MsgBox(message & " The data contains a negative number.", 0, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "e3" Then If Math.Abs(x) > 464.1588 Then MsgBox(message & message2, 0, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e3" Or fly = "e4" Or fly = "e5" Or fly = "e8" Or fly = "e9" Or fly = "e10" Then If x < 0 Then MsgBox(message & " The data contains a negative number.", MsgBoxStyle.OkOnly, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e3" Then If Math.Abs(x) > 464.1588 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
         ' Negative powers divide by x, so a zero would give an infinite result.
-        If fly = "e6" Or fly = "e7" Or fly = "e8" Or fly = "e9" Or fly = "e10" Then If x = 0 Then MsgBox(message & " The data file contains a zero.", 0, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e6" Or fly = "e7" Or fly = "e8" Or fly = "e9" Or fly = "e10" Then If x = 0 Then MsgBox(message & " The data file contains a zero.", MsgBoxStyle.OkOnly, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
         ' Testing 1/x against the same limits bounds x to the power -3, -2 and -1.5 near 10000.
-        If fly = "e6" Then If Math.Abs(1 / x) > 21.5443 Then MsgBox(message & message2, 0, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "e7" Then If Math.Abs(1 / x) > 99.999 Then MsgBox(message & message2, 0, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "e8" Then If Math.Abs(1 / x) > 464.1588 Then MsgBox(message & message2, 0, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "L" Or fly = "L10" Then If x <= 0 Then MsgBox(message & " The data file contains a zero or a negative number.", 0, "Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e6" Then If Math.Abs(1 / x) > 21.5443 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Exponentiation") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e7" Then If Math.Abs(1 / x) > 99.999 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "e8" Then If Math.Abs(1 / x) > 464.1588 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Exponentiatin") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "L" Or fly = "L10" Then If x <= 0 Then MsgBox(message & " The data file contains a zero or a negative number.", MsgBoxStyle.OkOnly, "Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
         ' Exp(9.2) is about 9900 and 10 to the power 3.99 is about 9800, both under 10000.
-        If fly = "IL" Then If x > 9.2 Then MsgBox(message & message2, 0, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "IL10" Then If x > 3.99 Then MsgBox(message & message2, 0, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "L" Or fly = "L10" Then If x <= 0 Then MsgBox(message & " The data file contains a zero or a negative number.", 0, "Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "IL" Then If x > 9.2 Then MsgBox(message & message2, 0, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
-        If fly = "IL10" Then If x > 3.99 Then MsgBox(message & message2, 0, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "IL" Then If x > 9.2 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "IL10" Then If x > 3.99 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "L" Or fly = "L10" Then If x <= 0 Then MsgBox(message & " The data file contains a zero or a negative number.", MsgBoxStyle.OkOnly, "Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "IL" Then If x > 9.2 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
+        If fly = "IL10" Then If x > 3.99 Then MsgBox(message & message2, MsgBoxStyle.OkOnly, "Inverse Logarithms") : fly = "" : PictureBox1_Click(Nothing, Nothing)
         If fly = "R" Then x = 1 / x
         If fly = "e1" Then x = x ^ 3
         If fly = "e2" Then x = x ^ 2
