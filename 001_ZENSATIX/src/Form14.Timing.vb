@@ -6,12 +6,12 @@ Partial Public Class Form14
 	
 	Private Sub TextBox17_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextBox17.Click
 		On Error Resume Next
-		Dim k, LastTIME As Object
-		k = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
+		Dim FirstTIME, LastTIME As Object
+		FirstTIME = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
 		LastTIME = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
 		' The seconds waited are counted modulo a day, so a wait across midnight lasts its full time.
 		' TimeString steps in whole seconds.
-		Do While (LastTIME - k + 86400) Mod 86400 < XTIMEDelay
+		Do While (LastTIME - FirstTIME + 86400) Mod 86400 < XTIMEDelay
 			LastTIME = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
 			' DoEvents keeps the form responsive during this busy wait.
 			System.Windows.Forms.Application.DoEvents()
@@ -37,15 +37,15 @@ Partial Public Class Form14
 		
 		On Error Resume Next
 		
-		Dim Decades, Years, Days, Hours, Minutes, Seconds As Single
+		Dim Years, Months, Days, Hours, Minutes, Seconds As Single
 		
 		' Each step shrinks LapseTime in place, so a repeat click starts from the leftover
 		' seconds.
-		Decades = Int(LapseTime / 12 / 31 / 24 / 60 / 60)
-		LapseTime = LapseTime - Decades * 12 * 31 * 24 * 60 * 60
+		Years = Int(LapseTime / 12 / 31 / 24 / 60 / 60)
+		LapseTime = LapseTime - Years * 12 * 31 * 24 * 60 * 60
 		
-		Years = Int(LapseTime / 31 / 24 / 60 / 60)
-		LapseTime = LapseTime - Years * 31 * 24 * 60 * 60
+		Months = Int(LapseTime / 31 / 24 / 60 / 60)
+		LapseTime = LapseTime - Months * 31 * 24 * 60 * 60
 		
 		Days = Int(LapseTime / 24 / 60 / 60)
 		LapseTime = LapseTime - Days * 24 * 60 * 60
