@@ -6,7 +6,7 @@ Partial Public Class Form14
     Private Sub TextBox5_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.TextChanged
     End Sub
     Private Sub TextBox5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox5.Click
-        Dim xy, timeunit As Single
+        Dim years, timeunit As Single
         On Error GoTo jump1
         '  if user did not click report/review history this operation cannot be done
         x = (Val(Mid$(lastdat, 7, 4)) - Val(Mid$(startdate, 7, 4))) * 12 * 31 * 24 * 60 * 60
@@ -40,7 +40,7 @@ Partial Public Class Form14
         If Val(monitortype) = 0 Or (Val(monitortype) > 10) Then Interval = Str$(0) : spectrumtime = "unit time" : sdc = 1
         ' The breakdown uses the same 372-day year and 31-day month as the sum above, so the parts
         ' add back to x.
-        xy = Int(x / 12 / 31 / 24 / 60 / 60) : x = x - xy * 12 * 31 * 24 * 60 * 60
+        years = Int(x / 12 / 31 / 24 / 60 / 60) : x = x - years * 12 * 31 * 24 * 60 * 60
         Dim months, days, hours, minutes, seconds As Single
         months = Int(x / 31 / 24 / 60 / 60) : x = x - months * 31 * 24 * 60 * 60
         days = Int(x / 24 / 60 / 60) : x = x - days * 24 * 60 * 60
@@ -49,8 +49,8 @@ Partial Public Class Form14
         seconds = x
         Timespan = ""
         ' Timespan stays empty when every part is zero.
-        If xy Or months Or days Or hours Or minutes Or seconds Then _
-            Timespan = "Time span:" & Str$(xy) & "years" & Str$(months) & "months" & Str$(days) & "days" & Str$(hours) & "hours" & Str$(minutes) & "minutes" & Str$(seconds) & "seconds"
+        If years Or months Or days Or hours Or minutes Or seconds Then _
+            Timespan = "Time span:" & Str$(years) & "years" & Str$(months) & "months" & Str$(days) & "days" & Str$(hours) & "hours" & Str$(minutes) & "minutes" & Str$(seconds) & "seconds"
         ' For an FFT, a zero Interval means no history segment was chosen, so fly is cleared to
         ' stop the spectrum.
         If Val(Interval) = 0 And Val(monitortype) > 0 And InStr(fly, "FFT") > 0 Then
@@ -66,7 +66,7 @@ jump1:
     Private Sub TextBox6_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.TextChanged
     End Sub
     Private Sub TextBox6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox6.Click
-        Dim xx, yy, evenodd As Single
+        Dim xx, yy, bins As Single
         ReDim density(psize), frequency(psize)
         Dim z(2 * psize) As Single
         On Error GoTo jump1
@@ -116,7 +116,7 @@ jump1:
             Next I
         End If
         FileClose(2)
-        evenodd = Int(fft / 2)
+        bins = Int(fft / 2)
         Dim fftForm As New Form7 : fftForm.Show() : fftForm.Close()
         ' Each failed pass lowers fft by one and retries. fft stops at 1, so the loop ends.
         If errors <> 0 And fft > 1 Then fft = fft - 1 : GoTo 991
@@ -153,57 +153,57 @@ jump1:
     Private Sub TextBox7_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox7.TextChanged
     End Sub
     Private Sub TextBox7_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox7.Click
-        Dim a, b, c, d, evenodd, density1 As Single
+        Dim a, b, c, d, bins, logdensity As Single
         Dim z(2 * psize) As Single
         Dim zz(2 * psize) As String
         On Error GoTo jump1
         '  if user did not click report/review history this operation cannot be done
-        evenodd = Int(fft / 2)
+        bins = Int(fft / 2)
         FileOpen(2, "work1", OpenMode.Input)
-        For I = 1 To evenodd : Input(2, z(I)) : Next I
+        For I = 1 To bins : Input(2, z(I)) : Next I
         FileClose(2)
         FileOpen(2, "work2", OpenMode.Input)
-        For I = 1 To evenodd : Input(2, zz(I)) : Next I
+        For I = 1 To bins : Input(2, zz(I)) : Next I
         FileClose(2)
         ' Each pass takes the largest value strictly below the previous peak. Tied values
         ' therefore count once, and the later index wins. With fewer than six distinct positive
         ' values, the remaining slots stay 0.
         density(1) = 0 : frequency(1) = 0
-        For I = 1 To evenodd
+        For I = 1 To bins
             If z(I) >= density(1) Then density(1) = z(I) : frequency(1) = Val(zz(I))
         Next I
         density(2) = 0 : frequency(2) = 0
-        For I = 1 To evenodd
+        For I = 1 To bins
             If z(I) >= density(2) And z(I) < density(1) Then density(2) = z(I) : frequency(2) = Val(zz(I))
         Next I
         density(3) = 0 : frequency(3) = 0
-        For I = 1 To evenodd
+        For I = 1 To bins
             If z(I) >= density(3) And z(I) < density(2) Then density(3) = z(I) : frequency(3) = Val(zz(I))
         Next I
         density(4) = 0 : frequency(4) = 0
-        For I = 1 To evenodd
+        For I = 1 To bins
             If z(I) >= density(4) And z(I) < density(3) Then density(4) = z(I) : frequency(4) = Val(zz(I))
         Next I
         density(5) = 0 : frequency(5) = 0
-        For I = 1 To evenodd
+        For I = 1 To bins
             If z(I) >= density(5) And z(I) < density(4) Then density(5) = z(I) : frequency(5) = Val(zz(I))
         Next I
         density(6) = 0 : frequency(6) = 0
-        For I = 1 To evenodd
+        For I = 1 To bins
             If z(I) >= density(6) And z(I) < density(5) Then density(6) = z(I) : frequency(6) = Val(zz(I))
         Next I
         N = 0 : a = 0 : b = 0 : c = 0 : d = 0
         ' Bin 1 (zero frequency) and zero amplitudes are skipped because their logarithm is
         ' undefined.
-        For I = 2 To evenodd
+        For I = 2 To bins
             If z(I) <> 0 Then
                 N = N + 1
-                density1 = Math.Log(z(I))
+                logdensity = Math.Log(z(I))
                 x = Math.Log((I - 1) / fft)
                 If Val(Interval) Then x = Math.Log((I - 1) / Val(Interval))
-                a = a + x * density1
+                a = a + x * logdensity
                 b = b + x
-                c = c + density1
+                c = c + logdensity
                 d = d + x * x
             End If
         Next I
