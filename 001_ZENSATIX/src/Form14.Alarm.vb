@@ -9,10 +9,10 @@ Partial Public Class Form14
         On Error GoTo eventerror4
         Dim dialnumber As String = ""
         Dim ff As String, pos As Integer, telephone As String = ""
-        Dim qq$, subjecthead$, ComputerIPAddress$
+        Dim qq$, subjecthead$, senderaddress$
         Dim ll As String
         Dim emailaddress As String = ""
-        Dim smtp5 As String = "", smtp4 As String = "", smtp3 As String = "", smtp2 As String = "", smtp1 As String = "", smtp As String = ""
+        Dim phone6 As String = "", phone5 As String = "", phone4 As String = "", phone3 As String = "", phone2 As String = "", phone1 As String = ""
         ' The alarm keeps the state it began with until every contact was called: a reading back
         ' within the limits clears Module1.phonealarm meanwhile, which ends the alarm after this.
         Dim phonealarm As String = Module1.phonealarm
@@ -20,16 +20,16 @@ Partial Public Class Form14
         For I = 1 To 9
             ll = LineInput(1)
             If I >= 4 Then
-                If I = 4 Then smtp5 = Mid(ll, 17, 17) : customtoemailr5 = Mid(ll, 35, 30)
-                If I = 5 Then smtp4 = Mid(ll, 17, 17) : customtoemailr4 = Mid(ll, 35, 30)
-                If I = 6 Then smtp3 = Mid(ll, 17, 17) : customtoemailr3 = Mid(ll, 35, 30)
-                If I = 7 Then smtp2 = Mid(ll, 17, 17) : customtoemailr2 = Mid(ll, 35, 30)
-                If I = 8 Then smtp1 = Mid(ll, 17, 17) : customtoemailL = Mid(ll, 35, 30)
-                If I = 9 Then smtp = Mid(ll, 17, 17) : customtoemailr = Mid(ll, 35, 30)
+                If I = 4 Then phone6 = Mid(ll, 17, 17) : customtoemailr5 = Mid(ll, 35, 30)
+                If I = 5 Then phone5 = Mid(ll, 17, 17) : customtoemailr4 = Mid(ll, 35, 30)
+                If I = 6 Then phone4 = Mid(ll, 17, 17) : customtoemailr3 = Mid(ll, 35, 30)
+                If I = 7 Then phone3 = Mid(ll, 17, 17) : customtoemailr2 = Mid(ll, 35, 30)
+                If I = 8 Then phone2 = Mid(ll, 17, 17) : customtoemailL = Mid(ll, 35, 30)
+                If I = 9 Then phone1 = Mid(ll, 17, 17) : customtoemailr = Mid(ll, 35, 30)
             End If
 5582:
         Next I
-        Dim plus As Single
+        Dim previousdelay As Single
         Dim nashit As Long
         Dim dd As String
         FileClose(1)
@@ -41,10 +41,10 @@ Partial Public Class Form14
         I = 0
         Do While I < 6
             I = I + 1
-            If I = 1 Then telephone = smtp : emailaddress = customtoemailr
-            If I = 2 Then telephone = smtp1 : emailaddress = customtoemailL
+            If I = 1 Then telephone = phone1 : emailaddress = customtoemailr
+            If I = 2 Then telephone = phone2 : emailaddress = customtoemailL
             If I = 3 Then
-                telephone = smtp2 : emailaddress = customtoemailr2
+                telephone = phone3 : emailaddress = customtoemailr2
                 ' A ".bat" name in contact 3's number field is run from launchdir and then
                 ' cleared, so it is never dialed.
                 If InStr(telephone, ".bat") <> 0 Then
@@ -52,9 +52,9 @@ Partial Public Class Form14
                     telephone = ""
                 End If
             End If
-            If I = 4 Then telephone = smtp3 : emailaddress = customtoemailr3
-            If I = 5 Then telephone = smtp4 : emailaddress = customtoemailr4
-            If I = 6 Then telephone = smtp5 : emailaddress = customtoemailr5
+            If I = 4 Then telephone = phone4 : emailaddress = customtoemailr3
+            If I = 5 Then telephone = phone5 : emailaddress = customtoemailr4
+            If I = 6 Then telephone = phone6 : emailaddress = customtoemailr5
             ' Fixed-width fields are padded with spaces, so the address is cut at the first space.
             If InStr(emailaddress, " ") > 0 Then emailaddress = Mid(emailaddress, 1, InStr(emailaddress, " ") - 1)
             ' Spaces are removed only when the field starts with a number. Val returns 0 for blank
@@ -209,10 +209,10 @@ Partial Public Class Form14
 10304:
                 My.Computer.Audio.Play(launchdir & "\announce.wav", AudioPlayMode.Background)
                 ' XTIMEDelay is held at 5 only for this call and then restored.
-                plus = XTIMEDelay
+                previousdelay = XTIMEDelay
                 XTIMEDelay = 5
                 Call TextBox17_Click(Nothing, Nothing)
-                XTIMEDelay = plus
+                XTIMEDelay = previousdelay
             End If
 10306:
             If Val(telephone) <> 0 Then
@@ -263,8 +263,8 @@ Partial Public Class Form14
                 End If
                 ' customemail holds space-separated fields: host[:port][:SSL], sender, user id and
                 ' password. Fewer than four fields makes these Mid calls fail.
-                ComputerIPAddress = Mid(customemail, InStr(customemail, " ") + 1)
-                ComputerIPAddress = Mid(ComputerIPAddress, 1, InStr(ComputerIPAddress, " ") - 1)
+                senderaddress = Mid(customemail, InStr(customemail, " ") + 1)
+                senderaddress = Mid(senderaddress, 1, InStr(senderaddress, " ") - 1)
                 subjecthead = "[" & zensatix & " ALARM] "
                 If phonealarm = "no" And I = 1 Then
                     subjecthead = "[NoSignal] "
@@ -288,7 +288,7 @@ Partial Public Class Form14
                 FileClose(1)
                 M = InStr(ll, ":") + 1
                 J = InStr(ll, "By:") - 2
-                qq = "To: " & emailaddress & vbCrLf & "From: " & ComputerIPAddress & vbCrLf & "Subject: " & subjecthead & Mid(ll, M) & " " & Battery & " " & dd
+                qq = "To: " & emailaddress & vbCrLf & "From: " & senderaddress & vbCrLf & "Subject: " & subjecthead & Mid(ll, M) & " " & Battery & " " & dd
                 If I = 1 Then qq = qq & vbCrLf & vbCrLf & customaddress & vbCrLf & vbCrLf
                 subject = subjecthead & Mid(ll, M) & " " & Battery & " " & dd
                 If phonealarm = "yes" And I = 1 And sentonce = "no" Then
