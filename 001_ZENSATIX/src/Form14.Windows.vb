@@ -4,7 +4,7 @@ Partial Public Class Form14
         ' Any failing statement is skipped and the next one runs. A missing "files" leaves tf at
         ' its previous value, and a title whose fi index is out of range is left unchanged.
         On Error Resume Next
-        Dim z As Object
+        Dim holdcolor As Object
         Dim dialog As New PrintDialog
         dialog.Document = PrintDocument1
         Dim b, c As String
@@ -179,7 +179,7 @@ Partial Public Class Form14
                     I = form120.WindowState
                     form120.WindowState = FormWindowState.Maximized
                     form120.PictureBox1.Location = New Point(70, 70)
-                    z = form120.PictureBox1.BackColor
+                    holdcolor = form120.PictureBox1.BackColor
                     form120.PictureBox1.BackColor = Color.White
                     ' DoEvents lets the window repaint maximized and white before CaptureScreen
                     ' runs. Capturing first would grab the previous look.
@@ -189,7 +189,7 @@ Partial Public Class Form14
                     ' Print comes after the capture, so the page reflects the white, offset view.
                     PrintDocument1.Print()
                     Application.DoEvents()
-                    form120.PictureBox1.BackColor = z
+                    form120.PictureBox1.BackColor = holdcolor
                     form120.PictureBox1.Location = New Point(0, 0)
                     form120.WindowState = I
                 End If
@@ -229,13 +229,13 @@ Partial Public Class Form14
                             I = form121.WindowState
                             form121.WindowState = FormWindowState.Maximized
                             form121.PictureBox1.Location = New Point(70, 70)
-                            ' The chart window's colour is kept in z before it is turned white.
-                            z = form121.BackColor
+                            ' The chart window's colour is kept in holdcolor before it is turned white.
+                            holdcolor = form121.BackColor
                             form121.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form121.BackColor = z
+                            form121.BackColor = holdcolor
                             form121.PictureBox1.Location = New Point(0, 0)
                             form121.WindowState = I
                         End If
@@ -248,12 +248,12 @@ Partial Public Class Form14
                             I = form122.WindowState
                             form122.WindowState = FormWindowState.Maximized
                             form122.PictureBox1.Location = New Point(70, 70)
-                            z = form122.BackColor
+                            holdcolor = form122.BackColor
                             form122.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form122.BackColor = z
+                            form122.BackColor = holdcolor
                             form122.PictureBox1.Location = New Point(0, 0)
                             form122.WindowState = I
                         End If
@@ -266,12 +266,12 @@ Partial Public Class Form14
                             I = form123.WindowState
                             form123.WindowState = FormWindowState.Maximized
                             form123.PictureBox1.Location = New Point(70, 70)
-                            z = form123.BackColor
+                            holdcolor = form123.BackColor
                             form123.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form123.BackColor = z
+                            form123.BackColor = holdcolor
                             form123.PictureBox1.Location = New Point(0, 0)
                             form123.WindowState = I
                         End If
@@ -284,12 +284,12 @@ Partial Public Class Form14
                             I = form124.WindowState
                             form124.WindowState = FormWindowState.Maximized
                             form124.PictureBox1.Location = New Point(70, 70)
-                            z = form124.BackColor
+                            holdcolor = form124.BackColor
                             form124.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form124.BackColor = z
+                            form124.BackColor = holdcolor
                             form124.PictureBox1.Location = New Point(0, 0)
                             form124.WindowState = I
                         End If
@@ -302,12 +302,12 @@ Partial Public Class Form14
                             I = form125.WindowState
                             form125.WindowState = FormWindowState.Maximized
                             form125.PictureBox1.Location = New Point(70, 70)
-                            z = form125.BackColor
+                            holdcolor = form125.BackColor
                             form125.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form125.BackColor = z
+                            form125.BackColor = holdcolor
                             form125.PictureBox1.Location = New Point(0, 0)
                             form125.WindowState = I
                         End If
@@ -320,12 +320,12 @@ Partial Public Class Form14
                             I = form126.WindowState
                             form126.WindowState = FormWindowState.Maximized
                             form126.PictureBox1.Location = New Point(70, 70)
-                            z = form126.BackColor
+                            holdcolor = form126.BackColor
                             form126.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form126.BackColor = z
+                            form126.BackColor = holdcolor
                             form126.PictureBox1.Location = New Point(0, 0)
                             form126.WindowState = I
                         End If
@@ -338,12 +338,12 @@ Partial Public Class Form14
                             I = form127.WindowState
                             form127.WindowState = FormWindowState.Maximized
                             form127.PictureBox1.Location = New Point(70, 70)
-                            z = form127.BackColor
+                            holdcolor = form127.BackColor
                             form127.BackColor = Color.White
                             Application.DoEvents()
                             CaptureScreen()
                             PrintDocument1.Print()
-                            form127.BackColor = z
+                            form127.BackColor = holdcolor
                             form127.PictureBox1.Location = New Point(0, 0)
                             form127.WindowState = I
                         End If
