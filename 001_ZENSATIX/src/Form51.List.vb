@@ -57,7 +57,7 @@ Partial Public Class Form51
     Private Sub Button2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button2.MouseMove
         On Error GoTo 10
 
-        Dim v, fmb As String
+        Dim v As String
         Dim history As String
 
         history = "0"
@@ -73,8 +73,7 @@ Partial Public Class Form51
             "The selected data are plotted by clicking on 'Plot chart,' " & _
             "or listed by clicking on 'List.' Another data selection may be made " & _
             "(from the temporary work file), followed by a new plot or listing."
-        fmb = v
-        v = fmb + Chr(13) + Chr(10) + Chr(13) + Chr(10) + _
+        v = v + Chr(13) + Chr(10) + Chr(13) + Chr(10) + _
             "If 'Close' IS selected:" + Chr(13) + Chr(10) + _
             "The temporary work file will be deleted to save disk space. " & _
             "The historical data file contains archived data and " & _
@@ -109,7 +108,7 @@ Partial Public Class Form51
                 Mid(passin, I, 1) = Chr(Asc(Mid(passin, I, 1)) - 7)
             Next
             If passin <> TextBox2.Text Then
-                MsgBox("Invalid password", 48, zensatix)
+                MsgBox("Invalid password", MsgBoxStyle.Exclamation, zensatix)
                 Exit Sub
             End If
         End If
@@ -202,7 +201,7 @@ Partial Public Class Form51
 80:
         FileClose(1)
         If ErrorFromNoneExist = 0 Then
-            MsgBox(ComboBox3.Text + " is not in the data base. Click on main menu Customize and make the appropriate selections before continuing.", 16, zensatix)
+            MsgBox(ComboBox3.Text + " is not in the data base. Click on main menu Customize and make the appropriate selections before continuing.", MsgBoxStyle.Critical, zensatix)
             Button1.Enabled = False
             Button5.Enabled = False
             Button6.Enabled = False
@@ -235,7 +234,7 @@ Partial Public Class Form51
             End If
         Next
 90:
-        FileOpen(1, launchdir + "\" + CStr(Customfolder) + "\" + "Download.arc", OpenMode.Input)
+        FileOpen(1, launchdir + "\" + Customfolder + "\" + "Download.arc", OpenMode.Input)
         FileClose(1)
         ''*** Create .His File ***
 100:
@@ -287,7 +286,7 @@ Partial Public Class Form51
         Me.Cursor = Cursors.Arrow
 
         If Erl() = 60 Then
-            MsgBox("There are no items to review. Click on main menu Customize and make the appropriate selections before continuing.", 16, zensatix)
+            MsgBox("There are no items to review. Click on main menu Customize and make the appropriate selections before continuing.", MsgBoxStyle.Critical, zensatix)
             Button1.Enabled = False
             Button5.Enabled = False
             Button6.Enabled = False
@@ -295,7 +294,7 @@ Partial Public Class Form51
             VScrollBar4.Enabled = False
             Exit Sub
         ElseIf Erl() = 90 Then
-            MsgBox("There are no historical data for " + Summaryname + ". Click on main menu Start Monitor to generate historical data.", 16, zensatix)
+            MsgBox("There are no historical data for " + Summaryname + ". Click on main menu Start Monitor to generate historical data.", MsgBoxStyle.Critical, zensatix)
             Button1.Enabled = False
             Button5.Enabled = False
             Button6.Enabled = False
@@ -303,7 +302,7 @@ Partial Public Class Form51
             VScrollBar4.Enabled = False
             Exit Sub
         ElseIf Erl() = 120 And I = EndRecord Then
-            MsgBox("Insufficient disk space.", 16, zensatix)
+            MsgBox("Insufficient disk space.", MsgBoxStyle.Critical, zensatix)
         End If
 
         If Erl() = 60 Or Erl() = 90 Or Erl() = 120 Then
