@@ -13,7 +13,7 @@ Partial Public Class Form51
         ' Errors jump to ender, which branches on Erl(), the last numbered label passed. Keep the
         ' labels 600, 900, 1100 and 1201 in front of the statements they guard.
         On Error GoTo ender
-        Dim tim As Single, t As Single, passwd As String = ""
+        Dim tim As Single, t As Single, toaddress As String = ""
         If EndRecord = 0 Then
             MsgBox("There are no recorded data. If the data have not been fully loaded, wait and try again.", , zensatix)
             Me.Cursor = Cursors.Arrow
@@ -71,8 +71,8 @@ Partial Public Class Form51
         For I = 1 To 9
             msgg = LineInput(1)
             If I = 9 Then
-                passwd = Mid(msgg, 35, 30)
-                If InStr(passwd, " ") > 0 Then passwd = Mid(passwd, 1, InStr(passwd, " ") - 1)
+                toaddress = Mid(msgg, 35, 30)
+                If InStr(toaddress, " ") > 0 Then toaddress = Mid(toaddress, 1, InStr(toaddress, " ") - 1)
             End If
         Next I
         FileClose(1)
@@ -80,16 +80,16 @@ Partial Public Class Form51
         customemail = LineInput(1)
         customaddress = LineInput(1)
         FileClose(1)
-        If InStr(passwd, "@") = 0 Or InStr(customemail, "@") = 0 Then
-            MsgBox("Either the receiving email address: " & passwd & " or the sending email address is invalid. Click on main menu CUSTOMIZE and make corrections", MsgBoxStyle.Exclamation, zensatix)
+        If InStr(toaddress, "@") = 0 Or InStr(customemail, "@") = 0 Then
+            MsgBox("Either the receiving email address: " & toaddress & " or the sending email address is invalid. Click on main menu CUSTOMIZE and make corrections", MsgBoxStyle.Exclamation, zensatix)
             Exit Sub
         End If
         ' The sending address is the second space-separated field of the first line of
         ' emailadd.exe.
-        Dim er As String = customemail
-        If InStr(er, " ") > 0 Then
-            er = Mid(er, InStr(er, " ") + 1)
-            If InStr(er, " ") > 0 Then er = Mid(er, 1, InStr(er, " ") - 1)
+        Dim sendaddress As String = customemail
+        If InStr(sendaddress, " ") > 0 Then
+            sendaddress = Mid(sendaddress, InStr(sendaddress, " ") + 1)
+            If InStr(sendaddress, " ") > 0 Then sendaddress = Mid(sendaddress, 1, InStr(sendaddress, " ") - 1)
         End If
         FileOpen(1, "Download.arc", OpenMode.Input)
         FileOpen(2, "message.txt", OpenMode.Output)
@@ -100,7 +100,7 @@ Partial Public Class Form51
         ' subject.
         M = InStr(msgg, ":") + 1
         J = InStr(msgg, "By:") - 2
-        PrintLine(2, "To: " & passwd & vbCrLf & "From:" & er & vbCrLf & "Subject: [" & zensatix & " MANUAL TRANSMISSION] " & Mid(msgg, M) & vbCrLf & vbCrLf & "Retrieval of the following data applies to " & zensatix & " professional edition only." & vbCrLf & vbCrLf & "On this day " & DateString & " at this time " & TimeString & " the data are for the above subject located at " _
+        PrintLine(2, "To: " & toaddress & vbCrLf & "From:" & sendaddress & vbCrLf & "Subject: [" & zensatix & " MANUAL TRANSMISSION] " & Mid(msgg, M) & vbCrLf & vbCrLf & "Retrieval of the following data applies to " & zensatix & " professional edition only." & vbCrLf & vbCrLf & "On this day " & DateString & " at this time " & TimeString & " the data are for the above subject located at " _
             & customaddress & vbCrLf & vbCrLf & "Copy the data." & vbCrLf & "Click on " & zensatix & " CUSTOMIZE MENU and select " & Mid(msgg, M, J - M) & vbCrLf & "Click SAVE then OK" & vbCrLf & "Click on " & zensatix & " main menu 'File/Look at' and open file: " & zensatix & "\" & Customfolder & "\DOWNLOAD.arc." & vbCrLf & "Paste the data into file: " _
             & zensatix & "\" & Customfolder & "\DOWNLOAD.arc and click Save" & vbCrLf & "Click on REVIEW DATA HISTORY." & vbCrLf & vbCrLf)
         subject = "[" & zensatix & " MANUAL TRANSMISSION] " & Mid(msgg, M)
@@ -143,12 +143,12 @@ Partial Public Class Form51
         psswrd = a
         ' If the receiving domain is not part of Website, message.txt is replaced by a notice, so
         ' no records are attached.
-        If InStr(UCase(Website), UCase(Mid(passwd, InStr(passwd, "@") + 1))) = 0 Then
+        If InStr(UCase(Website), UCase(Mid(toaddress, InStr(toaddress, "@") + 1))) = 0 Then
             FileOpen(1, launchdir & "\" & Customfolder & "\" & "message.txt", OpenMode.Output)
             PrintLine(1, "This is a manual transmission." & vbCrLf & "Data can be included if sent to a remote " & Mid(Website, InStr(Website, "www.") + 4) & " email address." & vbCrLf & "Contact " & Licensee & " at " & Mid(VendorTelephone, InStr(VendorTelephone, "email:") + 6) & " to obtain a subscription email address.")
             FileClose(1)
         End If
-        M1.To.Add(passwd)
+        M1.To.Add(toaddress)
         M1.From = New System.Net.Mail.MailAddress(fromaddress)
         M1.Subject = subject
         M1.Body = "Historical review data."
