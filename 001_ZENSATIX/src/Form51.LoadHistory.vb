@@ -16,14 +16,14 @@ Partial Public Class Form51
         Dim proplist(7), inputstring As String
         Dim recordinc As Integer
         Dim tmpLength, B, c As Integer
-        Dim newlink, olddata, newmessage, hours As Object
-        Dim c1, msg, oldmsg, oldtime As String
+        Dim fraction, minutes, seconds, hours As Object
+        Dim recorddate, msg, oldmsg, lastdate As String
         Dim X, Y As Integer
-        newlink = 0
-        newmessage = 0
-        olddata = 0
+        fraction = 0
+        seconds = 0
+        minutes = 0
         hours = 0
-        oldtime = ""
+        lastdate = ""
         msg = ""
         oldmsg = ""
         Customfolder = ComboBox3.Text
@@ -143,35 +143,35 @@ Partial Public Class Form51
                         ' dropped.
                         TotalRecords = TotalRecords + 1
                         If Val(monitortype) <> 0 Then
-                            c1 = Mid$(msg, 14, 10)
+                            recorddate = Mid$(msg, 14, 10)
 
                             ' This is true only for the first data record, which seeds the clock
                             ' from the line's own time.
                             If TotalRecords = recordinc + 1 Then                        'Compensate for event times
                                 hours = Val(Mid$(msg, 1, 2))
-                                olddata = Val(Mid$(msg, 4, 2))
-                                newmessage = Val(Mid$(msg, 7, 6))
+                                minutes = Val(Mid$(msg, 4, 2))
+                                seconds = Val(Mid$(msg, 7, 6))
                                 Call Label57_Click(Nothing, Nothing)
-                                newlink = RandomNumber
+                                fraction = RandomNumber
                             Else
                                 ' Each record adds 60 divided by the data value in seconds. For a
                                 ' value of 75 that is 0.8 s per record.
-                                If Val(monitortype) = 1 Then newlink = newlink + 60 / Val(Mid$(msg, 25))
-                                If Val(monitortype) = 2 Then newlink = newlink + 60 / Val(Mid$(msg, 29))
+                                If Val(monitortype) = 1 Then fraction = fraction + 60 / Val(Mid$(msg, 25))
+                                If Val(monitortype) = 2 Then fraction = fraction + 60 / Val(Mid$(msg, 29))
 
-                                ' Whole seconds carry into newmessage, and the fraction stays in
-                                ' newlink.
-                                If newlink >= 1 Then
-                                    K = Int(newlink)
-                                    newlink = newlink - K
-                                    newmessage = newmessage + K                                             'adjust for event times
-                                    If newmessage > 59 Then                                             'on a monitor
-                                        K = Int(newmessage / 60)
-                                        newmessage = newmessage - K * 60
-                                        olddata = olddata + K
-                                        If olddata > 59 Then
-                                            K = Int(olddata / 60)
-                                            olddata = olddata - K * 60
+                                ' Whole seconds carry into seconds, and the fraction stays in
+                                ' fraction.
+                                If fraction >= 1 Then
+                                    K = Int(fraction)
+                                    fraction = fraction - K
+                                    seconds = seconds + K                                             'adjust for event times
+                                    If seconds > 59 Then                                             'on a monitor
+                                        K = Int(seconds / 60)
+                                        seconds = seconds - K * 60
+                                        minutes = minutes + K
+                                        If minutes > 59 Then
+                                            K = Int(minutes / 60)
+                                            minutes = minutes - K * 60
                                             hours = hours + K
                                             If hours > 23 Then
                                                 K = Int(hours / 24)
@@ -184,20 +184,20 @@ Partial Public Class Form51
                             End If
                             ' The computed clock is resynced to the recorded time when it falls
                             ' more than 300 s behind, or when the date changes.
-                            If (Val(Mid$(msg, 1, 2)) - hours) * 60 * 60 + (Val(Mid$(msg, 4, 2)) - olddata) * 60 + Val(Mid$(msg, 7, 2)) - newmessage - newlink > 300 Or c1 <> oldtime Then
+                            If (Val(Mid$(msg, 1, 2)) - hours) * 60 * 60 + (Val(Mid$(msg, 4, 2)) - minutes) * 60 + Val(Mid$(msg, 7, 2)) - seconds - fraction > 300 Or recorddate <> lastdate Then
                                 hours = Val(Mid$(msg, 1, 2))
-                                olddata = Val(Mid$(msg, 4, 2))
-                                newmessage = Val(Mid$(msg, 7, 6))
+                                minutes = Val(Mid$(msg, 4, 2))
+                                seconds = Val(Mid$(msg, 7, 6))
                                 Call Label57_Click(Nothing, Nothing)
-                                newlink = RandomNumber
+                                fraction = RandomNumber
 
                             End If
 
                             ' The fraction is truncated to milliseconds, so 0.8 is written as
                             ' ".800".
-                            msg = Format$(hours, "00") & ":" & Format$(olddata, "00") & ":" & Format$(newmessage, "00") &
-                            Format$(Int(newlink * 1000) / 1000, ".000") & " " & Mid$(msg, 14, 10) & " " & Mid$(msg, 25)
-                            oldtime = c1
+                            msg = Format$(hours, "00") & ":" & Format$(minutes, "00") & ":" & Format$(seconds, "00") &
+                            Format$(Int(fraction * 1000) / 1000, ".000") & " " & Mid$(msg, 14, 10) & " " & Mid$(msg, 25)
+                            lastdate = recorddate
                         End If
 
                         FilePut(2, msg, TotalRecords)                                          'processed it writes to TMP file
