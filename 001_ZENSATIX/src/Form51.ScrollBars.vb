@@ -89,8 +89,8 @@ Last:
     Private Sub VScrollBar2_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar2.ValueChanged
 
         On Error GoTo Last
-        Dim Filename As String
-        Filename = ""
+        Dim record As String
+        record = ""
         ' While Calendar is 1 the bar moves without changing StartRecord.
         If Calendar = 1 Then Exit Sub
         I = VScrollBar2.Value - xcroll2
@@ -113,31 +113,31 @@ Last:
             Exit Sub
         End If
         ' File number 2 must already be open for record reads. If it is not, the error is resumed
-        ' and Filename keeps its empty value.
-        FileGet(2, Filename, StartRecord)
+        ' and record keeps its empty value.
+        FileGet(2, record, StartRecord)
         ' Marker records show only their event name, or the whole line for a lap. StartSpan
         ' changes only on data records, so it keeps the last data record shown.
-        If InStr(Filename, "Start recording") Or InStr(Filename, "Alarm initiated") Or InStr(Filename, "Start event") Or InStr(Filename, "Lap number") Or InStr(Filename, "Stop event") Or InStr(Filename, "Stop recording") Then
-            If InStr(Filename, "Start recording") Then StartData = "Start recording"
-            If InStr(Filename, "Alarm initiated") Then StartData = "Alarm initiated"
-            If InStr(Filename, "Start event") Then StartData = "Start event"
-            If InStr(Filename, "Lap number") Then
-                StartData = Filename
+        If InStr(record, "Start recording") Or InStr(record, "Alarm initiated") Or InStr(record, "Start event") Or InStr(record, "Lap number") Or InStr(record, "Stop event") Or InStr(record, "Stop recording") Then
+            If InStr(record, "Start recording") Then StartData = "Start recording"
+            If InStr(record, "Alarm initiated") Then StartData = "Alarm initiated"
+            If InStr(record, "Start event") Then StartData = "Start event"
+            If InStr(record, "Lap number") Then
+                StartData = record
             End If
-            If InStr(Filename, "Stop event") Then StartData = "Stop event"
-            If InStr(Filename, "Stop recording") Then StartData = "Stop recording"
+            If InStr(record, "Stop event") Then StartData = "Stop event"
+            If InStr(record, "Stop recording") Then StartData = "Stop recording"
         Else
 
             ' Data records are rearranged as characters 14 to 23, then 1 to 12, then everything
             ' from 25.
-            StartData = Mid(Filename, 14, 10) + " " + Mid(Filename, 1, 12) + " " + Mid(Filename, 25)
+            StartData = Mid(record, 14, 10) + " " + Mid(record, 1, 12) + " " + Mid(record, 25)
             StartSpan = StartData
         End If
         LastRecord = " "
         ' At the first record there is no preceding record, and LastRecord stays a single space.
         If StartRecord > 1 Then
-            FileGet(2, Filename, StartRecord - 1)
-            LastRecord = Mid(Filename, 14, 10) + " " + Mid(Filename, 1, 12) + " " + Mid(Filename, 25)
+            FileGet(2, record, StartRecord - 1)
+            LastRecord = Mid(record, 14, 10) + " " + Mid(record, 1, 12) + " " + Mid(record, 25)
         End If
         ' The position is saved so the next call can measure the size of the move.
         xcroll2 = VScrollBar2.Value
@@ -148,9 +148,9 @@ Last:
     End Sub
 
     Private Sub VScrollBar4_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VScrollBar4.ValueChanged
-        Dim Filename As String
+        Dim record As String
         On Error GoTo Last
-        Filename = ""
+        record = ""
         If Calendar = 1 Then Exit Sub
         I = VScrollBar4.Value - xcroll4
         If I And Math.Abs(I) < VScrollBar4.LargeChange Then
@@ -167,28 +167,28 @@ Last:
             VScrollBar4.Value = EndRecord / ScrollRatio
             Exit Sub
         End If
-        FileGet(2, Filename, EndRecord)
-        If InStr(Filename, "Start recording") Or InStr(Filename, "Alarm initiated") Or InStr(Filename, "Start event") Or InStr(Filename, "Lap number") Or InStr(Filename, "Stop event") _
-        Or InStr(Filename, "Stop recording") Then
+        FileGet(2, record, EndRecord)
+        If InStr(record, "Start recording") Or InStr(record, "Alarm initiated") Or InStr(record, "Start event") Or InStr(record, "Lap number") Or InStr(record, "Stop event") _
+        Or InStr(record, "Stop recording") Then
             ' When one line holds several markers, the last test that matches wins. The order here
             ' differs from VScrollBar2's.
-            If InStr(Filename, "Alarm initiated") Then EndData = "Alarm initiated"
-            If InStr(Filename, "Start recording") Then EndData = "Start recording"
-            If InStr(Filename, "Stop recording") Then EndData = "Stop recording"
+            If InStr(record, "Alarm initiated") Then EndData = "Alarm initiated"
+            If InStr(record, "Start recording") Then EndData = "Start recording"
+            If InStr(record, "Stop recording") Then EndData = "Stop recording"
 
-            If InStr(Filename, "Start event") Then EndData = "Start event"
-            If InStr(Filename, "Lap number") Then EndData = Filename
+            If InStr(record, "Start event") Then EndData = "Start event"
+            If InStr(record, "Lap number") Then EndData = record
 
-            If InStr(Filename, "Stop event") Then EndData = "Stop event"
+            If InStr(record, "Stop event") Then EndData = "Stop event"
         Else
-            EndData = Mid(Filename, 14, 10) + " " + Mid(Filename, 1, 12) + " " + Mid(Filename, 25)
+            EndData = Mid(record, 14, 10) + " " + Mid(record, 1, 12) + " " + Mid(record, 25)
             EndSpan = EndData
         End If
         NextRecord = " "
         ' Past the last record NextRecord stays a single space.
         If EndRecord < TotalRecords Then
-            FileGet(2, Filename, EndRecord + 1)
-            NextRecord = Mid(Filename, 14, 10) + " " + Mid(Filename, 1, 12) + " " + Mid(Filename, 25)
+            FileGet(2, record, EndRecord + 1)
+            NextRecord = Mid(record, 14, 10) + " " + Mid(record, 1, 12) + " " + Mid(record, 25)
         End If
         xcroll4 = VScrollBar4.Value
         Label11_Click(Nothing, Nothing)
