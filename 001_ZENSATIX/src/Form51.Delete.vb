@@ -55,16 +55,16 @@ OOPS:
         Dim Y As String
         Dim D As Object
         Dim Hours As Object
-        Dim F As Object
-        Dim G As Object
+        Dim Minutes As Object
+        Dim Seconds As Object
         Dim MyAgeText As String
 
-        Dim Centuries As Object
+        Dim Years As Object
         Dim Months As Object
-        Dim MyAge2 As Object
+        Dim Remaining As Object
         Dim starttime As Double
-        Dim RunTimesofar As Double
-        Dim Elapsedtime As Double
+        Dim recordtime As Double
+        Dim endtime As Double
         If MsgBox("Are you sure that you want to permanently delete the selected records?", MsgBoxStyle.YesNo, "PERMANENTLY DELETE SELECTED RECORDS") = vbNo Then
             Exit Sub
         End If
@@ -88,14 +88,14 @@ OOPS:
             Exit Sub
         End If
         If Len(EndSpan) < 19 Or EndSpan = "" Or InStr(EndSpan, "Start recording") Or InStr(EndSpan, "Alarm initiated") Or InStr(EndSpan, "Start event") Or InStr(EndSpan, "Lap number") Or InStr(EndSpan, "Stop event") Or InStr(EndSpan, "Stop recording") Then
-            Elapsedtime = 0
+            endtime = 0
         Else
-            Elapsedtime = Val(Mid(EndSpan, 7, 4)) * 12 * 31 * 24 * 60 * 60
-            Elapsedtime = Elapsedtime + Val(Mid(EndSpan, 1, 2)) * 31 * 24 * 60 * 60
-            Elapsedtime = Elapsedtime + Val(Mid(EndSpan, 4, 2)) * 24 * 60 * 60
-            Elapsedtime = Elapsedtime + Val(Mid(EndSpan, 12, 2)) * 60 * 60
-            Elapsedtime = Elapsedtime + Val(Mid(EndSpan, 15, 2)) * 60
-            Elapsedtime = Elapsedtime + Val(Mid(EndSpan, 18, 2))
+            endtime = Val(Mid(EndSpan, 7, 4)) * 12 * 31 * 24 * 60 * 60
+            endtime = endtime + Val(Mid(EndSpan, 1, 2)) * 31 * 24 * 60 * 60
+            endtime = endtime + Val(Mid(EndSpan, 4, 2)) * 24 * 60 * 60
+            endtime = endtime + Val(Mid(EndSpan, 12, 2)) * 60 * 60
+            endtime = endtime + Val(Mid(EndSpan, 15, 2)) * 60
+            endtime = endtime + Val(Mid(EndSpan, 18, 2))
         End If
         ' Kept lines go to download.tmp. download.arc is replaced only after the whole file has
         ' been read.
@@ -115,39 +115,39 @@ OOPS:
             ' it.
             If Len(X) < 19 Or X = "" Or InStr(X, "Start recording") Or InStr(X, "Alarm initiated") Or InStr(X, "Start event") Or InStr(X, "Lap number") Or InStr(X, "Stop event") Or InStr(X, "Stop recording") Then
                 X = Y
-                RunTimesofar = 0
+                recordtime = 0
 
             Else
                 ' Stored records hold the time at 1-8 and the date at 10-19. This puts them in the
                 ' same layout as StartSpan.
                 X = Mid(X, 10, 10) & " " & Mid(X, 1, 8)
-                RunTimesofar = Val(Mid(X, 7, 4)) * 12 * 31 * 24 * 60 * 60
-                RunTimesofar = RunTimesofar + Val(Mid(X, 1, 2)) * 31 * 24 * 60 * 60
-                RunTimesofar = RunTimesofar + Val(Mid(X, 4, 2)) * 24 * 60 * 60
-                RunTimesofar = RunTimesofar + Val(Mid(X, 12, 2)) * 60 * 60
-                RunTimesofar = RunTimesofar + Val(Mid(X, 15, 2)) * 60
-                RunTimesofar = RunTimesofar + Val(Mid(X, 18, 2))
+                recordtime = Val(Mid(X, 7, 4)) * 12 * 31 * 24 * 60 * 60
+                recordtime = recordtime + Val(Mid(X, 1, 2)) * 31 * 24 * 60 * 60
+                recordtime = recordtime + Val(Mid(X, 4, 2)) * 24 * 60 * 60
+                recordtime = recordtime + Val(Mid(X, 12, 2)) * 60 * 60
+                recordtime = recordtime + Val(Mid(X, 15, 2)) * 60
+                recordtime = recordtime + Val(Mid(X, 18, 2))
             End If
             ' The first record at or after the start sets J. From then on every line is kept,
             ' whatever its time, so the archive must already be in time order.
-            If RunTimesofar >= starttime Then
+            If recordtime >= starttime Then
                 If J = 0 Then
                     ' The remaining span uses the same 372-day years and 31-day months. For
                     ' example, 90061 seconds reads 0 years 0 months 1 day 1 hour 1 minute 01.000
                     ' seconds.
-                    MyAge2 = Elapsedtime - RunTimesofar
-                    Centuries = Int(MyAge2 / 12 / 31 / 24 / 60 / 60)
-                    MyAge2 = MyAge2 - Centuries * 12 * 31 * 24 * 60 * 60
-                    Months = Int(MyAge2 / 31 / 24 / 60 / 60)
-                    MyAge2 = MyAge2 - Months * 31 * 24 * 60 * 60
-                    D = Int(MyAge2 / 24 / 60 / 60)
-                    MyAge2 = MyAge2 - D * 24 * 60 * 60
-                    Hours = Int(MyAge2 / 60 / 60)
-                    MyAge2 = MyAge2 - Hours * 60 * 60
-                    F = Int(MyAge2 / 60)
-                    MyAge2 = MyAge2 - F * 60
-                    G = MyAge2
-                    MyAgeText = "Only the most recent:" & vbCrLf & Str(Centuries) & "years " & Str(Months) & "months " & Str(D) & "days " & Str(Hours) & "hours " & Str(F) & "minutes " & Format(G, "00.000") & "seconds" & vbCrLf & "will remain."
+                    Remaining = endtime - recordtime
+                    Years = Int(Remaining / 12 / 31 / 24 / 60 / 60)
+                    Remaining = Remaining - Years * 12 * 31 * 24 * 60 * 60
+                    Months = Int(Remaining / 31 / 24 / 60 / 60)
+                    Remaining = Remaining - Months * 31 * 24 * 60 * 60
+                    D = Int(Remaining / 24 / 60 / 60)
+                    Remaining = Remaining - D * 24 * 60 * 60
+                    Hours = Int(Remaining / 60 / 60)
+                    Remaining = Remaining - Hours * 60 * 60
+                    Minutes = Int(Remaining / 60)
+                    Remaining = Remaining - Minutes * 60
+                    Seconds = Remaining
+                    MyAgeText = "Only the most recent:" & vbCrLf & Str(Years) & "years " & Str(Months) & "months " & Str(D) & "days " & Str(Hours) & "hours " & Str(Minutes) & "minutes " & Format(Seconds, "00.000") & "seconds" & vbCrLf & "will remain."
 
                     If MsgBox("All records prior to " & X & " will be deleted permanently." & vbCrLf & vbCrLf & MyAgeText & vbCrLf & vbCrLf & "Are you sure that you want to continue?", MsgBoxStyle.YesNo, "PERMANENTLY DELETE RECORDS") = vbNo Then
                         ' Cancelling here leaves download.arc unchanged.
