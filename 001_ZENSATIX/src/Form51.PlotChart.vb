@@ -9,13 +9,13 @@ Partial Public Class Form51
         Dim arrayline As String
         Dim testitem As Object
         Dim av, nitem As Object
-        Dim variables, nvars As Integer
+        Dim clientfound, nvars As Integer
         Dim pname(7) As String
         Dim z(7) As Single
         Dim vsize As Integer
         Dim itemao As String
         Dim oldhh As Object = ""
-        Dim formlsthr, hourlyold, m, inrange, LongRecord, Records, nrecords As Integer
+        Dim minutecount, hourcount, m, inrange, LongRecord, Records, nrecords As Integer
         Dim x, y, z9 As String
         Dim aplimit As Object
         Dim iA() As Single = {0, 0, 0, 0, 0, 0, 0, 0}
@@ -56,7 +56,7 @@ Partial Public Class Form51
 
         ' Client.his is opened and closed at once as an existence test. A failure there is caught
         ' under label 6, then the file is reopened for reading.
-        variables = 0
+        clientfound = 0
 6:      FileOpen(1, launchdir & "\" & "Client.his", OpenMode.Input)
         FileClose(1)
 7:      FileOpen(1, launchdir & "\" & "Client.his", OpenMode.Input)
@@ -77,13 +77,13 @@ Partial Public Class Form51
                 ' A client line matches when the text before the first "|" equals the chosen
                 ' client name.
                 If ComboBox3.Text = Mid(arrayline, 1, InStr(arrayline, "|") - 1) Then
-                    variables = 1
+                    clientfound = 1
                 End If
             End If
         Loop
 
 8:      FileClose(1)
-        If variables = 0 Then
+        If clientfound = 0 Then
             MsgBox(ComboBox3.Text & " is not in the data base. Click on main menu Customize and make the appropriate selections before continuing.", MsgBoxStyle.Critical, zensatix)
             Button1.Enabled = False
             Button5.Enabled = False
@@ -260,7 +260,7 @@ Partial Public Class Form51
 10306:  FileOpen(4, "download.his", OpenMode.Input)
 10307:  FileOpen(2, "HOLD.TMP", OpenMode.Output)
         ' Counters and accumulators are reset because they may hold values from an earlier run.
-        Records = 0 : nrecords = 0 : formlsthr = 0 : hourlyold = 0 : days = 0 : LongRecord = 0
+        Records = 0 : nrecords = 0 : minutecount = 0 : hourcount = 0 : days = 0 : LongRecord = 0
         For m = 1 To vsize
             z(m) = 0
             iA(m) = 0
@@ -328,7 +328,7 @@ Partial Public Class Form51
                             arrayline = Mid(a, 1, 24)
                             a = Mid(a, 25)
                             If summarychart = "Average values" Then
-                                formlsthr = formlsthr + 1
+                                minutecount = minutecount + 1
                                 For m = 1 To vsize
                                     ' While a group is open, averages are summed in thousandths
                                     ' and scaled back when it is written. Readings 60, 62 and 64
@@ -368,7 +368,7 @@ Partial Public Class Form51
                             nrecords = nrecords + 1
                             If summarychart = "Average values" Then
                                 For m = 1 To vsize
-                                    z(m) = 1000 * z(m) / formlsthr
+                                    z(m) = 1000 * z(m) / minutecount
                                 Next
                             End If
                             Print(2, arrayline)
@@ -388,7 +388,7 @@ Partial Public Class Form51
                                     z(m) = z(m) / 1000
                                 Next m
                             End If
-                            formlsthr = 1
+                            minutecount = 1
                         End If
                     ElseIf reportchart = "Hourly history" Then
                         ' Hourly groups are keyed on the hour in characters 1 to 2.
@@ -397,7 +397,7 @@ Partial Public Class Form51
                             arrayline = Mid(a, 1, 24)
                             a = Mid(a, 25)
                             If summarychart = "Average values" Then
-                                hourlyold = hourlyold + 1
+                                hourcount = hourcount + 1
                                 For m = 1 To vsize
                                     z(m) = z(m) + Val(Mid(a, 1, InStr(a, " "))) / 1000
                                     If m < vsize Then a = Mid(a, InStr(a, " ") + 1)
@@ -432,7 +432,7 @@ Partial Public Class Form51
                             nrecords = nrecords + 1
                             If summarychart = "Average values" Then
                                 For m = 1 To vsize
-                                    z(m) = 1000 * z(m) / hourlyold
+                                    z(m) = 1000 * z(m) / hourcount
                                 Next
                             End If
                             Print(2, arrayline)
@@ -453,7 +453,7 @@ Partial Public Class Form51
                                     z(m) = z(m) / 1000
                                 Next m
                             End If
-                            hourlyold = 1
+                            hourcount = 1
                         End If
                     ElseIf reportchart = "Daily history" Then
                         ' Daily groups are keyed on characters 17 to 18 of the stamp.
@@ -529,9 +529,9 @@ Partial Public Class Form51
         ' here with its own count.
         If reportchart = "Minutely history" Or reportchart = "5 Minutely history" Or reportchart = "Hourly history" Or reportchart = "Daily history" Then
             nrecords = nrecords + 1
-            If reportchart = "Minutely history" Then N = formlsthr
-            If reportchart = "5 Minutely history" Then N = formlsthr
-            If reportchart = "Hourly history" Then N = hourlyold
+            If reportchart = "Minutely history" Then N = minutecount
+            If reportchart = "5 Minutely history" Then N = minutecount
+            If reportchart = "Hourly history" Then N = hourcount
             If reportchart = "Daily history" Then N = days
             If summarychart = "Average values" Then
                 For m = 1 To vsize
@@ -552,7 +552,7 @@ Partial Public Class Form51
             FileCopy("HOLD.TMP", "download.his")
             FileOpen(4, "download.his", OpenMode.Input)
             FileOpen(2, "HOLD.TMP", OpenMode.Output)
-            Records = 0 : nrecords = 0 : formlsthr = 0 : LongRecord = 0
+            Records = 0 : nrecords = 0 : minutecount = 0 : LongRecord = 0
             For m = 1 To vsize
                 z(m) = 0
             Next m
@@ -567,8 +567,8 @@ Partial Public Class Form51
 
                     ' Up to five minutely lines are summed. The sixth closes the group and starts
                     ' the next with a count of 1.
-                    If formlsthr + 1 <= 5 Then
-                        formlsthr = formlsthr + 1
+                    If minutecount + 1 <= 5 Then
+                        minutecount = minutecount + 1
                         arrayline = Mid(a, 1, 24)
                         a = Mid(a, 25)
                         If summarychart = "Average values" Then
@@ -606,7 +606,7 @@ Partial Public Class Form51
                         nrecords = nrecords + 1
                         If summarychart = "Average values" Then
                             For m = 1 To vsize
-                                z(m) = 1000 * z(m) / formlsthr
+                                z(m) = 1000 * z(m) / minutecount
                             Next
                         End If
                         Print(2, arrayline)
@@ -626,17 +626,17 @@ Partial Public Class Form51
                                 z(m) = z(m) / 1000
                             Next m
                         End If
-                        formlsthr = 1
+                        minutecount = 1
 
                     End If
                 End If
             Loop
             ' The last open group is written here with its own count, as in the first pass.
-            If formlsthr Then
+            If minutecount Then
                 nrecords = nrecords + 1
                 If summarychart = "Average values" Then
                     For m = 1 To vsize
-                        z(m) = 1000 * z(m) / formlsthr
+                        z(m) = 1000 * z(m) / minutecount
                     Next m
                 End If
                 Print(2, arrayline)
