@@ -1358,8 +1358,7 @@ L12:
         Next J
         If NumberOfMonitors Then
             answer = MsgBox("Save names and start ALL monitors?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, zensatix)
-            ' 2 is MsgBoxResult.Cancel.
-            If answer = 2 Then
+            If answer = MsgBoxResult.Cancel Then
                 Exit Sub
             End If
             FileOpen(1, launchdir & "\MyBatch.exe", OpenMode.Output)
@@ -1415,7 +1414,7 @@ L12:
         On Error Resume Next
         Dim answer As Object
         answer = MsgBox("Are you sure that you want to delete all names?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, zensatix)
-        If answer = 2 Then
+        If answer = MsgBoxResult.Cancel Then
             Exit Sub
         End If
         For I = 1 To NumberOfMonitors
