@@ -44,7 +44,7 @@ Public Class Form50
         If I = 1 Then
             MsgBox("No name was selected for monitoring. Click on main menu Customize, then make and save the appropriate selections before starting the monitor.", MsgBoxStyle.Critical, zensatix)
             System.Windows.Forms.Application.DoEvents()
-            T = Shell(zensatix, 2, False)
+            T = Shell(zensatix, AppWinStyle.MinimizedFocus, False)
             End
         End If
         customname = Mid(generalinstructions, I + 1, J)
@@ -684,7 +684,7 @@ L0:
                         Else
                             System.Windows.Forms.Application.DoEvents()
                             ChDir(launchdir)
-                            T = Shell(launchdir & "\" & zensatix, 2, False)
+                            T = Shell(launchdir & "\" & zensatix, AppWinStyle.MinimizedFocus, False)
                             End
                         End If
                     End If
@@ -1379,7 +1379,7 @@ L12:
             FileClose(1)
             ' Window style 2 is minimized with focus. End stops this instance, so any code after
             ' this line never runs on this path.
-            T = Shell(launchdir & "\" & zensatix & ".exe", 2, False)
+            T = Shell(launchdir & "\" & zensatix & ".exe", AppWinStyle.MinimizedFocus, False)
             End
         End If
         MsgBox("The list of names to be monitored is empty.", MsgBoxStyle.Critical, zensatix)

@@ -281,7 +281,7 @@ Partial Public Class Form51
         If I = 1 Then 'No name on file.
             MsgBox("No name was selected for review. Click on main menu Customize, then make and save the appropriate selections before reviewing data.", MsgBoxStyle.Critical, zensatix)
             Windows.Forms.Application.DoEvents()
-            T = Shell(zensatix, 2)
+            T = Shell(zensatix, AppWinStyle.MinimizedFocus)
             End
         End If
 
