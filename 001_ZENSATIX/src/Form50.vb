@@ -5,7 +5,7 @@ Public Class Form50
     Dim I, J, K, L, M, N, T As Integer
     Dim generalinstructions As String
     Dim MyBatch(101) As String
-    Dim customchar, customx, customx2, chartype, Amplitude1, onlinemessage As String
+    Dim customchar, customx, customx2, chartype, filtertext, onlinemessage As String
     Dim next234, elapsedtimein As Integer
 
     Private Sub Form50_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -426,11 +426,11 @@ L1:
         inputq = LineInput(1)
         myArray = Split(inputq, ",")
         chartype = myArray(0)
-        Amplitude1 = myArray(1)
+        filtertext = myArray(1)
         N = CBool(myArray(2))
         FileClose(1)
         ComboBox1.Text = chartype
-        ComboBox3.Text = Amplitude1
+        ComboBox3.Text = filtertext
         CheckBox1.Checked = N
         listen = "no"
         If CheckBox1.Checked = True Then
@@ -837,10 +837,10 @@ L10:
             FileClose(1)
             myArray = Split(inputq, ",")
             chartype = myArray(0)
-            Amplitude1 = myArray(1)
+            filtertext = myArray(1)
             N = CBool(myArray(2))
             ComboBox1.Text = chartype
-            ComboBox3.Text = Amplitude1
+            ComboBox3.Text = filtertext
             CheckBox1.Checked = N
         End If
         ' The choices are saved here, before the checks below. CheckBox1.Checked is written as its
