@@ -6,7 +6,7 @@ Partial Public Class Form51
     Private Sub Form51_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         On Error GoTo err_Renamed
         Dim readin As String = ""
-        Dim instring As Object
+        Dim textcolor As Object
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         Text = "Review data history"
         Label2.Visible = False
@@ -309,30 +309,30 @@ Partial Public Class Form51
             GroupBox3.BackColor = form1.BackColor
 
             If CorporateBackColor <> "BLUE" And CorporateBackColor <> "RED" And CorporateBackColor <> "BLACK" And CorporateBackColor <> "LIGHT BLUE" Then
-                instring = &H80000008
-                Me.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label5.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label7.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label8.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label1.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label2.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                GroupBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                TextBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                GroupBox3.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
+                textcolor = &H80000008
+                Me.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label5.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label7.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label8.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label1.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label2.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                GroupBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                TextBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                GroupBox3.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
             End If
             If CorporateBackColor = "BLUE" Or CorporateBackColor = "RED" Or CorporateBackColor = "BLACK" Or CorporateBackColor = "LIGHT BLUE" Then
-                instring = &HFFFF
-                Me.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label5.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label7.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label8.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label1.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label2.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                GroupBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                TextBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label3.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                Label4.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
-                GroupBox3.ForeColor = System.Drawing.ColorTranslator.FromOle(instring)
+                textcolor = &HFFFF
+                Me.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label5.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label7.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label8.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label1.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label2.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                GroupBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                TextBox1.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label3.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                Label4.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
+                GroupBox3.ForeColor = System.Drawing.ColorTranslator.FromOle(textcolor)
             End If
         End If
         If Val(monitortype) >= 1 And Val(monitortype) <= 10 Then
