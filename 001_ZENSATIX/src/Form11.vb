@@ -66,10 +66,8 @@ Public Class Form11
 		Dim u1i, pageOffset As Single
 		Dim oldWindow As Integer
 		Dim scratch() As Single
-		Dim scaleX As Single = rsx
 		Dim tempRe, tempIm, targPer As Single
 		Dim digitStr As String
-		Dim scaleY As Single = rsy
 		Dim seriesVal, maxVal, minVal, stepVal As Single
 		Dim unitStr As String
 		Dim sqrtVal As Single
