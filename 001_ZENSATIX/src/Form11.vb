@@ -37,7 +37,7 @@ Public Class Form11
 		Dim t2i, t3r, t3i, u1r, u2r, u2i, u3r, u3i, wstpi, sumr, sumi, oldsr, oldsi, difr, difi As Single
 		Dim linkField1 As Integer
 		Dim xo() As Single
-		Dim paw2, bickey, driveKey As String
+		Dim paw2, namePrefix, driveKey As String
 		Dim mag() As Single
 		Dim wf, respName, inputName, savedWf As String
 		Dim wfList() As String
@@ -128,11 +128,11 @@ Public Class Form11
 420:    For frontp = 1 To frontps
 430:        Input(4, wfList(frontp))
 			wf = wfList(frontp)
-			bickey = Mid(wf, 1, 2)
+			namePrefix = Mid(wf, 1, 2)
 			' Only B: to F: in either case are recognised as drives. The last variable carrying
 			' one sets driveKey, which prefixes WORK and PARAM.
-			If bickey = "B:" Or bickey = "b:" Or bickey = "C:" Or bickey = "c:" Or bickey = "D:" Or bickey = "d:" Or bickey = "E:" Or bickey = "e:" Or bickey = "F:" Or bickey = "f:" Then
-				driveKey = bickey
+			If namePrefix = "B:" Or namePrefix = "b:" Or namePrefix = "C:" Or namePrefix = "c:" Or namePrefix = "D:" Or namePrefix = "d:" Or namePrefix = "E:" Or namePrefix = "e:" Or namePrefix = "F:" Or namePrefix = "f:" Then
+				driveKey = namePrefix
 			End If
 440:        L = Len(wf)
 450:        For I = 1 To L
