@@ -15,7 +15,7 @@ Public Class Form13
 10:
         Dim thist, hist As Single
         Dim datatype As Integer
-        Dim ntyp, tsub30, dummy As String
+        Dim ntyp, tsub30, drivePrefix As String
         Dim work() As Single
         Dim ssPE As Single
         Dim varname As String
@@ -28,7 +28,7 @@ Public Class Form13
         Dim number2, number1, lastper, periods, start, LenCollection, sszn1, year2, lag As Integer
         Dim ertype, testing, tsub7, headerLine As String
         Dim RMSE As Single
-        Dim timer2 As String
+        Dim runDescription As String
         Dim tret As Integer
         Dim proj(), retape() As Integer
         Dim sumape, sumrmse As Single
@@ -55,9 +55,9 @@ Public Class Form13
 100:
         savedanswer = vbCrLf
 110:
-        dummy = ""
+        drivePrefix = ""
         FileOpen(1, "RUNDES", OpenMode.Input)
-        timer2 = LineInput(1)
+        runDescription = LineInput(1)
         FileClose(1)
 120:
         FileOpen(3, "DUMMY", OpenMode.Input)
@@ -71,7 +71,7 @@ Public Class Form13
             Input(4, tsub30)
             tsub30 = Mid(tsub30, 1, 2)
             If tsub30 = "B:" Or tsub30 = "b:" Or tsub30 = "C:" Or tsub30 = "c:" Then
-                dummy = tsub30
+                drivePrefix = tsub30
             End If
 150:
         Next number1
@@ -157,8 +157,8 @@ NextFile:
         number4 = Mid(number4, 2)
         number4 = "WORK" & number4
 440:
-        ' dummy is the last B: or C: prefix found in FILES, or empty if there is none.
-        FileOpen(2, dummy & number4, OpenMode.Input)
+        ' drivePrefix is the last B: or C: prefix found in FILES, or empty if there is none.
+        FileOpen(2, drivePrefix & number4, OpenMode.Input)
 450:
         FileOpen(1, varname, OpenMode.Input)
 460:
@@ -486,7 +486,7 @@ AllFilesDone:
 1540:
         ' The run description from RUNDES and Module1.Label head the report once, before the
         ' first series.
-        If number1 = 1 Then savedanswer = savedanswer & timer2 & ". " & Module1.Label & vbCrLf
+        If number1 = 1 Then savedanswer = savedanswer & runDescription & ". " & Module1.Label & vbCrLf
 1550:
         savedanswer = savedanswer & "Trial forecast error statistics: " & varname & vbCrLf
 1560:
