@@ -16,14 +16,14 @@ Public Class Form13
         Dim thist, hist As Single
         Dim datatype As Integer
         Dim ntyp, tsub30, drivePrefix As String
-        Dim work() As Single
+        Dim dataValues() As Single
         Dim ssPE As Single
         Dim varname As String
         Dim words() As String
         Dim form2Window As Form2 = New Form2
 20:
 30:
-        ReDim work(psize)
+        ReDim dataValues(psize)
         Dim savedanswer, number4 As String
         Dim number2, number1, lastper, periods, start, LenCollection, sszn1, year2, lag As Integer
         Dim ertype, testing, tsub7, headerLine As String
@@ -33,7 +33,7 @@ Public Class Form13
         Dim proj(), retape() As Integer
         Dim sumape, sumrmse As Single
         Dim time() As Integer
-        Dim actuals(psize) As Single
+        Dim forecastValues(psize) As Single
         Dim tsub1, aape, SCORR, tsub2, sumper, wNP, ssDD, insuf As Single
         Dim r5, r6, r7, lenFILES, sznit1 As Integer
 40:
@@ -179,7 +179,7 @@ NextFile:
             r5 = myArray(0)
             r6 = myArray(1)
             r7 = myArray(2)
-            work(number2) = myArray(3)
+            dataValues(number2) = myArray(3)
 510:
             retape(number2) = r5
             proj(number2) = r6
@@ -189,7 +189,7 @@ NextFile:
 530:
         For number2 = 1 To LenCollection
 540:
-            Input(2, actuals(number2))
+            Input(2, forecastValues(number2))
 550:
         Next number2
 560:
@@ -273,7 +273,7 @@ AllFilesDone:
 785:
 790:
 800:
-        ' actuals holds only LenCollection values, so no more periods than that are compared.
+        ' forecastValues holds only LenCollection values, so no more periods than that are compared.
         If lastper > LenCollection Then lastper = LenCollection
 810:
         sumper = 0
@@ -313,10 +313,10 @@ AllFilesDone:
 880:
             ' hist is printed under ACTUAL and comes from the series file, offset by start.
             ' thist is printed under FORECAST and comes from WORKn, counted from 1. With
-            ' periods 40 and start 36, work(37..40) is paired with actuals(1..4).
-            hist = work(start + number2)
+            ' periods 40 and start 36, dataValues(37..40) is paired with forecastValues(1..4).
+            hist = dataValues(start + number2)
 890:
-            thist = actuals(number2)
+            thist = forecastValues(number2)
 900:
             ssDD = thist - hist
 910:
