@@ -30,16 +30,16 @@ Public Class Form13
         Dim RMSE As Single
         Dim runDescription As String
         Dim tret As Integer
-        Dim proj(), retape() As Integer
+        Dim periodDay(), periodMonth() As Integer
         Dim sumape, sumrmse As Single
-        Dim time() As Integer
+        Dim periodYear() As Integer
         Dim forecastValues(psize) As Single
         Dim tsub1, aape, SCORR, tsub2, sumper, wNP, ssDD, insuf As Single
         Dim r5, r6, r7, lenFILES, sznit1 As Integer
 40:
-        ReDim retape(psize)
-        ReDim proj(psize)
-        ReDim time(psize)
+        ReDim periodMonth(psize)
+        ReDim periodDay(psize)
+        ReDim periodYear(psize)
 50:
         ReDim words(7)
         tsub7 = ""
@@ -181,9 +181,9 @@ NextFile:
             r7 = myArray(2)
             dataValues(number2) = myArray(3)
 510:
-            retape(number2) = r5
-            proj(number2) = r6
-            time(number2) = r7
+            periodMonth(number2) = r5
+            periodDay(number2) = r6
+            periodYear(number2) = r7
 520:
         Next number2
 530:
@@ -366,7 +366,7 @@ AllFilesDone:
 1030:
             ' Mid(Str(x), 2) drops the sign space that Str adds. The three date parts are
             ' padded to widths 2, 2 and 4.
-            savedanswer = savedanswer & Space(2 - Len(Mid(Str(retape(start + number2)), 2))) & Mid(Str(retape(start + number2)), 2)
+            savedanswer = savedanswer & Space(2 - Len(Mid(Str(periodMonth(start + number2)), 2))) & Mid(Str(periodMonth(start + number2)), 2)
 1040:
 1045:
 1050:
@@ -374,7 +374,7 @@ AllFilesDone:
 1060:
 1065:
 1070:
-            savedanswer = savedanswer & Space(2 - Len(Mid(Str(proj(start + number2)), 2))) & Mid(Str(proj(start + number2)), 2)
+            savedanswer = savedanswer & Space(2 - Len(Mid(Str(periodDay(start + number2)), 2))) & Mid(Str(periodDay(start + number2)), 2)
 1080:
 1085:
 1090:
@@ -382,7 +382,7 @@ AllFilesDone:
 1100:
 1105:
 1110:
-            savedanswer = savedanswer & Space(4 - Len(Mid(Str(time(start + number2)), 2))) & Mid(Str(time(start + number2)), 2)
+            savedanswer = savedanswer & Space(4 - Len(Mid(Str(periodYear(start + number2)), 2))) & Mid(Str(periodYear(start + number2)), 2)
 1120:
 1125:
 1130:
