@@ -20,7 +20,7 @@ Public Class Form10
         Dim timedummy As Single
         Dim num, freq, yadum, anfang, fname, enddate, ysup As String
         Dim rowbase, mrow, cnt, col, bidx, cidx, inner, aidx, nrows, ifile, ninner, ncols, dof, nr1 As Integer
-        Dim CASE_Renamed, VERSION, zeitslut, header, outname As String
+        Dim confidenceCode, VERSION, zeitslut, header, outname As String
         Dim irow As Integer
         Dim hdum, H2dum As Single
         Dim tstart, tnow As Single
@@ -34,7 +34,7 @@ Public Class Form10
         Dim yliste(7) As String
         anfang = ""
         zeitslut = ""
-        CASE_Renamed = ""
+        confidenceCode = ""
         FileOpen(1, "DUMMY", OpenMode.Input)
         Input(1, zeitslut)
         FileClose(1)
@@ -61,15 +61,15 @@ Public Class Form10
             progressForm.Show()
         End If
         If confidence = 95 Then
-            CASE_Renamed = "1"
+            confidenceCode = "1"
             progressForm.TextBox1.Text = progressForm.TextBox1.Text & "95%"
         End If
         If confidence = 90 Then
-            CASE_Renamed = "2"
+            confidenceCode = "2"
             progressForm.TextBox1.Text = progressForm.TextBox1.Text & "90%"
         End If
         If confidence = 50 Then
-            CASE_Renamed = "3"
+            confidenceCode = "3"
             progressForm.TextBox1.Text = progressForm.TextBox1.Text & "50%"
         End If
 220:
@@ -173,7 +173,7 @@ Public Class Form10
             Input(1, hliste(I))
         Next I
         FileClose(1)
-        If CASE_Renamed <> "1" Then GoTo 760
+        If confidenceCode <> "1" Then GoTo 760
 740:
         ' T.EXE holds three blocks of 34 values, for 95%, 90% and 50%. Later blocks are reached by
         ' reading over the earlier ones. Any other confidence level falls through to the 50% block
@@ -185,7 +185,7 @@ Public Class Form10
         FileClose(1)
         GoTo 840
 760:
-        If CASE_Renamed <> "2" Then GoTo 800
+        If confidenceCode <> "2" Then GoTo 800
 770:
         FileOpen(1, "T.EXE", OpenMode.Input)
         For I = 1 To 34
@@ -288,7 +288,7 @@ rowsdone:
                 PrintLine(1, Str(yupper(irow + J)) & "," & Str(ylower(irow + J)))
             Next irow
         Next ifile
-        PrintLine(1, CASE_Renamed)
+        PrintLine(1, confidenceCode)
         FileClose(1)
 1180:
         errors = 0
