@@ -17,8 +17,8 @@ Public Class Form10
         Dim tval As Single
         Dim nfiles As Integer
         Dim linkVal1, linkVal2, linkVal3 As Integer
-        Dim timedummy As Single
-        Dim num, freq, yadum, anfang, fname, enddate, ysup As String
+        Dim waitSeconds As Single
+        Dim num, freq, yadum, drivePrefix, fname, pwDrive, ysup As String
         Dim rowbase, mrow, cnt, col, bidx, cidx, inner, aidx, nrows, ifile, ninner, ncols, dof, nr1 As Integer
         Dim confidenceCode, VERSION, zeitslut, header, outname As String
         Dim irow As Integer
@@ -32,7 +32,7 @@ Public Class Form10
         Dim vec(7), prod(7), wvar(7), hliste(7), cumvar(7), sdev(7) As Single
         Dim mat(49), wmat(49), t1(34) As Single
         Dim yliste(7) As String
-        anfang = ""
+        drivePrefix = ""
         zeitslut = ""
         confidenceCode = ""
         FileOpen(1, "DUMMY", OpenMode.Input)
@@ -53,7 +53,7 @@ Public Class Form10
         num = myArray(9)
         VERSION = myArray(10)
         FileClose(3)
-        enddate = fname
+        pwDrive = fname
         nr1 = nr
         progressForm.TextBox2.Visible = True
         progressForm.TextBox2.Text = "PREDICTION INTERVALS"
@@ -85,7 +85,7 @@ Public Class Form10
             yadum = yliste(ifile)
             yadum = Mid(yadum, 1, 2)
             If yadum = "B:" Or yadum = "b:" Or yadum = "C:" Or yadum = "c:" Then
-                anfang = yadum
+                drivePrefix = yadum
             End If
         Next ifile
         For ifile = 1 To nfiles
@@ -119,7 +119,7 @@ Public Class Form10
             ' Str puts a leading space before a positive number. Mid drops it, giving "WORK1".
             ysup = Str(ifile)
             ysup = "WORK" & Mid(ysup, 2)
-            FileOpen(1, anfang & ysup, OpenMode.Input)
+            FileOpen(1, drivePrefix & ysup, OpenMode.Input)
             J = (ifile - 1) * nr
             For I = 1 To nr
 240:
@@ -155,7 +155,7 @@ Public Class Form10
         Next ifile
         yadum = yadum & ".PW"
         'HERE WE CHECK TO SEE IF IT IS ON A DIFFERENT DRIVE
-        If enddate <> "" Then yadum = enddate & ":" & yadum
+        If pwDrive <> "" Then yadum = pwDrive & ":" & yadum
         FileOpen(1, yadum, OpenMode.Input)
         header = LineInput(1)
         For I = 1 To J
@@ -279,7 +279,7 @@ nextrow:
 rowsdone:
         outname = "ANALYSIS"
 1110:
-        FileOpen(1, anfang & outname, OpenMode.Output)
+        FileOpen(1, drivePrefix & outname, OpenMode.Output)
         For ifile = 1 To nfiles
             J = (ifile - 1) * nr
             For irow = 1 To nr
@@ -339,7 +339,7 @@ errorroutine:
         End If
 11910:
         ' Waits 5 seconds of clock time, pumping events, before the message.
-        timedummy = 5
+        waitSeconds = 5
         CallFrom = 11910
         GoTo 1790
 11911:
@@ -374,7 +374,7 @@ errorroutine:
         tstart = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
 1810:
         tnow = Val(Mid(TimeString, 1, 2)) * 3600 + Val(Mid(TimeString, 4, 2)) * 60 + Val(Mid(TimeString, 7, 2))
-        If (tnow - tstart + 86400) Mod 86400 >= timedummy Then
+        If (tnow - tstart + 86400) Mod 86400 >= waitSeconds Then
             If CallFrom = 11910 Then
                 CallFrom = 0
                 GoTo 11911
