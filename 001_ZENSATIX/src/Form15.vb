@@ -20,7 +20,7 @@ Public Class Form15
 
         Const maxvar As Integer = 7
 
-        Dim item1 As New Form2
+        Dim form2Window As New Form2
         Dim label1 As String
         ' kk and number run up to nfiles * nopa, so these arrays hold maxvar series of up to psize
         ' periods each.
@@ -143,7 +143,7 @@ Public Class Form15
                 MsgBox("No forecast values exist beyond the data set of " & Str(totalf) & " total data points. The forecast begins after the " & Str(startf) & " designated historical data points. The number of forecast time periods must therefore be greater than " & Str(totalf) & "-" & Str(startf) & "=" & Str(totalf - startf) & "." & vbCrLf & "To obtain a forecast:" & vbCrLf & " Click on Calculate then Forecast." & vbCrLf & "Remember to save the forecast.", MsgBoxStyle.Critical, "")
                 FileClose()
                 errors = 0
-                item1.Close()
+                form2Window.Close()
                 Return
             End If
 
@@ -541,7 +541,7 @@ Public Class Form15
 2780:   form30.TextBox3.Text = eop
 
 2790:   errors = 0
-        item1.Close()
+        form2Window.Close()
         Exit Sub
 
 error_handler:
@@ -550,7 +550,7 @@ error_handler:
         If monitor <> 0 Then
             Application.DoEvents()
             FileClose()
-            item1.Close()
+            form2Window.Close()
             Exit Sub
         End If
 
@@ -561,7 +561,7 @@ error_handler:
             MsgBox("Forecast file not found." & vbCrLf & " To create a forecast:" & vbCrLf & " Click on Calculate then Forecast." & vbCrLf & "Remember to save the forecast.", MsgBoxStyle.Exclamation, zensatix)
             errors = 1
             FileClose()
-            item1.Close()
+            form2Window.Close()
             Exit Sub
         End If
 
@@ -595,21 +595,21 @@ error_handler:
             MsgBox("File " & d & " not found", MsgBoxStyle.Critical, "")
             FileClose()
             errors = 1
-            item1.Close()
+            form2Window.Close()
             Exit Sub
 
         ElseIf Erl() = 710 Then
             MsgBox("To obtain a forecast: Click on Calculate then Forecast." & vbCrLf & "Remember to save the forecast.", MsgBoxStyle.Information, "Forecast file not found")
             FileClose()
             errors = 1
-            item1.Close()
+            form2Window.Close()
             Exit Sub
 
         Else
 2890:       MsgBox("An unknown error has occurred", MsgBoxStyle.Information, "Module15 line" & Str(Erl()))
             FileClose()
             errors = 1
-            item1.Close()
+            form2Window.Close()
             Exit Sub
 
         End If
@@ -619,11 +619,11 @@ error_handler:
 2940:
 2950:   FileClose()
         errors = 1
-        item1.Close()
+        form2Window.Close()
         Exit Sub
 2980:   FileClose()
         errors = 1
-        item1.Close()
+        form2Window.Close()
         Exit Sub
 
     End Sub
