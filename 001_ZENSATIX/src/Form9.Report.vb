@@ -144,15 +144,15 @@ Partial Public Class Form9
 		If p1 = 1 And s28 > 1 And chart = 2 Then Exit Sub
 		Dim a1, b1 As Single
 		Dim a As String
-		Dim w1, max_Renamed, min_Renamed, w, b, d, f1, f2, be2 As Single
+		Dim w1, plotBottom, plotTop, w, b, d, f1, f2, be2 As Single
 		Dim j1, k1, m1, a4, tens, units As Integer
 		m1 = 590
 		JX = Int(m1 / 10)
 		JX = JX + 1
 		w1 = 20
 		k1 = w1 + 1
-		min_Renamed = -99999
-		max_Renamed = 99999
+		plotTop = -99999
+		plotBottom = 99999
 		' Points are drawn 590 to a page, at most four pages. A later page takes one more point
 		' than the first, so a page over 590 points needs one extra point before the page count
 		' rises. Example: n = 1181 gives 2 pages, and n = 1182 gives 3.
@@ -175,36 +175,36 @@ Partial Public Class Form9
 		' range
 		For I = 1 To n
 			If p1 = 1 And chart = 1 Then
-				If Math.Abs(dt(I)) > min_Renamed Then
-					min_Renamed = Math.Abs(dt(I))
-					max_Renamed = - min_Renamed
+				If Math.Abs(dt(I)) > plotTop Then
+					plotTop = Math.Abs(dt(I))
+					plotBottom = - plotTop
 				End If
 			End If
 			If p1 = 0 Or chart = 2 Then
-				If dt(I) > min_Renamed Then
-					min_Renamed = dt(I)
+				If dt(I) > plotTop Then
+					plotTop = dt(I)
 				End If
 			End If
 			If p1 = 0 Or chart = 2 Then
-				If dt(I) < max_Renamed Then
-					max_Renamed = dt(I)
+				If dt(I) < plotBottom Then
+					plotBottom = dt(I)
 				End If
 			End If
 		Next I
 		' Gives 20 steps, so k1 = 21 rows. Example: bottom -10, top 10 gives d = 1.
-		d = (min_Renamed - max_Renamed) / w1
+		d = (plotTop - plotBottom) / w1
 		If chart = 1 Then
 			ex = 0
 		End If
 		' These are the row numbers of the plus and minus 1, 2 and 3 sd lines. Example: bottom
 		' -10, d = 1, sm = 2, ex = 0 puts +3sd at Int(16 + 1.5) = row 17.
-		f1 = Int((3 * sm - max_Renamed + ex) / d + 1.5)
-		f2 = Int((- 3 * sm - max_Renamed + ex) / d + 1.5)
-		be2 = Int((2 * sm - max_Renamed + ex) / d + 1.5)
-		w = Int((- 2 * sm - max_Renamed + ex) / d + 1.5)
-		b = Int((1 * sm - max_Renamed + ex) / d + 1.5)
-		b1 = Int((- 1 * sm - max_Renamed + ex) / d + 1.5)
-		If p1 <> 1 And (min_Renamed = 0 Or nr <= 1) Then
+		f1 = Int((3 * sm - plotBottom + ex) / d + 1.5)
+		f2 = Int((- 3 * sm - plotBottom + ex) / d + 1.5)
+		be2 = Int((2 * sm - plotBottom + ex) / d + 1.5)
+		w = Int((- 2 * sm - plotBottom + ex) / d + 1.5)
+		b = Int((1 * sm - plotBottom + ex) / d + 1.5)
+		b1 = Int((- 1 * sm - plotBottom + ex) / d + 1.5)
+		If p1 <> 1 And (plotTop = 0 Or nr <= 1) Then
 			MsgBox("A forecast of more than one time period must first be generated", MsgBoxStyle.Exclamation, "")
 			Errors = 1
 			Exit Sub
@@ -213,7 +213,7 @@ Partial Public Class Form9
 		If d = 0 Then
 			MsgBox("The maximum and minimum values are identical.", MsgBoxStyle.Information, "THIS IS A HORIZONTAL STRAIGHT LINE.")
 		End If
-		If p1 <> 1 And (min_Renamed = 0 Or nr <= 1) Then
+		If p1 <> 1 And (plotTop = 0 Or nr <= 1) Then
 			Exit Sub
 		End If
 		' step 3610
@@ -223,7 +223,7 @@ Partial Public Class Form9
 			For I = 1 To n
 				' Assigning to an Integer rounds to the nearest row: row 1 is the bottom value and
 				' row k1 is the top.
-				g1(I) = (dt(I) - max_Renamed) / d + 1
+				g1(I) = (dt(I) - plotBottom) / d + 1
 			Next I
 			isalt = - 1
 			IZ = - 1
@@ -250,7 +250,7 @@ Partial Public Class Form9
 				If nnx > n Then
 					nnx = n
 				End If
-				a1 = min_Renamed + d
+				a1 = plotTop + d
 				For J = 1 To k1
 					M = k1 - J + 1
 					a1 = a1 - d
