@@ -226,7 +226,7 @@ L0:
         a7 = a7 / n
 
         ' Print adds no line break, so all four result rows from both passes share one report
-        ' line, ended by the PrintLine at 361.
+        ' line, ended by the PrintLine of the fitted pass.
         Print(102, " " & Format(alpha, "###0.000") & " " & Format(estd, "###0.000") & " " & Format(rstd, "###0.000") & " " & Format(cond, "###0.000") & " " & Format(pos, "###0.000") & " " & Format(resid, "###0.000") & " " & Format(mean1, "###0.000"))
         Print(102, " " & Format(a1, "###0.000000") & " " & Format(a2, "###0.000000") & " " & Format(a3, "###0.000000") & " " & Format(a4, "###0.000000") & " " & Format(a5, "###0.000000") & " " & Format(a6, "###0.000000") & " " & Format(a7, "###0.000000"))
 
